@@ -1,0 +1,48 @@
+Imports ERecordingModule.IDComposites
+Imports ERecordingModule.DataAccess.Sql
+
+Namespace DataAccess.Entity
+    Public Class TaxProvider
+
+        Private _provider As TaxProviderSQL
+
+        Public Sub New()
+            _provider = New TaxProviderSQL
+        End Sub
+
+        Public Function InsertTaxes(document As IERecordDocument, ePackageID As Integer) As Integer
+            Return _provider.InsertTaxes(document, ePackageID)
+        End Function
+        Public Sub UpdateTaxes(document As IERecordDocument, ePackageID As Integer)
+            _provider.UpdateTaxes(document, ePackageID)
+        End Sub
+        Public Sub RetrieveTaxes(document As IERecordDocument, ePackageID As Integer)
+            _provider.RetrieveTaxes(document, ePackageID)
+        End Sub
+
+        ''' <summary>
+        ''' Changes document.Taxes in place and saves nothing. A tax is left unchanged when its
+        ''' formula option is empty or its amount is null.
+        ''' </summary>
+        Public Sub CalculateTaxes(document As IERecordDocument)
+            Dim mc As New ExpEval.mcCalc
+            Dim deedFormula = Utilities.Repository.Options.GetValueFromOptions(Utilities.Keys.eRecording.DeedTaxFormula)
+            Dim taxValue As Decimal
+            If Not String.IsNullOrEmpty(deedFormula) AndAlso document.Consideration.HasValue Then
+                ' The placeholder becomes the amount as text. For example, "[consideration] *
+                ' 0.002" with 150000 evaluates to 300.
+                deedFormula = deedFormula.Replace("[consideration]", document.Consideration.Value)
+                taxValue = mc.evaluate(deedFormula)
+                ' Decimal.Round uses banker's rounding by default, so 2.345 becomes 2.34.
+                document.Taxes.DeedTax = Decimal.Round(taxValue, 2)
+            End If
+
+            Dim mtgFormula = Utilities.Repository.Options.GetValueFromOptions(Utilities.Keys.eRecording.MortgageTaxFormula)
+            If Not String.IsNullOrEmpty(mtgFormula) AndAlso document.MortgageConsideration.HasValue Then
+                mtgFormula = mtgFormula.Replace("[mtgamount]", document.MortgageConsideration.Value)
+                taxValue = mc.evaluate(mtgFormula)
+                document.Taxes.MortgageTax = Decimal.Round(taxValue, 2)
+            End If
+        End Sub
+    End Class
+End Namespace

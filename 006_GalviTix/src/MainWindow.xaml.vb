@@ -1,0 +1,6 @@
+''' <summary>
+''' Its only content is the HostPage declared in MainWindow.xaml.
+''' </summary>
+Public Class MainWindow
+
+End Class

@@ -1,0 +1,19 @@
+Imports Utilities.OptionKeys
+
+Namespace Data
+Public Class PathProvider
+    Inherits APathProvider
+
+    ''' <summary>
+    ''' Reads and writes the same option key that SubPath uses as its root.
+    ''' </summary>
+    Public Overrides Property DocurProResourcePath() As String
+        Get
+            Return Utilities.Repository.Options.GetValueFromOptions(AKeys(Of ResourceKeys).Instance.DocuProResourcePath)
+        End Get
+        Set(ByVal value As String)
+            Utilities.Repository.Options.ChangeOptionsValue(value, AKeys(Of ResourceKeys).Instance.DocuProResourcePath)
+        End Set
+    End Property
+End Class
+End Namespace

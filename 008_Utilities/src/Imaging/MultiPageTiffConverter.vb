@@ -1,0 +1,129 @@
+Imports System.IO
+Imports System.Drawing
+Imports System.Drawing.Imaging
+Imports Utilities.Contracts
+Imports Utilities.Extensions
+Imports Utilities.Imaging
+Namespace Imaging
+''' <summary>
+''' Merges queued page images, in the order they were enqueued, into one CCITT Group 4 multi-page
+''' TIFF in memory.
+''' </summary>
+Public Class MultiPageTiffConverter
+    Implements ITiffConverter
+
+    Private _imageFileHandlers As New Queue(Of IFileHandler(Of Bitmap))
+    Private _hasValidFilesToConvert As Boolean = False
+
+    Public Sub AddImageHandler(ByVal imageHandler As IFileHandler(Of Bitmap))
+        ' A Nothing handler is ignored and adds no page.
+        If imageHandler IsNot Nothing Then
+            _hasValidFilesToConvert = True
+            _imageFileHandlers.Enqueue(imageHandler)
+        End If
+    End Sub
+
+    Public Function Convert() As System.IO.MemoryStream Implements Contracts.ITiffConverter.Convert
+
+        Dim myEncoder, enc1bpp As System.Drawing.Imaging.Encoder
+        Dim myEncoderParameters As System.Drawing.Imaging.EncoderParameters
+
+        'Find the correct encoder for a TIFF and save as a TIFF in memory
+        'http://support.microsoft.com/kb/814675
+        Dim tiffEncoder As ImageCodecInfo = Nothing
+        ' Selects the GDI+ TIFF encoder by its codec name.
+        For Each ie As System.Drawing.Imaging.ImageCodecInfo In _
+                                 System.Drawing.Imaging.ImageCodecInfo.GetImageEncoders()
+            If ie.CodecName = "Built-in TIFF Codec" Then
+                tiffEncoder = ie
+                Exit For
+            End If
+        Next
+
+
+        myEncoder = System.Drawing.Imaging.Encoder.SaveFlag
+        enc1bpp = System.Drawing.Imaging.Encoder.Compression
+
+        myEncoderParameters = New _
+            System.Drawing.Imaging.EncoderParameters(2)
+        ' The first frame uses MultiFrame so that later pages can be appended to the same stream.
+        myEncoderParameters.Param(0) = New System.Drawing.Imaging.EncoderParameter(myEncoder, EncoderValue.MultiFrame)
+        myEncoderParameters.Param(1) = New System.Drawing.Imaging.EncoderParameter(enc1bpp, EncoderValue.CompressionCCITT4)
+
+
+        Dim dequeuedParent As IFileHandler(Of Bitmap)
+        Dim dequeuedChild As IFileHandler(Of Bitmap) = Nothing
+        ' Dequeue throws InvalidOperationException on an empty queue, so check
+        ' HasValidFilesToConvert first.
+        dequeuedParent = _imageFileHandlers.Dequeue() 'Get the first file for the parent tiff
+        ' Every page, parent and child, passes through ToBitonal before it is saved with CCITT4
+        ' compression.
+        Dim parentImage As Bitmap = dequeuedParent.Retrieve().ToBitonal()
+        Dim tiffStream As New MemoryStream()
+        Try
+
+            ' The first page starts the TIFF in tiffStream. Every later page is appended through
+            ' parentImage.SaveAdd.
+            parentImage.Save(tiffStream, tiffEncoder, myEncoderParameters)
+
+            While _imageFileHandlers.Count > 0
+                dequeuedChild = _imageFileHandlers.Dequeue()
+                Dim childImage As Bitmap = dequeuedChild.Retrieve().ToBitonal()
+
+                Try
+
+                    ' FrameDimensionPage adds each child as a new page of the open file.
+                    myEncoderParameters.Param(0) = New EncoderParameter(myEncoder, EncoderValue.FrameDimensionPage)
+                    myEncoderParameters.Param(1) = New EncoderParameter(myEncoder, EncoderValue.CompressionCCITT4)
+
+                    ' Page order follows queue order: the nth child dequeued becomes page n + 1.
+                    parentImage.SaveAdd(childImage, myEncoderParameters)
+
+                Finally
+
+                    ' Each child is disposed right after it is appended, so only the parent stays
+                    ' open across the loop.
+                    If childImage IsNot Nothing Then
+                        childImage.Dispose()
+                    End If
+
+                End Try
+
+            End While
+            ' Flush finalizes the multi-frame file. Without it, tiffStream holds an incomplete
+            ' TIFF.
+            myEncoderParameters.Param(0) = New EncoderParameter(myEncoder, EncoderValue.Flush)
+            parentImage.SaveAdd(myEncoderParameters)
+        Catch ex As Exception
+            ' Records which files were being merged and on which machine. Throw then rethrows with
+            ' the original stack.
+            ex.Data.Add("Parent Image", dequeuedParent.FileName)
+            ex.Data.Add("Current Child Image", If(dequeuedChild IsNot Nothing, dequeuedChild.FileName, "None"))
+            ex.Data.Add("Location", "MultiPageTiffConverter.Convert")
+            ex.Data.Add("Server", Environment.MachineName)
+            Throw
+        End Try
+
+
+        ' Convert drains the queue. Calling it again without adding handlers throws at Dequeue.
+        Return tiffStream
+
+    End Function
+
+#Region "Properties"
+
+    Public ReadOnly Property HasValidFilesToConvert() As Boolean Implements ITiffConverter.HasValidFilesToConvert
+        Get
+            ' True only while unconverted handlers remain. After Convert empties the queue this
+            ' returns False, even though the flag stays set.
+            If _hasValidFilesToConvert AndAlso _imageFileHandlers.Count > 0 Then
+                Return True
+            Else
+                Return False
+            End If
+        End Get
+    End Property
+#End Region
+
+End Class
+End Namespace
