@@ -1,8 +1,9 @@
+Namespace Global.PluginView
 ''' <summary>
 ''' GetProperty passes value ByRef, so the handler's assignment returns to the plugin that raised
 ''' it.
 ''' </summary>
-Public Interface IPluginHostView
+Public Interface IPluginView
     'Events raised by the plugin to alert the host
     Event MessageToHost(ByVal message As String, ByVal data As Object)
 
@@ -28,6 +29,7 @@ Public Interface IPluginHostView
 
 
 End Interface
+End Namespace
 
 
 ''' <summary>

@@ -37,3 +37,9 @@ Public Class PluginAction
     Public Property Key As String
     Public Property Name As String
 End Class
+
+Public Class PluginProperty
+    Public Property Key As String
+    Public Property Name As String
+    Public Property Value As Object
+End Class

@@ -1,6 +1,7 @@
 Public Interface IWorkflowDefinition
     Property Name As String
     Property ClassInstanceName As String
+    Property AssemblyName As String
     ''' <summary>
     ''' WorkflowManager runs steps by ascending StepOrder and skips definitions that are not
     ''' Enabled.

@@ -9,6 +9,11 @@ Namespace Contracts
 
         Function Retrieve() As FileType
 
+        ReadOnly Property FileName As String
+        ReadOnly Property AbsolutePath As String
+        ReadOnly Property RelativePath As String
+        Sub Delete()
+
     End Interface
 
 

@@ -15,7 +15,7 @@ Public MustInherit Class APathProvider
         Get
             ' The root is read from the options table on every access, so a changed resource path
             ' takes effect without recreating the provider.
-            Dim homeFolder = Utilities.Repository.Options.GetValueFromOptions(AKeys(Of ResourceKeys).Instance.DocuProResourcePath)
+            Dim homeFolder = Utilities.Repository.Options.GetValueFromOptions(AKeys(Of ResourceKeys).Instance.BrateNoResourcePath)
 
             ' Always joined with "/" and never trimmed: root "docs" and folder "img/" give
             ' "docs/img/", and a missing root gives "/img".

@@ -51,14 +51,14 @@ Public Class Parameter
     ''' The constructors are Friend, so only this assembly can create Parameter instances.
     ''' ADataHelper reads only ParameterName and Value.
     ''' </summary>
-    Friend Sub New(ByVal name As String, ByVal type As System.Data.DbType)
+    Public Sub New(ByVal name As String, ByVal type As System.Data.DbType)
         MyBase.New()
         Me._name = name
         Me._type = type
     End Sub
 
 
-    Friend Sub New(ByVal name As String, ByVal type As System.Data.DbType, ByVal value As Object)
+    Public Sub New(ByVal name As String, ByVal type As System.Data.DbType, ByVal value As Object)
         MyBase.New()
         Me._name = name
         Me._type = type
@@ -68,7 +68,7 @@ Public Class Parameter
     ''' <summary>
     ''' DbType stays at its default of AnsiString.
     ''' </summary>
-    Friend Sub New(ByVal name As String, ByVal value As Object)
+    Public Sub New(ByVal name As String, ByVal value As Object)
         MyBase.New()
         Me._name = name
         Me._value = value

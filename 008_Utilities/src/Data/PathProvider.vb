@@ -9,10 +9,10 @@ Public Class PathProvider
     ''' </summary>
     Public Overrides Property DocurProResourcePath() As String
         Get
-            Return Utilities.Repository.Options.GetValueFromOptions(AKeys(Of ResourceKeys).Instance.DocuProResourcePath)
+            Return Utilities.Repository.Options.GetValueFromOptions(AKeys(Of ResourceKeys).Instance.BrateNoResourcePath)
         End Get
         Set(ByVal value As String)
-            Utilities.Repository.Options.ChangeOptionsValue(value, AKeys(Of ResourceKeys).Instance.DocuProResourcePath)
+            Utilities.Repository.Options.ChangeOptionsValue(value, AKeys(Of ResourceKeys).Instance.BrateNoResourcePath)
         End Set
     End Property
 End Class

@@ -19,20 +19,20 @@ Public Class ImageFileHandler
 
 #Region "Properties"
 
-    Public ReadOnly Property FileName As String
+    Public ReadOnly Property FileName As String Implements IFileHandler(Of Bitmap).FileName
         Get
             Return _fileName
         End Get
     End Property
 
-    Public ReadOnly Property RelativePath As String
+    Public ReadOnly Property RelativePath As String Implements IFileHandler(Of Bitmap).RelativePath
         Get
             Return _relativePath
         End Get
     End Property
 
     ' Absolute path = resource path + relative path + file name
-    Public ReadOnly Property AbsolutePath As String
+    Public ReadOnly Property AbsolutePath As String Implements IFileHandler(Of Bitmap).AbsolutePath
         Get
             Return _absolutePath
         End Get
@@ -44,6 +44,10 @@ Public Class ImageFileHandler
     Public Function Store() As String Implements Contracts.IFileHandler(Of Drawing.Bitmap).Store
 
     End Function
+
+    Public Sub Delete() Implements IFileHandler(Of Bitmap).Delete
+        If File.Exists(Me.AbsolutePath) Then File.Delete(Me.AbsolutePath)
+    End Sub
 
     Public Function Retrieve() As Drawing.Bitmap Implements Contracts.IFileHandler(Of Drawing.Bitmap).Retrieve
         If File.Exists(Me.AbsolutePath) Then
@@ -66,7 +70,7 @@ Public Class ImageFileHandler
         ' The options value stored under the resource path key, with "\Images" appended, is the
         ' base. For example, "D:\Res" + "\Images" + "Book1" + "p1.tif" gives
         ' "D:\Res\Images\Book1\p1.tif".
-        _resourcePath = GetValueFromOptions(keys.BrateNoResourcePath)
+        _resourcePath = Repository.Options.GetValueFromOptions(keys.BrateNoResourcePath)
         _resourcePath += keys.ImageSubPath
 
 

@@ -69,8 +69,8 @@ Public Class ServerEnpointMapper
             'Store the address in the database if the client sets it.
             If _storeAddressAfterChanges Then
                 ' Host and port are stored separately, without the net.tcp prefix.
-                ChangeOptionsValue(hostAddress, _serviceAddressKey)
-                ChangeOptionsValue(portNumber, _servicePortKey)
+                Repository.Options.ChangeOptionsValue(hostAddress, _serviceAddressKey)
+                Repository.Options.ChangeOptionsValue(portNumber, _servicePortKey)
             End If
 
             Return CombineIntoTCPAddress(hostAddress, portNumber)
@@ -130,7 +130,7 @@ Public Class ServerEnpointMapper
         End If
         ' The options lookup runs only when a port key was supplied through the keys constructor.
         If Not String.IsNullOrEmpty(_servicePortKey) Then
-            portNumber = GetValueFromOptions(_servicePortKey)
+            portNumber = Repository.Options.GetValueFromOptions(_servicePortKey)
         End If
 
 

@@ -39,7 +39,7 @@ Namespace Workflow
             End Set
         End Property
 
-        Public Property AssemblyName() As String
+        Public Property AssemblyName() As String Implements IWorkflowDefinition.AssemblyName
             Get
                 Return _assemblyName
             End Get
