@@ -6,6 +6,19 @@ dotnet build Server.sln -v q -nologo
 export MONO_IOMAP=all
 export MONO_REGISTRY_PATH="${MONO_REGISTRY_PATH:-$PWD/tests/bin/registry}"
 mkdir -p "$MONO_REGISTRY_PATH"
+
+# The stand-ins and services the tests call, stopped again on exit.
+pids=()
+trap 'kill "${pids[@]}" 2>/dev/null' EXIT
+wait_port() { for i in $(seq 1 100); do (echo > /dev/tcp/127.0.0.1/$1) 2>/dev/null && return 0; sleep 0.2; done; echo "port $1 did not open"; return 1; }
+export MAIL_STAND_IN_FOLDER="$PWD/tests/bin/mail"
+rm -rf "$MAIL_STAND_IN_FOLDER"
+dotnet stubs/MailServer/bin/Debug/net10.0/MailServer.dll 2525 "$MAIL_STAND_IN_FOLDER" > tests/bin/mail.log 2>&1 < /dev/null &
+pids+=($!)
+mono 009_WelvaNia/host/bin/Debug/net48/ErrorServiceHost.exe > tests/bin/errorservice.log 2>&1 < /dev/null &
+pids+=($!)
+wait_port 2525
+wait_port 8080
 set +e
 mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
     tests/bin/Debug/net48/Tests.dll -noshadow -xml tests/bin/results.xml "$@"

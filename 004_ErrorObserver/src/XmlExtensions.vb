@@ -65,7 +65,7 @@ Public Module XmlExtensions
                               New XElement(s, baseEx.Detail), _
                               New XElement(sc, baseEx.Source), _
                               New XElement(ta, baseEx.Target),
-                              New XElement(ty, baseEx.GetType.FullName),
+                              New XElement(ty, baseEx.Type),
                                New XElement(ck, _
                                            From dt In baseEx.Cookies _
                                            Select New XElement(k, _
@@ -295,5 +295,13 @@ Public Module XmlExtensions
         Next
 
         Return dict
+    End Function
+    ''' <summary>
+    ''' The value of the named attribute, or Nothing when the element has none.
+    ''' </summary>
+    <System.Runtime.CompilerServices.Extension()> _
+    Public Function AttributeValue(ByVal element As XElement, ByVal name As XName) As String
+        Dim attribute = element.Attribute(name)
+        Return If(attribute Is Nothing, Nothing, attribute.Value)
     End Function
 End Module

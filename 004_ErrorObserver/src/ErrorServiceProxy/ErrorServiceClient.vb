@@ -7,8 +7,8 @@ Namespace ErrorServiceProxy
     <System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")>  _
     Partial Public Class ErrorServiceClient
-        Inherits System.ServiceModel.ClientBase(Of GalviTix.ErrorServiceProxy.IErrorService)
-        Implements GalviTix.ErrorServiceProxy.IErrorService
+        Inherits System.ServiceModel.ClientBase(Of ErrorServiceProxy.IErrorService)
+        Implements ErrorServiceProxy.IErrorService
         
         ''' <summary>
         ''' Uses the endpoint from the application config; fails if no single matching endpoint is
@@ -43,11 +43,11 @@ Namespace ErrorServiceProxy
         ''' <summary>
         ''' Calls go through the shared channel; once it faults, this client must be replaced.
         ''' </summary>
-        Public Sub ReportErrorUseXml(ByVal xmlError As String) Implements GalviTix.ErrorServiceProxy.IErrorService.ReportErrorUseXml
+        Public Sub ReportErrorUseXml(ByVal xmlError As String) Implements ErrorServiceProxy.IErrorService.ReportErrorUseXml
             Me.Channel.ReportErrorUseXml(xmlError)
         End Sub
         
-        Public Sub ReportError(ByVal errorData As String) Implements GalviTix.ErrorServiceProxy.IErrorService.ReportError
+        Public Sub ReportError(ByVal errorData As String) Implements ErrorServiceProxy.IErrorService.ReportError
             Me.Channel.ReportError(errorData)
         End Sub
     End Class
