@@ -14,7 +14,7 @@ Public Module Database
     Public Sub Connect()
         SyncLock _lock
             If Not _connected Then
-                Utilities.Repository.CreateConnectionString(ServerName, "eRecording", "sa", "stand-in")
+                ERecordingModule.Repository.CreateConnectionString(ServerName, "eRecording", "sa", "stand-in")
                 _connected = True
             End If
         End SyncLock

@@ -1,4 +1,4 @@
-Imports System.Data.Objects.DataClasses
+Imports System.Data.Entity.Core.Objects.DataClasses
 Imports System.Runtime.Serialization
 
 ''' <summary>
@@ -10,7 +10,7 @@ Imports System.Runtime.Serialization
 <EdmEntityTypeAttribute(NamespaceName:="eRecordingModel", Name:="DocInstrument")>
 <DataContractAttribute(IsReference:=True)>
 Public Class DocInstrument
-    Inherits System.Data.Objects.DataClasses.EntityObject
+    Inherits System.Data.Entity.Core.Objects.DataClasses.EntityObject
 
 #Region "Primitive Properties"
 

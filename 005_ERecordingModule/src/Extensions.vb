@@ -8,7 +8,6 @@ Imports System.Text
 Imports System.Xml
 Imports ERecordingModule.Domain
 Imports System.Xml.Linq
-Imports DocuPro.Services
 
 Public Module Extensions
 
@@ -90,7 +89,7 @@ Public Module Extensions
         ' these six fields are copied. A Nothing list throws.
         Dim clonedList As List(Of IActionItem) = New List(Of IActionItem)
         For Each action In actionItems
-            clonedList.Add(New ActionItem With {.Id = action.Id, .IsActive = action.IsActive, .IsValidated = action.IsValidated,
+            clonedList.Add(New Domain.ActionItem With {.Id = action.Id, .IsActive = action.IsActive, .IsValidated = action.IsValidated,
                 .Sort = action.Sort, .Title = action.Title, .Type = action.Type})
         Next
         Return clonedList

@@ -4,6 +4,7 @@ Public Interface IParty
     Property Location As Domain.Location
     Property Id As Integer
     Property Type() As PartyType
+    Property UnparsedName As String
 End Interface
 
 ''' <summary>

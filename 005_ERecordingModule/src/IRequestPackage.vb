@@ -1,6 +1,3 @@
-Imports DocuProUtilities.ModelBase.Contracts.Base
-Imports ExpEval.Functions
-Imports DocuPro.Services.Base.Contracts
 
 ''' <summary>
 ''' Inherits IDisposable, so whoever creates or holds a request package should dispose it.
@@ -31,6 +28,7 @@ Public Interface IRequestPackage
     ReadOnly Property HasComments As Boolean
     ReadOnly Property HasRejectionHistory As Boolean
     Property IsRehydrated() As Boolean
+    Property StateController As ERecordingStateController
     Property QueueManager() As IQueueManager
     ''' <summary>
     ''' Nullable, so a package can exist without a current queue id.

@@ -1,4 +1,3 @@
-Imports DocuProUtilities.ModelBase.Contracts.Base
 Imports ERecordingModule.TypeDefinition
 
 

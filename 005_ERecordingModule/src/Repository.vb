@@ -84,7 +84,7 @@ Public Class Repository
     ''' Returns a new context on every call. The caller owns it and must dispose it.
     ''' </summary>
     Friend Shared Function GetContext() As brateno_eRecordingEntities
-        Dim connectionStringBuilder As New System.Data.EntityClient.EntityConnectionStringBuilder()
+        Dim connectionStringBuilder As New System.Data.Entity.Core.EntityClient.EntityConnectionStringBuilder()
         connectionStringBuilder.Provider = "System.Data.SqlClient"
         connectionStringBuilder.ProviderConnectionString = ConnectionInfo
 

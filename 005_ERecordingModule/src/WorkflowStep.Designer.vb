@@ -2,8 +2,8 @@ Option Strict On
 Option Explicit On
 
 Imports System
-Imports System.Data.Objects
-Imports System.Data.Objects.DataClasses
+Imports System.Data.Entity.Core.Objects
+Imports System.Data.Entity.Core.Objects.DataClasses
 Imports System.Runtime.Serialization
 
 

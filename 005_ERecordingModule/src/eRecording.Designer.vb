@@ -1,14 +1,14 @@
-Imports System.Data.Objects.DataClasses
+Imports System.Data.Entity.Core.Objects.DataClasses
 Imports System.Runtime.Serialization
 
 '''<summary>
 '''There are no comments for FeeInput in the schema.
 '''</summary>
-<Global.System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName:="eRecordingModel", Name:="FeeInput")> _
+<Global.System.Data.Entity.Core.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName:="eRecordingModel", Name:="FeeInput")> _
 <DataContractAttribute(IsReference:=true)> _
 <Serializable()> _
 Partial Public Class FeeInput
-    Inherits Global.System.Data.Objects.DataClasses.EntityObject
+    Inherits Global.System.Data.Entity.Core.Objects.DataClasses.EntityObject
     '''<summary>
     '''Create a new 'FeeInput' object.
     '''</summary>
@@ -18,7 +18,7 @@ Partial Public Class FeeInput
         Return newFeeInput
     End Function
     #Region "Primitive Properties"
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=true, IsNullable:=false),DataMemberAttribute()> _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=true, IsNullable:=false),DataMemberAttribute()> _
     Public Property FeeInputID As Integer
         Get
             Return _FeeInputID
@@ -39,7 +39,7 @@ Partial Public Class FeeInput
     Partial Private Sub OnFeeInputIDChanged()
     End Sub
 
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
     Public Property Name As String
         Get
             Return _Name
@@ -58,7 +58,7 @@ Partial Public Class FeeInput
     Partial Private Sub OnNameChanged()
     End Sub
 
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
     Public Property Code As String
         Get
             Return _Code
@@ -77,7 +77,7 @@ Partial Public Class FeeInput
     Partial Private Sub OnCodeChanged()
     End Sub
 
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
     Public Property Type As String
         Get
             Return _Type
@@ -96,7 +96,7 @@ Partial Public Class FeeInput
     Partial Private Sub OnTypeChanged()
     End Sub
 
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
     Public Property InternalType As String
         Get
             Return _InternalType
@@ -115,7 +115,7 @@ Partial Public Class FeeInput
     Partial Private Sub OnInternalTypeChanged()
     End Sub
 
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
     Public Property SortOrder As Global.System.Nullable(Of Integer)
         Get
             Return _SortOrder
@@ -134,7 +134,7 @@ Partial Public Class FeeInput
     Partial Private Sub OnSortOrderChanged()
     End Sub
 
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
     Public Property MaxLength As Global.System.Nullable(Of Integer)
         Get
             Return _MaxLength
@@ -153,7 +153,7 @@ Partial Public Class FeeInput
     Partial Private Sub OnMaxLengthChanged()
     End Sub
 
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
     Public Property CustomFieldID As Global.System.Nullable(Of Integer)
         Get
             Return _CustomFieldID
@@ -172,7 +172,7 @@ Partial Public Class FeeInput
     Partial Private Sub OnCustomFieldIDChanged()
     End Sub
 
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
     Public Property LookupGroup As String
         Get
             Return _LookupGroup
@@ -191,7 +191,7 @@ Partial Public Class FeeInput
     Partial Private Sub OnLookupGroupChanged()
     End Sub
 
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),DataMemberAttribute()> _
     Public Property PRIAName As String
         Get
             Return _PRIAName
@@ -217,11 +217,11 @@ End Class
 '''<summary>
 '''There are no comments for FeeItem in the schema.
 '''</summary>
-<Global.System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName:="eRecordingModel", Name:="FeeItem")> _
+<Global.System.Data.Entity.Core.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName:="eRecordingModel", Name:="FeeItem")> _
 <DataContractAttribute(IsReference:=true)> _
 <Serializable()> _
 Partial Public Class FeeItem
-    Inherits Global.System.Data.Objects.DataClasses.EntityObject
+    Inherits Global.System.Data.Entity.Core.Objects.DataClasses.EntityObject
     '''<summary>
     '''Create a new FeeItem object.
     '''</summary>
@@ -241,7 +241,7 @@ Partial Public Class FeeItem
     '''<summary>
     '''There are no comments for Property FeeItemID in the schema.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=True, IsNullable:=False),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=True, IsNullable:=False),  _
      DataMemberAttribute()>  _
     Public Property FeeItemID() As Integer
         Get
@@ -266,7 +266,7 @@ Partial Public Class FeeItem
     '''<summary>
     '''There are no comments for Property FeeStructureID in the schema.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),  _
      DataMemberAttribute()>  _
     Public Property FeeStructureID() As Global.System.Nullable(Of Integer)
         Get
@@ -289,7 +289,7 @@ Partial Public Class FeeItem
     '''<summary>
     '''There are no comments for Property AccountID in the schema.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),  _
      DataMemberAttribute()>  _
     Public Property AccountID() As Global.System.Nullable(Of Integer)
         Get
@@ -312,7 +312,7 @@ Partial Public Class FeeItem
     '''<summary>
     '''There are no comments for Property Name in the schema.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),  _
      DataMemberAttribute()>  _
     Public Property Name() As String
         Get
@@ -335,7 +335,7 @@ Partial Public Class FeeItem
     '''<summary>
     '''There are no comments for Property Formula in the schema.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),  _
      DataMemberAttribute()>  _
     Public Property Formula() As String
         Get
@@ -358,7 +358,7 @@ Partial Public Class FeeItem
     '''<summary>
     '''There are no comments for Property Active in the schema.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=False),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=False),  _
      DataMemberAttribute()>  _
     Public Property Active() As Boolean
         Get
@@ -381,7 +381,7 @@ Partial Public Class FeeItem
     '''<summary>
     '''There are no comments for Property LabelCode in the schema.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),  _
      DataMemberAttribute()>  _
     Public Property LabelCode() As String
         Get
@@ -404,7 +404,7 @@ Partial Public Class FeeItem
     '''<summary>
     '''There are no comments for Property SeparateLineItem in the schema.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=False),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=False),  _
      DataMemberAttribute()>  _
     Public Property SeparateLineItem() As Boolean
         Get
@@ -427,7 +427,7 @@ Partial Public Class FeeItem
     '''<summary>
     '''There are no comments for Property MortgageRegReport in the schema.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=False),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=False),  _
      DataMemberAttribute()>  _
     Public Property MortgageRegReport() As Boolean
         Get
@@ -454,11 +454,11 @@ End Class
 '''<summary>
 '''No Metadata Documentation available.
 '''</summary>
-<Global.System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName:="eRecordingModel", Name:="FeeStructure")>  _
+<Global.System.Data.Entity.Core.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName:="eRecordingModel", Name:="FeeStructure")>  _
 <Global.System.Serializable(),  _
  DataContractAttribute(IsReference:=true)>  _
 Partial Public Class FeeStructure
-    Inherits Global.System.Data.Objects.DataClasses.EntityObject
+    Inherits Global.System.Data.Entity.Core.Objects.DataClasses.EntityObject
     '''<summary>
     '''Create a new FeeStructure object.
     '''</summary>
@@ -475,7 +475,7 @@ Partial Public Class FeeStructure
     '''<summary>
     '''No Metadata Documentation available.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=true, IsNullable:=false),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=true, IsNullable:=false),  _
      DataMemberAttribute()>  _
     Public Property FeeStructureID() As Global.System.Int32
         Get
@@ -485,7 +485,7 @@ Partial Public Class FeeStructure
             If (Me._FeeStructureID <> value) Then
                 Me.OnFeeStructureIDChanging(value)
                 Me.ReportPropertyChanging("FeeStructureID")
-                Me._FeeStructureID = Global.System.Data.Objects.DataClasses.StructuralObject.SetValidValue(value, "FeeStructureID")
+                Me._FeeStructureID = Global.System.Data.Entity.Core.Objects.DataClasses.StructuralObject.SetValidValue(value, "FeeStructureID")
                 Me.ReportPropertyChanged("FeeStructureID")
                 Me.OnFeeStructureIDChanged()
             End If
@@ -500,7 +500,7 @@ Partial Public Class FeeStructure
     '''<summary>
     '''No Metadata Documentation available.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),  _
      DataMemberAttribute()>  _
     Public Property Name() As Global.System.String
         Get
@@ -509,7 +509,7 @@ Partial Public Class FeeStructure
         Set
             Me.OnNameChanging(value)
             Me.ReportPropertyChanging("Name")
-            Me._Name = Global.System.Data.Objects.DataClasses.StructuralObject.SetValidValue(value, true, "Name")
+            Me._Name = Global.System.Data.Entity.Core.Objects.DataClasses.StructuralObject.SetValidValue(value, true, "Name")
             Me.ReportPropertyChanged("Name")
             Me.OnNameChanged()
         End Set
@@ -523,7 +523,7 @@ Partial Public Class FeeStructure
     '''<summary>
     '''No Metadata Documentation available.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=true),  _
      DataMemberAttribute()>  _
     Public Property Active() As Global.System.Nullable(Of Global.System.Boolean)
         Get
@@ -532,7 +532,7 @@ Partial Public Class FeeStructure
         Set
             Me.OnActiveChanging(value)
             Me.ReportPropertyChanging("Active")
-            Me._Active = Global.System.Data.Objects.DataClasses.StructuralObject.SetValidValue(value, "Active")
+            Me._Active = Global.System.Data.Entity.Core.Objects.DataClasses.StructuralObject.SetValidValue(value, "Active")
             Me.ReportPropertyChanged("Active")
             Me.OnActiveChanged()
         End Set
@@ -546,7 +546,7 @@ Partial Public Class FeeStructure
     '''<summary>
     '''No Metadata Documentation available.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=false),  _
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=false),  _
      DataMemberAttribute()>  _
     Public Property RequirePagesInput() As Global.System.Boolean
         Get
@@ -555,7 +555,7 @@ Partial Public Class FeeStructure
         Set
             Me.OnRequirePagesInputChanging(value)
             Me.ReportPropertyChanging("RequirePagesInput")
-            Me._RequirePagesInput = Global.System.Data.Objects.DataClasses.StructuralObject.SetValidValue(value, "RequirePagesInput")
+            Me._RequirePagesInput = Global.System.Data.Entity.Core.Objects.DataClasses.StructuralObject.SetValidValue(value, "RequirePagesInput")
             Me.ReportPropertyChanged("RequirePagesInput")
             Me.OnRequirePagesInputChanged()
         End Set
@@ -573,11 +573,11 @@ End Class
 '''<summary>
 '''No Metadata Documentation available.
 '''</summary>
-<Global.System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName:="eRecordingModel", Name:="Image")> _
+<Global.System.Data.Entity.Core.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName:="eRecordingModel", Name:="Image")> _
 <Serializable()> _
 <DataContractAttribute(IsReference:=True)> _
 Partial Public Class Image
-    Inherits Global.System.Data.Objects.DataClasses.EntityObject
+    Inherits Global.System.Data.Entity.Core.Objects.DataClasses.EntityObject
     '''<summary>
     '''Create a new Image object.
     '''</summary>
@@ -592,7 +592,7 @@ Partial Public Class Image
     '''<summary>
     '''No Metadata Documentation available.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=True, IsNullable:=False),
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=True, IsNullable:=False),
      DataMemberAttribute()>
     Public Property ImageID() As Global.System.Int32
         Get
@@ -602,7 +602,7 @@ Partial Public Class Image
             If (Me._ImageID <> value) Then
                 Me.OnImageIDChanging(value)
                 Me.ReportPropertyChanging("ImageID")
-                Me._ImageID = Global.System.Data.Objects.DataClasses.StructuralObject.SetValidValue(value, "ImageID")
+                Me._ImageID = Global.System.Data.Entity.Core.Objects.DataClasses.StructuralObject.SetValidValue(value, "ImageID")
                 Me.ReportPropertyChanged("ImageID")
                 Me.OnImageIDChanged()
             End If
@@ -618,7 +618,7 @@ Partial Public Class Image
     '''<summary>
     '''No Metadata Documentation available.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
      DataMemberAttribute()>
     Public Property DocID() As Global.System.Nullable(Of Global.System.Int32)
         Get
@@ -627,7 +627,7 @@ Partial Public Class Image
         Set
             Me.OnDocIDChanging(value)
             Me.ReportPropertyChanging("DocID")
-            Me._DocID = Global.System.Data.Objects.DataClasses.StructuralObject.SetValidValue(value, "DocID")
+            Me._DocID = Global.System.Data.Entity.Core.Objects.DataClasses.StructuralObject.SetValidValue(value, "DocID")
             Me.ReportPropertyChanged("DocID")
             Me.OnDocIDChanged()
         End Set
@@ -642,7 +642,7 @@ Partial Public Class Image
     '''<summary>
     '''No Metadata Documentation available.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
      DataMemberAttribute()>
     Public Property RelativePath() As Global.System.String
         Get
@@ -651,7 +651,7 @@ Partial Public Class Image
         Set
             Me.OnRelativePathChanging(value)
             Me.ReportPropertyChanging("RelativePath")
-            Me._RelativePath = Global.System.Data.Objects.DataClasses.StructuralObject.SetValidValue(value, True, "RelativePath")
+            Me._RelativePath = Global.System.Data.Entity.Core.Objects.DataClasses.StructuralObject.SetValidValue(value, True, "RelativePath")
             Me.ReportPropertyChanged("RelativePath")
             Me.OnRelativePathChanged()
         End Set
@@ -666,7 +666,7 @@ Partial Public Class Image
     '''<summary>
     '''No Metadata Documentation available.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
      DataMemberAttribute()>
     Public Property Filename() As Global.System.String
         Get
@@ -675,7 +675,7 @@ Partial Public Class Image
         Set
             Me.OnFilenameChanging(value)
             Me.ReportPropertyChanging("Filename")
-            Me._Filename = Global.System.Data.Objects.DataClasses.StructuralObject.SetValidValue(value, True, "Filename")
+            Me._Filename = Global.System.Data.Entity.Core.Objects.DataClasses.StructuralObject.SetValidValue(value, True, "Filename")
             Me.ReportPropertyChanged("Filename")
             Me.OnFilenameChanged()
         End Set
@@ -690,7 +690,7 @@ Partial Public Class Image
     '''<summary>
     '''No Metadata Documentation available.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
      DataMemberAttribute()>
     Public Property PageNumber() As Global.System.Nullable(Of Global.System.Int32)
         Get
@@ -699,7 +699,7 @@ Partial Public Class Image
         Set
             Me.OnPageNumberChanging(value)
             Me.ReportPropertyChanging("PageNumber")
-            Me._PageNumber = Global.System.Data.Objects.DataClasses.StructuralObject.SetValidValue(value, "PageNumber")
+            Me._PageNumber = Global.System.Data.Entity.Core.Objects.DataClasses.StructuralObject.SetValidValue(value, "PageNumber")
             Me.ReportPropertyChanged("PageNumber")
             Me.OnPageNumberChanged()
         End Set
@@ -714,7 +714,7 @@ Partial Public Class Image
     '''<summary>
     '''No Metadata Documentation available.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
      DataMemberAttribute()>
     Public Property ImageTypeID() As Global.System.Nullable(Of Global.System.Int32)
         Get
@@ -723,7 +723,7 @@ Partial Public Class Image
         Set
             Me.OnImageTypeIDChanging(value)
             Me.ReportPropertyChanging("ImageTypeID")
-            Me._ImageTypeID = Global.System.Data.Objects.DataClasses.StructuralObject.SetValidValue(value, "ImageTypeID")
+            Me._ImageTypeID = Global.System.Data.Entity.Core.Objects.DataClasses.StructuralObject.SetValidValue(value, "ImageTypeID")
             Me.ReportPropertyChanged("ImageTypeID")
             Me.OnImageTypeIDChanged()
         End Set
@@ -738,7 +738,7 @@ Partial Public Class Image
     '''<summary>
     '''No Metadata Documentation available.
     '''</summary>
-    <Global.System.Data.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
+    <Global.System.Data.Entity.Core.Objects.DataClasses.EdmScalarPropertyAttribute(EntityKeyProperty:=False, IsNullable:=True),
      DataMemberAttribute()>
     Public Property LastModified() As Global.System.Nullable(Of Global.System.DateTime)
         Get
@@ -747,7 +747,7 @@ Partial Public Class Image
         Set
             Me.OnLastModifiedChanging(value)
             Me.ReportPropertyChanging("LastModified")
-            Me._LastModified = Global.System.Data.Objects.DataClasses.StructuralObject.SetValidValue(value, "LastModified")
+            Me._LastModified = Global.System.Data.Entity.Core.Objects.DataClasses.StructuralObject.SetValidValue(value, "LastModified")
             Me.ReportPropertyChanged("LastModified")
             Me.OnLastModifiedChanged()
         End Set

@@ -28,6 +28,12 @@ Public Class Keys
         End Get
     End Property
 
+    Public Shared ReadOnly Property eRecording() As ERecordingKeys
+        Get
+            Return AKeys(Of ERecordingKeys).Instance
+        End Get
+    End Property
+
     Public Shared ReadOnly Property Services() As ServiceKeys
         Get
             Return AKeys(Of ServiceKeys).Instance

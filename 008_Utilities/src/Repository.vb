@@ -5,6 +5,7 @@ Imports Utilities.Data
 ''' </summary>
 Public Class Repository
     Public Shared ConnectionInfo As String = String.Empty
+    Public Shared ApplicationId As String = String.Empty
 
 #Region " Repository Classes "
     Private Shared _optionsProvider As AOptionsProvider = Nothing
@@ -16,6 +17,10 @@ Public Class Repository
         ' later call then formats the already filled string, not the original placeholders.
         My.Settings.DefaultConnectionString = String.Format(My.Settings.DefaultConnectionString, serverName, databaseName, userName, password)
         ConnectionInfo = My.Settings.DefaultConnectionString
+    End Sub
+
+    Public Shared Sub SetApplicationId(ByVal parentId As String)
+        ApplicationId = parentId
     End Sub
 
     Public Shared Sub CreateConnectionString(ByVal connectionString As String)

@@ -151,11 +151,12 @@ Public Module ResultSet
         If declared.StartsWith("BIT") Then Return Kind.Bit
         If declared.Contains("DATE") Then Return Kind.DateTime
         If declared.StartsWith("FLOAT") OrElse declared.StartsWith("REAL") Then Return Kind.Float
-        If declared.Contains("BINARY") OrElse declared.StartsWith("IMAGE") OrElse declared = "BLOB" Then Return Kind.Binary
+        If declared.Contains("BINARY") OrElse declared.StartsWith("IMAGE") Then Return Kind.Binary
         If declared.StartsWith("UNIQUEIDENTIFIER") Then Return Kind.Guid
         If declared.Contains("CHAR") OrElse declared.Contains("TEXT") OrElse declared.StartsWith("XML") Then Return Kind.Text
 
-        ' An expression: the values decide.
+        ' An expression (SQLite names its type from the value, BLOB when there is none): the
+        ' values decide.
         Dim present = values.Where(Function(v) v IsNot Nothing AndAlso Not TypeOf v Is DBNull).ToList()
         If present.Count = 0 Then Return Kind.Text
         If present.All(Function(v) TypeOf v Is Long) Then

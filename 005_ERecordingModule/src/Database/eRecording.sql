@@ -428,7 +428,8 @@ CREATE TABLE [dbo].[TemporaryERecordingDocumentFields] (
     [TemporaryERecordingFieldID] INT IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [ePackageId] INT NOT NULL DEFAULT 0,
     [SequenceNumber] INT NOT NULL DEFAULT 0,
-    [FieldValue] NVARCHAR(MAX) NOT NULL DEFAULT ''
+    [FieldValue] NVARCHAR(MAX) NOT NULL DEFAULT '',
+    [ERecordingDocTempFieldID] INT NULL
 )
 GO
 
@@ -496,4 +497,6 @@ INSERT INTO [dbo].[Options] ([OptionKey], [OptionValue]) VALUES (N'erecording_de
 INSERT INTO [dbo].[Options] ([OptionKey], [OptionValue]) VALUES (N'erecording_cash_drawer', N'');
 INSERT INTO [dbo].[Options] ([OptionKey], [OptionValue]) VALUES (N'eRecording_UsePackageDepartment', N'no');
 INSERT INTO [dbo].[Options] ([OptionKey], [OptionValue]) VALUES (N'erecording_partyname_casing', N'');
+INSERT INTO [dbo].[Options] ([OptionKey], [OptionValue]) VALUES (N'erecording_deed_tax_formula', N'');
+INSERT INTO [dbo].[Options] ([OptionKey], [OptionValue]) VALUES (N'erecording_mortgage_tax_formula', N'');
 GO

@@ -33,7 +33,7 @@ Public MustInherit Class AContactParty
 		End Set
 	End Property
 
-	Public Overridable Property UnparsedName As String
+	Public Overridable Property UnparsedName As String Implements IParty.UnparsedName
 		Get
 			Return _name
 		End Get

@@ -1,4 +1,4 @@
-Imports ERecordingModule.Utilities.Extensions.FormattingExtensions
+Imports Utilities.Extensions.FormattingExtensions
 Imports System.Data.Sql
 Imports System.Data.SqlClient
 Namespace Domain
@@ -56,7 +56,7 @@ Public Class DocumentFeeInput
     ''' </summary>
     Public ReadOnly Property FeeCode As String
         Get
-            Using _docupro As docupro_eRecordingEntities = Repository.GetContext()
+            Using _docupro As brateno_eRecordingEntities = Repository.GetContext()
                 ' The empty-name test keeps an empty Name from matching fee inputs with a blank
                 ' PRIAName.
                 Return (From fi In _docupro.FeeInputs Where fi.PRIAName = _name And fi.PRIAName + "" <> "" Select fi.Code).FirstOrDefault

@@ -1,5 +1,5 @@
-Imports ERecordingModule.Utilities.OptionKeys
-Imports ERecordingModule.Utilities.Extensions.FormattingExtensions
+Imports Utilities.OptionKeys
+Imports Utilities.Extensions.FormattingExtensions
 Namespace Domain
 ''' <summary>
 ''' A party to a document. FullName is built from the name format and casing options read in the
@@ -42,7 +42,7 @@ Public Class DocumentParty
     End Property
 
     Private _unParsedName As String = String.Empty
-    Public Property UnparsedName As String
+    Public Property UnparsedName As String Implements IDocumentParty.UnparsedName
         Get
             Return _unParsedName
         End Get

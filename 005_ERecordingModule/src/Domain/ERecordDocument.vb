@@ -1,6 +1,4 @@
 Imports System.Web
-Imports DocuPro.Services.Domain
-Imports ERecordingModule.Rules
 
 Imports ERecordingModule.TypeDefinition
 Imports Utilities.Contracts

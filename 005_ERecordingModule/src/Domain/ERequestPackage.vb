@@ -284,7 +284,7 @@ Namespace Domain
         ''' <summary>
         ''' Friend, so it can only be set from within this assembly.
         ''' </summary>
-        Friend Property StateController As ERecordingStateController
+        Friend Property StateController As ERecordingStateController Implements IRequestPackage.StateController
 
         ''' <summary>
         ''' The package is valid only when every document is approved. When it is valid, rejection

@@ -1,8 +1,6 @@
 Imports ERecordingModule.TypeDefinition
 Imports Utilities.Contracts
 Imports System.Xml.Serialization
-Imports ERecordingModule.Rules
-Imports ERecordingModule.UI.Web.API
 Namespace Domain
     ''' <summary>
     ''' Checkout state of a request package. Only Item is set by the constructor; the caller must

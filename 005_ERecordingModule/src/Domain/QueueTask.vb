@@ -47,16 +47,16 @@ Public Class QueueTask
     ''' Priority 99 marks the final phase. CheckForGroupRelations stops at it, and MoveToNextQueue
     ''' never dequeues it.
     ''' </summary>
-    Public Function IsTermination() As Boolean
+    Public Function IsTermination() As Boolean Implements IWorkflowTask.IsTermination
         Return Me.Priority = 99
     End Function
 
     Private Function convertType(ByVal typeValue As Integer?) As WorkflowTaskType
         If typeValue.HasValue Then
             If typeValue.Value = 1 Then
-                Return WorkflowTaskType.Synchronous
+                Return WorkflowTaskType.Documents
             ElseIf typeValue.Value = 2 Then
-                Return WorkflowTaskType.Asynchronous
+                Return WorkflowTaskType.eQueues
             End If
         End If
 

@@ -1,4 +1,3 @@
-Imports DocuPro.Services.Domain.PostSubmissions
 
 Namespace Domain
 

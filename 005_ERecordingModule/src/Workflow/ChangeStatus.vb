@@ -1,10 +1,6 @@
 Imports System.Drawing.Imaging
 Imports System.Security
-Imports DocPrep.Domain
 Imports ERecordingModule.ERecordingStateController
-Imports DocuPro
-Imports DocuPro.Domain
-Imports DocuPro.Services
 Imports Utilities.Workflow
 
 Namespace Workflow
@@ -54,7 +50,7 @@ Public Class ChangeStatus
 			End If
 		Catch ex As Exception
 			_requestPackage.StateController.AddMessage("The Receipt creation workflow failed from ChangeStatus_PerformStep: " + ex.Message)
-			Return StepStatus.Error
+			Return StepStatus.Failed
 		End Try
 		Return _status
 	End Function

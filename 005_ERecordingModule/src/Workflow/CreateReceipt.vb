@@ -1,8 +1,5 @@
 Imports ERecordingModule.Workflow
 Imports ERecordingModule.Domain
-Imports DocuPro
-Imports DocuPro.Domain
-Imports DocuPro.Services
 Imports Utilities.Workflow
 
 Namespace Workflow
@@ -52,7 +49,7 @@ Public Class CreateReceipt
             ' If writing the history row also throws, that exception leaves PerformStep instead of
             ' Error being returned.
             LogReceiptError(_requestPackage.ePackageId, ex)
-            Return StepStatus.Error
+            Return StepStatus.Failed
         End Try
         Return _status
     End Function

@@ -56,10 +56,10 @@ Public Class MovePackage
 			End If
 		Catch ex As System.UriFormatException
 			_requestPackage.StateController.AddMessage("The Notification Service on DocuPro is not functioning, workflow failed: " + ex.Message)
-			Return StepStatus.Error
+			Return StepStatus.Failed
 		Catch ex As Exception
 			_requestPackage.StateController.AddMessage("The Move Package workflow failed: " + ex.Message)
-			Return StepStatus.Error
+			Return StepStatus.Failed
 		End Try
 		Return _status
 	End Function

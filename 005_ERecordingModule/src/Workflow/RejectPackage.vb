@@ -43,7 +43,7 @@ Public Class RejectPackage
 			End If
 		Catch ex As Exception
 			_requestPackage.StateController.AddMessage("Rejecting the package at this stage has failed: " + ex.Message)
-			Return StepStatus.Error
+			Return StepStatus.Failed
 		End Try
 		Return _status
 	End Function

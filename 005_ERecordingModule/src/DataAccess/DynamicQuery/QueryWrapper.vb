@@ -10,7 +10,7 @@ Namespace DataAccess.DynamicQuery
             Me.QueryComponent = queryComponent
         End Sub
 
-        Public Overrides Function Query(dbContext As docupro_eRecordingEntities) As IQueryable(Of T)
+        Public Overrides Function Query(dbContext As brateno_eRecordingEntities) As IQueryable(Of T)
             ' Without a wrapped component this returns Nothing, so callers must check the result
             ' for null.
             If QueryComponent IsNot Nothing Then

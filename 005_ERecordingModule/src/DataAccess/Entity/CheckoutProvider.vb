@@ -55,7 +55,7 @@ Friend Class CheckoutProvider
         Return DirectCast(_state, ICheckoutState(Of CheckoutItemType))
     End Function
 
-    Friend Overrides Sub RemoveCheckOutForPackage(request As Domain.IRequestPackage)
+    Friend Overrides Sub RemoveCheckOutForPackage(request As IRequestPackage)
         Dim count As Integer = 0
 
         ' Relies on _state from the last lookup. The row is deleted only when that checkout

@@ -7,7 +7,7 @@ Namespace DataAccess.Entity
 Friend Class DocumentsProvider
     Inherits ADocumentProvider
 
-    Public Overrides Sub CreatePackageDocumentRelationship(package As Domain.IRequestPackage)
+    Public Overrides Sub CreatePackageDocumentRelationship(package As IRequestPackage)
         Dim sql As New DocumentsSqlProvider
 
         ' Adds one relationship per document. An empty document list adds nothing.
@@ -43,6 +43,41 @@ Friend Class DocumentsProvider
 
             Return If(Not deptID IsNot Nothing, Manager.DocuProUser.CurrentDeptID, deptID.Value)
         End If
+    End Function
+
+    ''' <summary>
+    ''' The package's documents in sequence order, each with its creator, instrument, page images
+    ''' and fee transactions.
+    ''' </summary>
+    Public Overrides Function GetPackageDocuments(ePackageId As Integer) As IEnumerable(Of IDocument)
+        Dim documents As New List(Of IDocument)
+
+        Using context = Repository.GetContext()
+            Dim rows = (From pd In context.ePackageDocuments
+                        Join d In context.Documents On pd.DocID Equals d.DocID
+                        Where pd.ePackageID = ePackageId
+                        Order By pd.DocumentSequence
+                        Select pd.DocumentSequence, Doc = d).ToList()
+
+            For Each row In rows
+                Dim docId = row.Doc.DocID
+                Dim creatorId = row.Doc.CreatorID
+                Dim document As IDocument = convertDocument(row.Doc)
+                document.ePackageId = ePackageId
+                document.DocumentSequence = row.DocumentSequence
+                document.CreatedByName = convertUser(context.Users.FirstOrDefault(Function(u) u.UserID = creatorId))
+
+                Dim instrument = context.DocInstruments.FirstOrDefault(Function(i) i.DocID = docId)
+                document.Instrument = convertToInstrument(instrument)
+                If instrument IsNot Nothing AndAlso instrument.InstrumentID.HasValue Then document.InstrumentID = instrument.InstrumentID.Value
+
+                addImagesToDocument(context.Images.Where(Function(i) i.DocID = docId).ToList(), document)
+                addTransactionsToDocument(Repository.Transactions.GetAllTransactions(docId), document)
+                documents.Add(document)
+            Next
+        End Using
+
+        Return documents
     End Function
 
     Private Function convertDocument(doc As Document) As IDocument
@@ -84,7 +119,7 @@ Friend Class DocumentsProvider
     ''' Replaces the document's image list. A null entry becomes a Nothing image.
     ''' </summary>
     Private Sub addImagesToDocument(images As IEnumerable(Of Image), document As DocuPro.Document)
-        Dim list As New List(Of Domain.IDocumentImage)
+        Dim list As New List(Of IDocumentImage)
 
         For Each img In images
             list.Add(convertImage(img))

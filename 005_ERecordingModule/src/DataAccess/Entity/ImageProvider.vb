@@ -1,8 +1,6 @@
-Imports ERecordingModule.DataModels
 Imports ERecordingModule.TypeDefinition
 Imports ERecordingModule.Domain
 Imports ERecordingModule.DataAccess.Sql
-Imports ERecordingModule.Providers
 Imports Utilities
 
 Namespace DataAccess.Entity
@@ -20,7 +18,7 @@ Namespace DataAccess.Entity
 
         Public Overrides Function RetrieveDocumentsImages(ePackageId As Integer, documentSequence As Integer) As IEnumerable(Of IEmbeddedDocument)
             Dim list = New List(Of IEmbeddedDocument)
-            Using dbContext = GetContext()
+            Using dbContext = Repository.GetContext()
 
                 ' Image bytes are not selected here, so these documents carry metadata only.
                 ' RetrievePackageImages does load the bytes.
@@ -52,7 +50,7 @@ Namespace DataAccess.Entity
         End Function
         Public Overrides Function RetrievePackageImages(ePackageId As Integer) As IEnumerable(Of IEmbeddedDocument)
             Dim list = New List(Of IEmbeddedDocument)
-            Using dbContext = GetContext()
+            Using dbContext = Repository.GetContext()
 
                 ' This selects the image bytes of every document in the package, so the result can
                 ' be large.
@@ -80,14 +78,20 @@ Namespace DataAccess.Entity
 
         End Function
         ''' <summary>
-        ''' Removal is keyed by package number rather than ID. The service does the actual work.
+        ''' Removal is keyed by package number rather than ID; ignoreNewPackages keeps the images of
+        ''' packages that are still only received.
         ''' </summary>
         Public Overrides Sub RemovePackageImages(ePackageNumber As String, Optional ignoreNewPackages As Boolean = False)
-            ' The service is built from the shared repository connection info, and
-            ' ignoreNewPackages is passed through unchanged.
-            Dim eRecService = New DocuPro.Services.ERecordingService(Repository.ConnectionInfo)
-            eRecService.RemovePackageImages(ePackageNumber, ignoreNewPackages)
-
+            Using dbContext = Repository.GetContext()
+                Dim images = (From image In dbContext.ePackageImages
+                              Join package In dbContext.ePackage On image.ePackageID Equals package.ePackageID
+                              Where package.PackageNumber = ePackageNumber AndAlso Not (ignoreNewPackages AndAlso package.StatusID = StatusType.Received)
+                              Select image).ToList()
+                For Each image In images
+                    dbContext.DeleteObject(image)
+                Next
+                dbContext.SaveChanges()
+            End Using
         End Sub
 
     End Class

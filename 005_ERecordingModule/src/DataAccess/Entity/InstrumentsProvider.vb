@@ -21,9 +21,9 @@ Namespace DataAccess.Entity
                                        })
                 ' Enumerates the query while the context is still open; this must stay inside the
                 ' Using block.
-                For Each instr In qInstruments
+                For Each instrument In qInstruments
                     result.Add(New ERecordingModule.Domain.InstrumentType With
-                                     {.Code = instr.Code, .Name = instr.Name, .Id = instr.InstrumentID, .eRecorded = instr.eRecord, .Active = instr.Active})
+                                     {.Code = instrument.Code, .Name = instrument.Name, .Id = instrument.InstrumentID, .eRecorded = instrument.eRecord, .Active = instrument.Active})
                 Next
             End Using
 

@@ -19,7 +19,7 @@ Friend Class PackageIdQuery
         _packageId = packageId
     End Sub
 
-    Public Overrides Function Query(ByVal dbContext As docupro_eRecordingEntities) As System.Linq.IQueryable(Of PackageQueryRepository)
+    Public Overrides Function Query(ByVal dbContext As brateno_eRecordingEntities) As System.Linq.IQueryable(Of PackageQueryRepository)
         Dim baseQuery As IQueryable(Of PackageQueryRepository) = MyBase.Query(dbContext)
 
         Return baseQuery.Where(Function(data) data.Package.ePackageID = _packageId)

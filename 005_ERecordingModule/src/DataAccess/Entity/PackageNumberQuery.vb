@@ -19,7 +19,7 @@ Friend Class PackageNumberQuery
         _packageNumber = packageNumber
     End Sub
 
-    Public Overrides Function Query(dbContext As docupro_eRecordingEntities) As IQueryable(Of PackageQueryRepository)
+    Public Overrides Function Query(dbContext As brateno_eRecordingEntities) As IQueryable(Of PackageQueryRepository)
         Dim baseQuery As IQueryable(Of PackageQueryRepository) = MyBase.Query(dbContext)
 
         Return baseQuery.Where(Function(data) data.Package.PackageNumber = _packageNumber)

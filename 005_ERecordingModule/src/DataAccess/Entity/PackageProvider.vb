@@ -1,9 +1,7 @@
 Imports System.IO
-Imports DocuPro.Services
 Imports ERecordingModule.Domain
 Imports ERecordingModule.TypeDefinition
 Imports TylerAtalasoft
-Imports TylerAtalasoft.Imaging
 
 Namespace DataAccess.Entity
   Partial Public Class PackageProvider
@@ -96,7 +94,7 @@ Namespace DataAccess.Entity
 
         Dim packages = (From p In context.ePackage
                         Join q In taskIds On p.WorkflowTaskID Equals q
-                        Where p.StatusID = EPackageStatus.Pending)
+                        Where p.StatusID = StatusType.Received)
         ' This only matters when the stored WorkflowTaskID differs from the request's
         ' CurrentQueueId. The package is then left out of the count if its CurrentQueueId is not
         ' one of the user's tasks.
@@ -169,7 +167,7 @@ Namespace DataAccess.Entity
     Public Overrides Function ResetPackage(package As IRequestPackage, packageConverter As IConversionController) As Integer
       Dim startingWorkflowId = Me.GetStartingWorkflowId(package)
 
-      Using context As docupro_eRecordingEntities = Repository.GetContext()
+      Using context As brateno_eRecordingEntities = Repository.GetContext()
         ' This throws if the package id is not stored.
         Dim dbPackage = (From p In context.ePackage Where p.ePackageID = package.ePackageId).First()
         dbPackage.WorkflowTaskID = startingWorkflowId
@@ -300,7 +298,7 @@ Namespace DataAccess.Entity
 
         ' A receipt with no linked package leaves everything unchanged.
         If package Is Nothing Then Return
-        package.StatusID = EPackageStatus.Rejected
+        package.StatusID = StatusType.Rejected
         ' The archive file is moved before any of the changes below are saved.
         PackageFileArchive.Move(package, PackageFileArchive.FileProcessType.OverturnStatus)
 
@@ -308,7 +306,7 @@ Namespace DataAccess.Entity
                     .Details = $"ePackage was rejected from voiding by {Manager.DocuProUser.UserName } from {Environment.MachineName}.",
                     .ePackageID = package.ePackageID,
                     .DateTime = Now,
-                    .StatusID = EPackageStatus.Rejected,
+                    .StatusID = StatusType.Rejected,
                     .UserID = Manager.DocuProUser.UserID,
                     .Workstation = Environment.MachineName,
                     .Title = "Rejected"}
@@ -375,6 +373,15 @@ Namespace DataAccess.Entity
       request = populateRequest(repo.Package, Nothing, repo.Status, repo.Rejections, repo.Vendor, False)
 
       Return request
+    End Function
+    Private Function getSingleRequest(packageId As Integer) As IRequestPackage
+      Dim pack As PackageQueryRepository
+
+      Using context = Repository.GetContext()
+        pack = New PackageIdQuery(New PackageQuery(), packageId).Query(context).FirstOrDefault()
+      End Using
+
+      Return Me.createRequestFromRepository(pack, String.Format("No package found for package id: {0}", packageId))
     End Function
     Private Function getSingleRequest(packagenumber As String, vendorCode As String) As IRequestPackage
       Dim pack As PackageQueryRepository, request As IRequestPackage

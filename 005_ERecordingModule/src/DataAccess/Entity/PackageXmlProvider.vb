@@ -1,4 +1,4 @@
-Imports System.Data.Objects
+Imports System.Data.Entity.Core.Objects
 Imports System.Linq.Expressions
 Imports ERecordingModule.DataAccess.Sql
 Imports ERecordingModule.Domain

@@ -1,4 +1,3 @@
-Imports ERecordingModule.IDComposites
 Imports ERecordingModule.DataAccess.Sql
 
 Namespace DataAccess.Entity
@@ -18,6 +17,32 @@ Namespace DataAccess.Entity
         End Sub
         Public Sub RetrieveTaxes(document As IERecordDocument, ePackageID As Integer)
             _provider.RetrieveTaxes(document, ePackageID)
+        End Sub
+
+        ''' <summary>
+        ''' The public trust tax of an instrument type: the formula of the active fee item named
+        ''' "Public Trust Tax" in the instrument's fee structure, or 0 when it has none.
+        ''' </summary>
+        Public Function GetPublicTaxAmount(instrumentCode As String) As Decimal
+            Using context = Repository.GetContext()
+                Dim itemFormula = (From instrument In context.Instruments
+                               Join item In context.FeeItems On instrument.FeeStructureID Equals item.FeeStructureID
+                               Where instrument.Code = instrumentCode AndAlso item.Active AndAlso item.Name = "Public Trust Tax"
+                               Select item.Formula).FirstOrDefault()
+                If String.IsNullOrEmpty(itemFormula) Then Return 0D
+                Return Decimal.Round(New ExpEval.mcCalc().evaluate(itemFormula), 2)
+            End Using
+        End Function
+
+        ''' <summary>
+        ''' Puts the document's public trust tax on its taxes and on its stored tax row, if it has
+        ''' one.
+        ''' </summary>
+        Public Sub ChargePublicTrustTax(document As IERecordDocument, ePackageID As Integer)
+            Dim amount = document.PublicTrustTaxAmount
+            If amount = 0D Then Return
+            document.Taxes.PublicTrustTax = amount
+            _provider.UpdateTaxes(document, ePackageID)
         End Sub
 
         ''' <summary>

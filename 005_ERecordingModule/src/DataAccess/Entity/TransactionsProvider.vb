@@ -1,4 +1,4 @@
-Imports System.Data.Objects
+Imports System.Data.Entity.Core.Objects
 Imports ERecordingModule.Domain
 Namespace DataAccess.Entity
     Friend Class TransactionsProvider : Inherits ATransactionProvider

@@ -22,7 +22,7 @@ Namespace DataAccess.Entity
                 For Each actionItem In result
                     ' A null Type falls back to EmbeddedDocumentType.Default.
                     returnList.Add(New ERecordingModule.Domain.ActionItem With {.Id = actionItem.ID, .IsActive = actionItem.Active,
-                                                                                .Sort = actionItem.Sort, .Title = actionItem.Title, .Type = If(actionItem.Type.HasValue, actionItem.Type.Value, EmbeddedDocumentType.Default)})
+                                                                                .Sort = actionItem.Sort, .Title = actionItem.Title, .Type = If(actionItem.Type.HasValue, actionItem.Type.Value, EmbeddedDocumentType.None)})
                 Next
             End Using
             Return returnList

@@ -25,7 +25,7 @@ Namespace DataAccess.Entity
             Return False
         End Function
 
-        Public Overrides Function GetVendor(code As String) As DataAccess.IVendor
+        Public Overrides Function GetVendor(code As String) As IVendor
             Dim vendor As eVendors
             Using context = Repository.GetContext
                 vendor = (From v In context.eVendors
@@ -34,7 +34,7 @@ Namespace DataAccess.Entity
             Return vendor.ToVendor()
         End Function
 
-        Public Overrides Function GetVendor(id As Integer) As DataAccess.IVendor
+        Public Overrides Function GetVendor(id As Integer) As IVendor
             Dim vendor As eVendors
             Using context = Repository.GetContext
                 vendor = (From v In context.eVendors
@@ -42,7 +42,7 @@ Namespace DataAccess.Entity
             End Using
             Return vendor.ToVendor()
         End Function
-        Public Overrides Function GetVendor(username As String, password As String) As DataAccess.IVendor
+        Public Overrides Function GetVendor(username As String, password As String) As IVendor
             Dim vendor As eVendors
             Using context = Repository.GetContext
                 ' Hashed before the query so the Where clause compares against a plain string;
@@ -58,7 +58,7 @@ Namespace DataAccess.Entity
             End Using
             Return vendor.ToVendor
         End Function
-        Public Overrides Function GetVendors() As IEnumerable(Of DataAccess.IVendor)
+        Public Overrides Function GetVendors() As IEnumerable(Of IVendor)
             Dim vendorList As New List(Of IVendor)
             Using context = Repository.GetContext
                 Dim vendors = (From vendor In context.eVendors)

@@ -15,7 +15,7 @@ Public Class WorkflowDefinitionRepository
     Public Sub New(currentQueueID As Integer)
         _currentQueueId = currentQueueID
     End Sub
-    Default Public Property Item(ByVal key As Object) As Utilities.IWorkflowDefinition Implements Utilities.IFindable(Of Utilities.IWorkflowDefinition).Item
+    Default Public Property Item(ByVal key As Object) As Utilities.IWorkflowDefinition Implements Utilities.Contracts.IRepository(Of Utilities.IWorkflowDefinition).Item
         Get
             If _steps IsNot Nothing Then
                 Dim wfstep As IWorkflowDefinition = _steps.Find(Function(wf) wf.StepOrder)
@@ -28,7 +28,7 @@ Public Class WorkflowDefinitionRepository
         End Set
     End Property
 
-    Public Function FindBy(ByVal key As Object) As Utilities.IWorkflowDefinition Implements Utilities.IFindable(Of Utilities.IWorkflowDefinition).FindBy
+    Public Function FindBy(ByVal key As Object) As Utilities.IWorkflowDefinition Implements Utilities.Contracts.IRepository(Of Utilities.IWorkflowDefinition).FindBy
         If _steps IsNot Nothing Then
             ' Compares as Object, so the match follows Visual Basic's late-bound equality rules.
             Dim wfstep As IWorkflowDefinition = _steps.Find(Function(wf) wf.ClassInstanceName = key)
@@ -39,9 +39,9 @@ Public Class WorkflowDefinitionRepository
         Return New WorkflowDefinition
     End Function
 
-    Public Function FindGroup() As System.Collections.Generic.IList(Of Utilities.IWorkflowDefinition) Implements Utilities.IFindable(Of Utilities.IWorkflowDefinition).FindGroup
+    Public Function FindGroup() As System.Collections.Generic.IList(Of Utilities.IWorkflowDefinition) Implements Utilities.Workflow.IWorkflowDefinitionRepository.FindGroup
         Dim result As List(Of IWorkflowDefinition) = New List(Of IWorkflowDefinition)()
-        Using ctx As docupro_eRecordingEntities = Repository.GetContext()
+        Using ctx As brateno_eRecordingEntities = Repository.GetContext()
             Dim steps = From wss As WorkflowStep In ctx.WorkflowSteps Join wfstep As WorkflowTaskStep In ctx.WorkflowTaskSteps On wss.ID Equals wfstep.WorkflowStepID Where wfstep.WorkflowTaskID = _currentQueueId Select wss
             For Each wfs As WorkflowStep In steps
                 ' Active must hold a value whose text parses as True or False; a null Active

@@ -1,12 +1,10 @@
-Imports DocuPro.Services.Core
 Imports ERecordingModule.Domain
 Imports ERecordingModule.DataAccess.Sql
 Imports ERecordingModule.Domain.Extensions
-Imports ERecordingModule.DataAccess.Entity.Repository
+Imports ERecordingModule.Repository
 Imports ERecordingModule.TypeDefinition
 Imports Utilities.Constants
 Imports Utilities.Workflow
-Imports DocuPro.Services.Interfaces
 
 Imports Utilities
 Namespace DataAccess.Entity
@@ -24,8 +22,8 @@ Namespace DataAccess.Entity
             ' depend on whether the document's embedded file has helper images.
             Dim queueDefinitions = (From document In request.FindDocuments()
                                     From queue In repository.GetQueuesForInstrumentType(document.InstrumentCode)
-                                    Select New QueueDefinition(queue, document, Global.ERecordingModule.DataAccess.Entity.Repository.ValidationActions.GetAllItemsByQueue(queue.Id, document.EmbeddedFile.HasHelperImages))
-                                        ).ToList(Of IQueueDefinition)
+                                    Select New QueueDefinition(queue, document, Global.ERecordingModule.Repository.ValidationActions.GetAllItemsByQueue(queue.Id, document.EmbeddedFile.HasHelperImages))
+                                        ).Cast(Of IQueueDefinition).ToList()
             Dim selectedWorkflow As IWorkflowTask
             If request.Status.Description = StatusType.Received AndAlso request.CurrentQueueId.HasValue = False Then
             End If

@@ -1,6 +1,5 @@
 Imports System.Data
 Imports System.Data.Common
-Imports DocuPro.OnBase.Core
 Imports ERecordingModule.TypeDefinition
 Imports ERecordingModule.Domain
 Imports System.Collections.Generic

@@ -1,4 +1,3 @@
-Imports DocuPro.OnBase.Core
 Imports ERecordingModule.TypeDefinition
 Imports ERecordingModule.Domain
 Imports System.Data

@@ -1,10 +1,7 @@
 Imports System.Data.SqlClient
-Imports DocuPro.WebServices
-Imports DocuProUtilities
-Imports DocuProUtilities.ExtensionMethods
+Imports Utilities.Data
 Imports ERecordingModule.TypeDefinition
 Imports ERecordingModule.Domain
-Imports ERecordingModule.Interface
 
 Namespace DataAccess.Sql
 
@@ -21,7 +18,7 @@ Namespace DataAccess.Sql
         ''' Reads and writes the in-memory task list, never the database. A key whose text is not an
         ''' integer returns Nothing on get and is ignored on set.
         ''' </summary>
-        Default Public Property Item(key As Object) As Utilities.Workflow.IWorkflowTask
+        Default Public Property Item(key As Object) As Utilities.Workflow.IWorkflowTask Implements Utilities.Workflow.IWorkflowTaskRepository.Item
             Get
                 If key.ToString.IsInteger Then
                     Dim task = _tasks.Find(Function(t) t.Id = Integer.Parse(key.ToString))

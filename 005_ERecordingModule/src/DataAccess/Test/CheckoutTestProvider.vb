@@ -1,7 +1,6 @@
 Imports System.Data.SqlClient
-Imports DocuProUtilities
+Imports Utilities.Data
 Imports ERecordingModule.Domain
-Imports ERecordingModule.Interface
 Imports ERecordingModule.TypeDefinition.ProcessType
 
 Namespace DataAccess.Test

@@ -16,7 +16,7 @@ Namespace DataAccess.Test
             ' 4.75 + 5.75 + 6.75 = 23.50.
             endorsement.TotalAmount = 21.35D
 
-            Dim fees As New List(Of [Interface].IFee)
+            Dim fees As New List(Of IFee)
             fees.Add(New RecordingFee With {.Amount = 2.5D, .Name = "Notary fees"})
             fees.Add(New RecordingFee With {.Amount = 3.75D, .Name = "UCC Fee"})
             fees.Add(New RecordingFee With {.Amount = 4.75D, .Name = "Doc Fee"})
@@ -36,7 +36,7 @@ Namespace DataAccess.Test
 
         End Function
 
-        Public Overrides Sub CreateEndorsementsForPackage(package As [Interface].IRequestPackage, docuProDocuments As System.Collections.Generic.List(Of [Interface].IDocument))
+        Public Overrides Sub CreateEndorsementsForPackage(package As IRequestPackage, docuProDocuments As System.Collections.Generic.List(Of IDocument))
 
         End Sub
     End Class

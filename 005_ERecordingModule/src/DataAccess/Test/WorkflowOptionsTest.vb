@@ -1,4 +1,3 @@
-Imports BrateNo.Services.Events.WorkflowEvents
 Imports System.Xml.Linq
 
 Namespace DataAccess.Test

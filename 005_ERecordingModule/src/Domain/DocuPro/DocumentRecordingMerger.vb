@@ -1,6 +1,5 @@
-Imports ERecordingModule.Domain.Export
-Imports ERecordingModule.Utilities.Contracts
-Imports ERecordingModule.Utilities.Imaging
+Imports Utilities.Contracts
+Imports Utilities.Imaging
 
 Namespace Domain.DocuPro
     ''' <summary>
