@@ -19,4 +19,22 @@ Public Module Database
             End If
         End SyncLock
     End Sub
+
+    ''' <summary>
+    ''' Runs a test's own statement (its site data) against the database the program is connected
+    ''' to; the values are the parameters @p0, @p1, ... in order.
+    ''' </summary>
+    Public Function Execute(sql As String, ParamArray values() As Object) As Object
+        Connect()
+        Using connection As New System.Data.SqlClient.SqlConnection(ERecordingModule.Repository.ConnectionInfo)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = sql
+                For index = 0 To values.Length - 1
+                    command.Parameters.AddWithValue("@p" & index, If(values(index), DBNull.Value))
+                Next
+                Return command.ExecuteScalar()
+            End Using
+        End Using
+    End Function
 End Module

@@ -1,4 +1,7 @@
+Imports System.Security
 Imports ERecordingModule
+Imports ERecordingModule.Domain
+Imports ERecordingModule.TypeDefinition
 Imports Xunit
 
 ''' <summary>
@@ -10,22 +13,113 @@ Public Class ERecordingModuleTests
         Database.Connect()
     End Sub
 
+    Private Shared Function Unique(prefix As String) As String
+        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
     <Fact>
-    Public Sub StatusesComeFromTheDatabase()
-        Dim status = Repository.Status
-        Assert.NotNull(status)
-        Using context = New brateno_eRecordingEntities(GetContextString())
-            Assert.Equal(5, context.ePackageStatus.Count())
-        End Using
+    Public Sub TheServerConnectionReachesBothLayers()
+        Assert.Contains(Database.ServerName, Repository.ConnectionInfo)
+        Assert.Equal(Repository.ConnectionInfo, Utilities.Repository.ConnectionInfo)
+
+        ' 005's context and 008's options both answer from the stand-in's database.
+        Assert.Equal(StatusType.Error, Repository.Status.GetPackageStatus(-1).Description)
+        Assert.Equal("no", Utilities.Repository.Options.GetValueFromOptions("eRecording_UsePackageDepartment"))
     End Sub
 
-    Private Function GetContextString() As String
-        Dim builder As New System.Data.Entity.Core.EntityClient.EntityConnectionStringBuilder()
-        builder.Provider = "System.Data.SqlClient"
-        builder.ProviderConnectionString = Repository.ConnectionInfo
-        Dim name = GetType(Repository).Assembly.FullName
-        builder.Metadata = String.Format("res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.csdl|res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.ssdl|res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.msl", name)
-        Return builder.ToString()
-    End Function
+    <Fact>
+    Public Sub VendorCredentialsAreCheckedAgainstTheStoredHash()
+        Dim code = Unique("V")
+        Dim id = Packages.AddVendor(code, code & "-user", "s3cret")
+
+        Assert.True(Repository.Vendors.AreVendorCredentialsValid(code & "-user", "s3cret"))
+        Assert.False(Repository.Vendors.AreVendorCredentialsValid(code & "-user", "wrong"))
+        Assert.False(Repository.Vendors.AreVendorCredentialsValid("nobody", "s3cret"))
+        Assert.Equal(id, Repository.Vendors.GetVendor(code & "-user", "s3cret").Id)
+        Assert.Equal(code, Repository.Vendors.GetVendor(id).Code)
+        Assert.Throws(Of SecurityException)(Sub() Repository.Vendors.GetVendor(code & "-user", "wrong"))
+    End Sub
+
+    <Fact>
+    Public Sub InstrumentTypesAreTheActiveRecordableOnes()
+        Dim deed = Unique("D")
+        Dim paperOnly = Unique("P")
+        Dim retired = Unique("R")
+        Packages.AddInstrument(deed, "Deed")
+        Packages.AddInstrument(paperOnly, "Plat", eRecord:=False)
+        Packages.AddInstrument(retired, "Old", active:=False)
+
+        Dim codes = Repository.Instruments.GetInstrumentTypes().Select(Function(t) t.Code).ToList()
+        Assert.Contains(deed, codes)
+        Assert.DoesNotContain(paperOnly, codes)
+        Assert.DoesNotContain(retired, codes)
+
+        Assert.Equal("Deed", Repository.Instruments.FindInstrumentTypeByCode(deed.ToLower()).Name)
+        Assert.Equal("Plat", Repository.Instruments.FindInstrumentTypeByCode(paperOnly).Name)
+        Assert.Null(Repository.Instruments.FindInstrumentTypeByCode(retired))
+    End Sub
+
+    <Fact>
+    Public Sub ASubmittedPackageIsSavedAndReadBack()
+        Dim code = Unique("V")
+        Dim vendorId = Packages.AddVendor(code, code & "-user", "pw")
+        Dim instrument = Unique("D")
+        Packages.AddInstrument(instrument, "Deed")
+        Dim number = Unique("PKG")
+        Dim request = Packages.NewPackage(number, vendorId, code, instrument)
+        ' Two secondary images are combined into one multi-page image.
+        For page = 1 To 2
+            request.Package.Documents(0).EmbeddedFile.DocumentImages.Add(New EmbeddedDocument With {.DocumentType = EmbeddedDocumentType.Secondary, .EncodedFile = Packages.EncodedPage()})
+        Next
+
+        Assert.True(Repository.Packages.IsPackageNewSubmission(number, code))
+        Repository.Packages.SaveNewlySubmittedPackage(request)
+
+        Assert.True(request.ePackageId > 0)
+        Assert.False(Repository.Packages.IsPackageNewSubmission(number, code))
+        Assert.True(Repository.Packages.IsPackageStatusReceived(request.ePackageId))
+        Assert.Equal(12.5D, CDec(Database.Execute("SELECT DeedTax FROM ePackageDocumentTaxes WHERE ePackageID = @p0", request.ePackageId)))
+        Dim images = Repository.Images.RetrievePackageImages(request.ePackageId)
+        Assert.Single(images, Function(i) i.DocumentType = EmbeddedDocumentType.Primary)
+        Dim combined = images.Single(Function(i) i.DocumentType = EmbeddedDocumentType.Secondary)
+        Using tiff = BitMiracle.LibTiff.Classic.Tiff.ClientOpen("combined", "r", New IO.MemoryStream(combined.Image), New BitMiracle.LibTiff.Classic.TiffStream())
+            Assert.Equal(2, tiff.NumberOfDirectories())
+        End Using
+        Assert.Equal(StatusType.Received, Repository.History.GetHistoricalRecord(request).Single().StatusType)
+
+        Dim stored = Repository.Packages.RetrievePackage(number, code)
+        Assert.Equal(request.ePackageId, stored.ePackageId)
+        Assert.Equal(StatusType.Received, stored.Status.Description)
+        Assert.Equal("<REQUEST_GROUP />", stored.OriginalXmlRequest)
+        Assert.Equal(code, stored.SubmittingParty.Code)
+
+        ' The same number from the same vendor is refused.
+        Assert.ThrowsAny(Of Exception)(Sub() Repository.Packages.SaveNewlySubmittedPackage(Packages.NewPackage(number, vendorId, code, instrument)))
+        ' An unknown package comes back as an error status, not an exception.
+        Assert.Equal(StatusType.Error, Repository.Packages.RetrievePackage("none", code).Status.Description)
+    End Sub
+
+    <Fact>
+    Public Sub ARejectedPackageComesBackWithItsRejections()
+        Dim code = Unique("V")
+        Dim vendorId = Packages.AddVendor(code, code & "-user", "pw")
+        Dim instrument = Unique("D")
+        Packages.AddInstrument(instrument, "Deed")
+        Dim reason = Unique("Legal description is missing ")
+        Dim reasonId = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = reason})
+        Dim request = Packages.NewPackage(Unique("PKG"), vendorId, code, instrument)
+        Repository.Packages.SaveNewlySubmittedPackage(request)
+
+        request.Status = New Status With {.Description = StatusType.Rejected}
+        request.Status.Errors.Add(New RecordingError With {.RejectionReasonId = reasonId, .Message = reason, .IsRejection = True})
+        Repository.Rejections.SavePackageRejections(request, request.Status)
+        Database.Execute("UPDATE ePackage SET StatusID = 4 WHERE ePackageID = @p0", request.ePackageId)
+
+        Dim rejected = Repository.Packages.RetrieveRejected(request.PackageNumber, code)
+        Assert.Equal(StatusType.Rejected, rejected.Status.Description)
+        Assert.Contains(rejected.Status.Errors, Function(e) e.RejectionReasonId = reasonId)
+        Assert.Contains(Repository.Rejections.GetRejectionReasons(), Function(r) r.Message = reason)
+        Assert.Equal(StatusType.Rejected, Repository.Status.GetPackageStatus(request.ePackageId).Description)
+    End Sub
 
 End Class

@@ -26,7 +26,7 @@ Public Class DatabaseFolder
             End Using
             If isNew Then
                 Using create = connection.CreateCommand()
-                    create.CommandText = Rewrites.ToSqlite(_schema)
+                    create.CommandText = Rewrites.SchemaToSqlite(_schema)
                     create.ExecuteNonQuery()
                 End Using
             End If

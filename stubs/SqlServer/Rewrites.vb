@@ -1,4 +1,6 @@
-' The T-SQL that the project's own SQL and its schema use, rewritten for SQLite.
+' The T-SQL that the project's own SQL, Entity Framework's SQL Server output and the schema use,
+' rewritten for SQLite.
+Imports System.Text
 Imports System.Text.RegularExpressions
 
 Public Module Rewrites
@@ -10,12 +12,61 @@ Public Module Rewrites
         (New Regex("(?<![\w'])N'", RegexOptions.IgnoreCase), "'"),
         (New Regex("\bGETDATE\s*\(\s*\)", RegexOptions.IgnoreCase), "CURRENT_TIMESTAMP"),
         (New Regex("\bSCOPE_IDENTITY\s*\(\s*\)", RegexOptions.IgnoreCase), "last_insert_rowid()"),
-        (New Regex("\)\s+(SELECT\s+last_insert_rowid\(\))", RegexOptions.IgnoreCase), "); $1")}
+        (New Regex("@@ROWCOUNT", RegexOptions.IgnoreCase), "changes()"),
+        (New Regex("\bCAST\(\s*((?:[^()']|'[^']*'|\((?:[^()']|'[^']*'|\([^()]*\))*\))*?)\s+AS\s+(datetime2|datetime|date)\s*(\(\s*\d+\s*\))?\s*\)", RegexOptions.IgnoreCase), "$1"),
+        (New Regex("^(\s*)(INSERT)\s+(?!INTO\b)", RegexOptions.IgnoreCase Or RegexOptions.Multiline), "$1$2 INTO "),
+        (New Regex("^(\s*)(DELETE)\s+(?!FROM\b)", RegexOptions.IgnoreCase Or RegexOptions.Multiline), "$1$2 FROM "),
+        (New Regex("(\bVALUES\s*\((?:[^()']|'[^']*'|\((?:[^()']|'[^']*')*\))*\))\s*(SELECT\b)", RegexOptions.IgnoreCase), "$1; $2")}
+
+    Private ReadOnly Top As New Regex("\bSELECT(\s+DISTINCT)?\s+TOP\s*\(\s*(\d+|@\w+)\s*\)", RegexOptions.IgnoreCase)
+
+    ''' <summary>Text columns of the schema compare without case, as SQL Server's default collation does.</summary>
+    Private ReadOnly TextColumn As New Regex("\b(N?VARCHAR|N?CHAR|N?TEXT)\s*\(\s*(\d+|MAX)\s*\)", RegexOptions.IgnoreCase)
+
+    Public Function SchemaToSqlite(schema As String) As String
+        Return ToSqlite(TextColumn.Replace(schema, "$0 COLLATE NOCASE"))
+    End Function
 
     Public Function ToSqlite(sql As String) As String
         For Each rule In Rules
             sql = rule.Pattern.Replace(sql, rule.Replacement)
         Next
-        Return sql
+        Return MoveTopToLimit(sql)
+    End Function
+
+    ''' <summary>SELECT TOP (n) ... becomes SELECT ... LIMIT n at the end of that SELECT's own parentheses.</summary>
+    Private Function MoveTopToLimit(sql As String) As String
+        Do
+            Dim match = Top.Match(sql)
+            If Not match.Success Then Return sql
+            Dim finish = EndOfScope(sql, match.Index + match.Length)
+            Dim builder As New StringBuilder(sql)
+            builder.Insert(finish, " LIMIT " & match.Groups(2).Value & " ")
+            builder.Remove(match.Index, match.Length)
+            builder.Insert(match.Index, "SELECT" & match.Groups(1).Value)
+            sql = builder.ToString()
+        Loop
+    End Function
+
+    ''' <summary>The position of the parenthesis that closes the scope, or of the statement's end.</summary>
+    Private Function EndOfScope(sql As String, start As Integer) As Integer
+        Dim depth = 0
+        Dim index = start
+        While index < sql.Length
+            Select Case sql(index)
+                Case "'"c
+                    index = sql.IndexOf("'"c, index + 1)
+                    If index < 0 Then Return sql.Length
+                Case "("c
+                    depth += 1
+                Case ")"c
+                    If depth = 0 Then Return index
+                    depth -= 1
+                Case ";"c
+                    If depth = 0 Then Return index
+            End Select
+            index += 1
+        End While
+        Return sql.Length
     End Function
 End Module

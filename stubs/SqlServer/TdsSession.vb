@@ -149,6 +149,7 @@ Public Class TdsSession
         Try
             Using command = _connection.CreateCommand()
                 command.CommandText = Rewrites.ToSqlite(sql)
+                If Environment.GetEnvironmentVariable("STAND_IN_TRACE") IsNot Nothing Then Console.Error.WriteLine("SQL: " & command.CommandText)
                 command.Transaction = _transaction
                 command.Parameters.AddRange(parameters)
                 Using reader = command.ExecuteReader()

@@ -71,6 +71,13 @@ Public Module TdsValues
                 End If
                 If raw Is Nothing OrElse Not text Then Return raw
                 Return If(type = &HE7 OrElse type = &HEF, Encoding.Unicode.GetString(raw), Encoding.Latin1.GetString(raw))
+            Case &H63, &H23, &H22
+                reader.Int4()
+                If type <> &H22 Then reader.Bytes(5)
+                Dim length = reader.Int4()
+                If length = -1 Then Return Nothing
+                Dim raw = reader.Bytes(length)
+                Return If(type = &H63, CObj(Encoding.Unicode.GetString(raw)), If(type = &H23, CObj(Encoding.Latin1.GetString(raw)), raw))
             Case Else
                 Throw New NotSupportedException("Parameter type " & type)
         End Select
@@ -136,16 +143,18 @@ Public Module ResultSet
         Return rows.Count
     End Function
 
+    Private ReadOnly Stamp As New RegularExpressions.Regex("^\d{4}-\d{2}-\d{2} \d{2}:\d{2}:\d{2}(\.\d+)?$")
+
     Private Function KindOf(declared As String, name As String, values As IEnumerable(Of Object), ByRef scale As Integer) As Kind
         declared = If(declared, "").ToUpperInvariant()
         If name.Equals("last_insert_rowid()", StringComparison.OrdinalIgnoreCase) Then Return Kind.Decimal
-        Dim scaleMatch = RegularExpressions.Regex.Match(declared, "^(DECIMAL|NUMERIC)\s*\(\s*\d+\s*,\s*(\d+)\s*\)")
-        If scaleMatch.Success Then
-            scale = Integer.Parse(scaleMatch.Groups(2).Value)
+        ' SQLite reports DECIMAL(18, 2) as DECIMAL, so the scale comes from the values.
+        If declared.StartsWith("DECIMAL") OrElse declared.StartsWith("NUMERIC") OrElse declared.Contains("MONEY") Then
+            scale = values.Where(Function(v) v IsNot Nothing AndAlso Not TypeOf v Is DBNull).
+                           Select(Function(v) CInt((Decimal.GetBits(Convert.ToDecimal(v, Globalization.CultureInfo.InvariantCulture))(3) >> 16) And &HFF)).
+                           DefaultIfEmpty(0).Max()
             Return Kind.Decimal
         End If
-        If declared.StartsWith("MONEY") OrElse declared.StartsWith("SMALLMONEY") Then scale = 4 : Return Kind.Decimal
-        If declared.StartsWith("DECIMAL") OrElse declared.StartsWith("NUMERIC") Then Return Kind.Decimal
         If declared.StartsWith("BIGINT") Then Return Kind.BigInt
         If declared.StartsWith("INT") OrElse declared.StartsWith("SMALLINT") OrElse declared.StartsWith("TINYINT") Then Return Kind.Int
         If declared.StartsWith("BIT") Then Return Kind.Bit
@@ -164,6 +173,8 @@ Public Module ResultSet
         End If
         If present.All(Function(v) TypeOf v Is Long OrElse TypeOf v Is Double) Then Return Kind.Float
         If present.All(Function(v) TypeOf v Is Byte()) Then Return Kind.Binary
+        ' Timestamps are kept as text, as the parameters and CURRENT_TIMESTAMP write them.
+        If present.All(Function(v) TypeOf v Is String AndAlso Stamp.IsMatch(CStr(v))) Then Return Kind.DateTime
         Return Kind.Text
     End Function
 

@@ -444,8 +444,8 @@ GO
 CREATE TABLE [dbo].[eRejectionReasons] (
     [eRejectionReasonID] INT IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [Reason] NVARCHAR(MAX) NULL,
-    [SortOrder] INT NULL,
-    [Active] BIT NULL
+    [SortOrder] INT NULL DEFAULT 0,
+    [Active] BIT NULL DEFAULT 1
 )
 GO
 
