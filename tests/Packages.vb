@@ -46,3 +46,39 @@ Public Module Packages
     End Function
 
 End Module
+
+''' <summary>
+''' PRIA requests as a submitter sends them.
+''' </summary>
+Public Module PriaRequests
+
+    ''' <summary>A request of one deed with one recordable page; leave out a part by passing Nothing.</summary>
+    Public Function Request(number As String, vendorCode As String, Optional instrumentCode As String = "DEED",
+                            Optional withDocument As Boolean = True, Optional withFile As Boolean = True) As String
+        Dim file = If(withFile, <EMBEDDED_FILE ID="F1" EmbeddedFileName="deed.tif" EmbeddedFileType="TIFF" FileEncodingType="Base64">
+                                    <DOCUMENT _Code=<%= instrumentCode %> RecordableDocumentType="Deed" _DocumentNonRecordableIndicator="N"><%= Packages.EncodedPage() %></DOCUMENT>
+                                    <DOCUMENT _Code=<%= instrumentCode %> RecordableDocumentType="Cover" _DocumentNonRecordableIndicator="Y"><%= Packages.EncodedPage() %></DOCUMENT>
+                                </EMBEDDED_FILE>, Nothing)
+        Dim document = If(withDocument, <PRIA_DOCUMENT _Code=<%= instrumentCode %> RecordableDocumentSequenceIdentifier="1">
+                                            <CONSIDERATION _Amount="150000"/>
+                                            <GRANTOR _UnparsedName="John Doe" _City="Springfield"/>
+                                            <GRANTEE _UnparsedName="Jane Roe"/>
+                                            <PROPERTY><_LEGAL_DESCRIPTION _ID="3"><PLATTED_LAND PropertyLotIdentifier="12"/></_LEGAL_DESCRIPTION></PROPERTY>
+                                            <%= file %>
+                                        </PRIA_DOCUMENT>, Nothing)
+        Return <REQUEST_GROUP PRIAVersionIdentifier="2.4.1">
+                   <REQUESTING_PARTY _Name="Title Company" _StreetAddress="1 Main St" _City="Springfield" _State="IL" _PostalCode="62701"/>
+                   <RECEIVING_PARTY _Identifier="1" _Name="County Recorder"/>
+                   <SUBMITTING_PARTY _Name="Submitter" _Identifier=<%= vendorCode %>/>
+                   <REQUEST RequestDateTime="2026-12-01T10:00:00">
+                       <PRIA_REQUEST _Type="RecordDocuments">
+                           <PACKAGE _Identifier=<%= number %>>
+                               <%= document %>
+                               <PAYMENT _Amount="25.00" _MethodType="ACH" _ReferenceIdentifier="9"/>
+                           </PACKAGE>
+                       </PRIA_REQUEST>
+                   </REQUEST>
+               </REQUEST_GROUP>.ToString()
+    End Function
+
+End Module

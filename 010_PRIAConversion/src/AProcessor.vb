@@ -84,7 +84,7 @@ Public MustInherit Class AProcessor
             _requestPackage.Status.Errors.Add(New Domain.RecordingError() With {.Exception = ex, .PRIADocumentIndex = documentSequence})
             ' Any recorded error sets the status to ValidationError and overwrites the earlier
             ' description.
-            _requestPackage.Status.Description = TypeDefinition.StatusType.ValidationError
+            _requestPackage.Status.Description = TypeDefinition.StatusType.Error
         End If
     End Sub
 

@@ -60,7 +60,7 @@ Friend Module Extensions
         ' This query is deferred and runs once, in the loop below. A missing or non-numeric
         ' _ID becomes 0 through ToInteger.
         Dim parties As IEnumerable(Of DocumentParty) = From party In elements
-                                     Select New DocumentParty With {.UparsedName = party.AttributeValue(UNPARSED_NAME),
+                                     Select New DocumentParty With {.UnparsedName = party.AttributeValue(UNPARSED_NAME),
                                                                     .Id = ToInteger(party.AttributeValue(ID)),
                                                                     .FirstName = party.AttributeValue(FIRSTNAME),
                                                                     .LastName = party.AttributeValue(LASTNAME),
@@ -306,6 +306,24 @@ Friend Module Extensions
             Throw
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' The value of the named attribute, or Nothing when the element has none.
+    ''' </summary>
+    <Runtime.CompilerServices.Extension()> _
+    Public Function AttributeValue(ByVal element As XElement, ByVal name As XName) As String
+        Dim attribute = element.Attribute(name)
+        Return If(attribute Is Nothing, Nothing, attribute.Value)
+    End Function
+
+    ''' <summary>
+    ''' The value of the named attribute of the first element, or Nothing when there is none.
+    ''' </summary>
+    <Runtime.CompilerServices.Extension()> _
+    Public Function AttributeValue(ByVal elements As IEnumerable(Of XElement), ByVal name As XName) As String
+        Dim first = elements.FirstOrDefault()
+        Return If(first Is Nothing, Nothing, first.AttributeValue(name))
     End Function
 
 End Module

@@ -37,7 +37,7 @@ Public Class EmbeddedDocumentFilter
         End If
 
         'Getting images filtered by type
-        Dim recordableDocImage As IEmbeddedDocument = _embeddedFile.DocumentImages.Find(Function(docImage) docImage.DocumentType = TypeDefinition.EmbeddedDocumentType.Recordable)
+        Dim recordableDocImage As IEmbeddedDocument = _embeddedFile.DocumentImages.Find(Function(docImage) docImage.DocumentType = TypeDefinition.EmbeddedDocumentType.Primary)
 
         ' Checked after both paths, so a package whose images are all marked non-recordable fails
         ' here too.
@@ -76,9 +76,9 @@ Public Class EmbeddedDocumentFilter
                     ' One non-recordable image is enough to set HasHelperImages, and nothing here
                     ' clears it.
                     _embeddedFile.HasHelperImages = True
-                    attr.document.DocumentType = TypeDefinition.EmbeddedDocumentType.NonRecordable
+                    attr.document.DocumentType = TypeDefinition.EmbeddedDocumentType.Secondary
                 Else
-                    attr.document.DocumentType = TypeDefinition.EmbeddedDocumentType.Recordable
+                    attr.document.DocumentType = TypeDefinition.EmbeddedDocumentType.Primary
                 End If
 
                 _embeddedFile.DocumentImages.Add(attr.document)

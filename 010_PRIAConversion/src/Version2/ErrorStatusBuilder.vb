@@ -18,7 +18,7 @@ Public Class ErrorStatusBuilder
         ' Any status other than Accepted is overwritten to Failed on the request itself. Later
         ' builders reading this status see the changed value.
         If OriginalRequest.Status.Description <> TypeDefinition.StatusType.Accepted Then
-            OriginalRequest.Status.Description = TypeDefinition.StatusType.Failed
+            OriginalRequest.Status.Description = TypeDefinition.StatusType.Error
         End If
 
         ' The embedded "" gives each RECORDING_ERROR empty content, so it is written with an end

@@ -24,8 +24,8 @@ Public Class PackageFilter
             ' package.
             _nextStepQueue.Add(New DocumentFilter(_requestPackage, result.DocumentQuery.AsQueryable))
             _nextStepQueue.Add(New PaymentFilter(_requestPackage, result.PaymentQuery.AsQueryable))
-            For Each filter In _nextStepQueue
-                filter.Process()
+            For Each queuedFilter In _nextStepQueue
+                queuedFilter.Process()
             Next
         Else
             HandleError(New Exception("This package must have a package element. XML is null or incorrect."))

@@ -18,17 +18,17 @@ Public Class ResponseGroupBuilder
         Select Case ResponsePackage.ResponseType
             ' An Original request is answered as Accepted. A Recordable status is kept, and any
             ' other status becomes Accepted.
-            Case ResponseType.Original
-                ResponsePackage.ResponseType = ResponseType.Accepted
-                ResponsePackage.Status = If(OriginalRequest.Status.Description = StatusType.Recordable, OriginalRequest.Status.Description, StatusType.Accepted)
+            Case ResponseType.InitialDocumentStatus
+                ResponsePackage.ResponseType = ResponseType.Status
+                ResponsePackage.Status = If(OriginalRequest.Status.Description = StatusType.Received, OriginalRequest.Status.Description, StatusType.Accepted)
                 ResponsePackage.ePackageId = OriginalRequest.ePackageId
                 ResponsePackage.Package = OriginalRequest.Package
                 ' This PRIA response queues no document builders, unlike the Accepted case.
                 QueuedSteps.Add(New PriaResponseBuilder(ResponsePackage, OriginalRequest))
                 QueuedSteps.Add(New GetStatusBuilder(ResponsePackage, OriginalRequest))
 
-            Case ResponseType.Accepted
-                ResponsePackage.ResponseType = ResponseType.Accepted
+            Case ResponseType.Status
+                ResponsePackage.ResponseType = ResponseType.Status
                 ResponsePackage.Package = OriginalRequest.Package
                 ResponsePackage.Status = OriginalRequest.Status.Description
 
@@ -48,8 +48,8 @@ Public Class ResponseGroupBuilder
                 Dim statBuilder As New GetStatusBuilder(ResponsePackage, OriginalRequest)
                 QueuedSteps.Add(statBuilder)
 
-            Case ResponseType.Completed
-                ResponsePackage.ResponseType = ResponseType.Completed
+            Case ResponseType.RetrieveRecorded
+                ResponsePackage.ResponseType = ResponseType.RetrieveRecorded
                 ResponsePackage.Package = OriginalRequest.Package
                 ResponsePackage.ePackageId = OriginalRequest.ePackageId
                 ResponsePackage.Status = OriginalRequest.Status.Description
@@ -96,8 +96,8 @@ Public Class ResponseGroupBuilder
                     QueuedSteps.Add(privateResponse)
                 End If
 
-            Case ResponseType.Rejected
-                ResponsePackage.ResponseType = ResponseType.Rejected
+            Case ResponseType.RetrieveRejected
+                ResponsePackage.ResponseType = ResponseType.RetrieveRejected
                 ResponsePackage.Package = OriginalRequest.Package
                 ResponsePackage.ePackageId = OriginalRequest.ePackageId
                 ResponsePackage.Status = OriginalRequest.Status.Description
@@ -121,8 +121,8 @@ Public Class ResponseGroupBuilder
 
             ' Query copies no package, id or status onto the response; only the document types are
             ' built.
-            Case ResponseType.Query
-                ResponsePackage.ResponseType = ResponseType.Query
+            Case ResponseType.DocumentTypes
+                ResponsePackage.ResponseType = ResponseType.DocumentTypes
 
                 Dim recTypesBuilder As New DocumentTypesBuilder(ResponsePackage, OriginalRequest)
                 QueuedSteps.Add(recTypesBuilder)

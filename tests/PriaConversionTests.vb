@@ -1,0 +1,132 @@
+Imports ERecordingModule
+Imports ERecordingModule.Domain
+Imports ERecordingModule.TypeDefinition
+Imports PRIA_Conversion
+Imports PRIA_Conversion.Version2
+Imports Utilities.Extensions
+Imports Xunit
+
+''' <summary>
+''' 010's request filters and response builders, joined to 005 on the SQL Server stand-in.
+''' </summary>
+Public Class PriaConversionTests
+
+    Public Sub New()
+        Database.Connect()
+    End Sub
+
+    Private Shared Function Unique(prefix As String) As String
+        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    ''' <summary>A request read by the filters, as a new submission is.</summary>
+    Private Shared Function Parse(xml As String) As IRequestPackage
+        Dim request As IRequestPackage = New ERequestPackage(Date.Now) With {.Status = New Status With {.Description = StatusType.Received}, .OriginalXmlRequest = xml}
+        Call New RequestGroupFilter(request, xml.ToQueryable()).Process()
+        Return request
+    End Function
+
+    Private Shared Function Respond(type As ResponseType, request As IRequestPackage) As XElement
+        Return New ResponseGroupBuilder(New EResponsePackage With {.ResponseType = type}, request).Build()
+    End Function
+
+    <Fact>
+    Public Sub ARequestIsReadIntoAPackage()
+        Dim code = Unique("V")
+        Dim vendorId = Packages.AddVendor(code, code & "-user", "pw")
+        Dim instrument = Unique("D")
+        Packages.AddInstrument(instrument, "Deed")
+
+        Dim request = Parse(PriaRequests.Request("PKG1", code, instrument))
+
+        Assert.Empty(request.Status.Errors)
+        Assert.Equal(StatusType.Received, request.Status.Description)
+        Assert.Equal("Title Company", request.RequestingParty.UnparsedName)
+        Assert.Equal("County Recorder", request.ReceivingParty.UnparsedName)
+        Assert.Equal(vendorId, request.SubmittingParty.Id)
+        Assert.Equal("PKG1", request.PackageNumber)
+        Dim document = request.Package.Documents.Single()
+        Assert.Equal(1, document.Sequence)
+        Assert.Equal(150000D, document.Consideration)
+        Assert.Equal("John Doe", document.Grantors.Single().UnparsedName)
+        Assert.Equal("Jane Roe", document.Grantees.Single().UnparsedName)
+        Assert.Equal("12", document.Legals.Lot)
+        Assert.Equal(EmbeddedDocumentType.Primary, document.EmbeddedFile.PrimaryImage.DocumentType)
+        Assert.True(document.EmbeddedFile.HasHelperImages)
+        Assert.Equal(25D, request.Package.Payment.Amount)
+    End Sub
+
+    <Fact>
+    Public Sub AnIncompleteRequestEndsWithItsErrors()
+        Dim code = Unique("V")
+        Packages.AddVendor(code, code & "-user", "pw")
+        Dim instrument = Unique("D")
+        Packages.AddInstrument(instrument, "Deed")
+
+        Dim noDocument = Parse(PriaRequests.Request("PKG2", code, instrument, withDocument:=False))
+        Dim unknownType = Parse(PriaRequests.Request("PKG3", code, "NO-SUCH-TYPE"))
+        Dim noFile = Parse(PriaRequests.Request("PKG4", code, instrument, withFile:=False))
+
+        For Each incomplete In {noDocument, unknownType, noFile}
+            Assert.Equal(StatusType.Error, incomplete.Status.Description)
+        Next
+        Assert.Contains(noDocument.Status.Errors, Function(e) e.Message.Contains("must have a Document"))
+        Assert.Contains(unknownType.Status.Errors, Function(e) e.Message.Contains("NO-SUCH-TYPE does not exist"))
+        Assert.Contains(noFile.Status.Errors, Function(e) e.Message.Contains("must have an embedded file"))
+
+        ' The error status is what goes back on the wire.
+        Dim status = Respond(ResponseType.InitialDocumentStatus, unknownType).Element("STATUS")
+        Assert.Equal("Error", status.@_Description)
+        Assert.Contains(status.Elements("RECORDING_ERROR"), Function(e) e.@_Description.Contains("NO-SUCH-TYPE"))
+    End Sub
+
+    <Fact>
+    Public Sub TheInitialResponseAndTheDocumentTypes()
+        Dim code = Unique("V")
+        Packages.AddVendor(code, code & "-user", "pw")
+        Dim instrument = Unique("D")
+        Packages.AddInstrument(instrument, "Warranty Deed")
+        Dim request = Parse(PriaRequests.Request(Unique("PKG"), code, instrument))
+
+        Dim initial = Respond(ResponseType.InitialDocumentStatus, request)
+        Assert.Equal("RESPONSE_GROUP", initial.Name.LocalName)
+        Assert.Equal(request.PackageNumber, initial...<PACKAGE>.@_Identifier)
+        Assert.Equal("Status", initial...<PRIA_RESPONSE>.@_Type)
+        Assert.Equal("Received", initial.<STATUS>.@_Description)
+
+        Dim types = Respond(ResponseType.DocumentTypes, New ERequestPackage())
+        Assert.Equal("DocumentTypes", types.<PRIA_RESPONSE>.@_Type)
+        Assert.Contains(types...<PRIA_DOCUMENT>, Function(d) d.@_Code = instrument AndAlso d.@RecordableDocumentType = "Warranty Deed")
+    End Sub
+
+    <Fact>
+    Public Sub AStoredPackageIsReadAgainAndItsRejectionsAnswered()
+        Dim code = Unique("V")
+        Dim vendorId = Packages.AddVendor(code, code & "-user", "pw")
+        Dim instrument = Unique("D")
+        Packages.AddInstrument(instrument, "Deed")
+        Dim submitted = Parse(PriaRequests.Request(Unique("PKG"), code, instrument))
+        Repository.Packages.SaveNewlySubmittedPackage(submitted)
+        Dim reasonId = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = "Legal description is missing"})
+        submitted.Status = New Status With {.Description = StatusType.Rejected}
+        submitted.Status.Errors.Add(New RecordingError With {.RejectionReasonId = reasonId, .Message = "Legal description is missing", .IsRejection = True})
+        Repository.Rejections.SavePackageRejections(submitted, submitted.Status)
+        Database.Execute("UPDATE ePackage SET StatusID = 4 WHERE ePackageID = @p0", submitted.ePackageId)
+
+        Dim stored = Repository.Packages.RetrieveRejected(submitted.PackageNumber, code)
+        Assert.Null(stored.Package)
+        Call New ConversionController().Rehydrate(stored)
+
+        Assert.True(stored.IsRehydrated)
+        Assert.Equal(submitted.ePackageId, stored.ePackageId)
+        Assert.Equal(instrument, stored.Package.Documents.Single().InstrumentCode)
+        ' The stored images are taken over, not parsed again.
+        Assert.Contains(stored.Package.Documents.Single().EmbeddedFile.DocumentImages, Function(i) i.Id > 0)
+
+        ' A package with errors is answered with its status alone, as an error, listing them.
+        Dim rejected = Respond(ResponseType.RetrieveRejected, stored)
+        Assert.Equal("Error", rejected.<STATUS>.@_Description)
+        Assert.Contains(rejected...<RECORDING_ERROR>, Function(e) e.@_Description = "Legal description is missing")
+    End Sub
+
+End Class
