@@ -1,5 +1,6 @@
 ''' <summary>
-''' The SQL Server stand-in that test.sh starts; the program's own settings are pointed at it once.
+''' The SQL Server stand-in that test.sh starts; the program's own settings are pointed at it once,
+''' with the site's resource folder on this machine.
 ''' </summary>
 Public Module Database
     Private ReadOnly _lock As New Object
@@ -11,10 +12,19 @@ Public Module Database
         End Get
     End Property
 
+    ''' <summary>The site's resource folder (page images, archives), beside the tests.</summary>
+    Public ReadOnly Property ResourcePath As String
+        Get
+            Return IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Database).Assembly.Location), "resources")
+        End Get
+    End Property
+
     Public Sub Connect()
         SyncLock _lock
             If Not _connected Then
                 ERecordingModule.Repository.CreateConnectionString(ServerName, "eRecording", "sa", "stand-in")
+                IO.Directory.CreateDirectory(ResourcePath)
+                Utilities.Repository.Options.ChangeOptionsValue(ResourcePath, "resource_path")
                 _connected = True
             End If
         End SyncLock

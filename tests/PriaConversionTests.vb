@@ -129,4 +129,36 @@ Public Class PriaConversionTests
         Assert.Contains(rejected...<RECORDING_ERROR>, Function(e) e.@_Description = "Legal description is missing")
     End Sub
 
+    <Fact>
+    Public Sub ARecordedPackageIsAnsweredWithItsEndorsementAndImage()
+        Dim code = Unique("V")
+        Packages.AddVendor(code, code & "-user", "pw")
+        Dim instrument = Unique("D")
+        Packages.AddInstrument(instrument, "Deed")
+        Dim submitted = Parse(PriaRequests.Request(Unique("PKG"), code, instrument))
+        Repository.Packages.SaveNewlySubmittedPackage(submitted)
+        ' The county records the document: its number, pages, book and page, and its fees.
+        Dim docId = CInt(Database.Execute("INSERT INTO Documents (DocNumber, Pages, ReceiptID, RecordDateTime) VALUES (@p0, 2, 0, @p1); SELECT SCOPE_IDENTITY()", "2026-000123", New Date(2026, 12, 2, 9, 30, 0)))
+        Database.Execute("INSERT INTO ePackageDocuments (ePackageID, DocID, DocumentSequence) VALUES (@p0, @p1, 1)", submitted.ePackageId, docId)
+        Database.Execute("INSERT INTO DocInstruments (DocID, Book, Page) VALUES (@p0, '120', '45')", docId)
+        Dim feeId = CInt(Database.Execute("INSERT INTO FeeItems (Name, Active) VALUES ('Recording Fee', 1); SELECT SCOPE_IDENTITY()"))
+        Database.Execute("INSERT INTO Transactions (DocumentID, FeeItemID, Amount, PaymentType, Void) VALUES (@p0, @p1, -25.00, 'charge', 0)", docId, feeId)
+        Database.Execute("UPDATE ePackage SET StatusID = 2 WHERE ePackageID = @p0", submitted.ePackageId)
+
+        Dim stored = Repository.Packages.RetrievePackage(submitted.PackageNumber, code)
+        Call New ConversionController().Rehydrate(stored)
+        Dim recorded = Respond(ResponseType.RetrieveRecorded, stored)
+
+        Assert.Equal("RetrieveRecorded", recorded...<PRIA_RESPONSE>.@_Type)
+        Assert.Equal("Submitter", recorded.<SUBMITTING_PARTY>.@_Name)
+        Dim endorsement = recorded...<RECORDING_ENDORSEMENT>.Single()
+        Assert.Equal("2026-000123", endorsement.@_InstrumentNumberIdentifier)
+        Assert.Equal("2", endorsement.@_PagesCount)
+        Assert.Equal("120", endorsement.@_Volume)
+        Assert.Equal("45", endorsement.<_VOLUME_PAGE>.@_NumberIdentifier)
+        Assert.Contains(endorsement...<_RECORDING_FEE>, Function(f) CDec(f.@RecordingEndorsementFeeAmount) = 25D)
+        Dim image = Convert.FromBase64String(recorded...<EMBEDDED_FILE>.<DOCUMENT>.First().Value)
+        Assert.Equal(Convert.FromBase64String(Packages.EncodedPage()).Length, image.Length)
+    End Sub
+
 End Class

@@ -31,7 +31,37 @@ Public Module Rewrites
         For Each rule In Rules
             sql = rule.Pattern.Replace(sql, rule.Replacement)
         Next
-        Return MoveTopToLimit(sql)
+        Return OuterApplyToJoin(MoveTopToLimit(sql))
+    End Function
+
+    Private ReadOnly OuterApply As New Regex("\bOUTER\s+APPLY\s*\(", RegexOptions.IgnoreCase)
+    Private ReadOnly SingleRow As New Regex("^\s*SELECT\s+(?<cols>.*?)\s+FROM\s+(?<table>\[\w+\])\s+AS\s+(?<x>\[\w+\])\s+WHERE\s+(?<rest>.*\bLIMIT\s+1\s*)$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+    Private ReadOnly AsName As New Regex("^\s*AS\s+(\[\w+\])", RegexOptions.IgnoreCase)
+
+    ''' <summary>
+    ''' OUTER APPLY (SELECT ... FROM t AS x WHERE ... LIMIT 1) AS a, the one-row form Entity
+    ''' Framework emits for FirstOrDefault, becomes a LEFT OUTER JOIN on the rowid of that row.
+    ''' </summary>
+    Private Function OuterApplyToJoin(sql As String) As String
+        Dim start = 0
+        Do
+            Dim match = OuterApply.Match(sql, start)
+            If Not match.Success Then Return sql
+            Dim open = match.Index + match.Length
+            Dim close = EndOfScope(sql, open)
+            Dim inner = SingleRow.Match(sql.Substring(open, close - open))
+            Dim name = AsName.Match(sql.Substring(Math.Min(close + 1, sql.Length)))
+            If Not inner.Success OrElse Not name.Success Then
+                start = open
+                Continue Do
+            End If
+            Dim x = inner.Groups("x").Value
+            Dim table = inner.Groups("table").Value
+            Dim join = String.Format("LEFT OUTER JOIN (SELECT {0}, {1}.rowid AS [__rowid] FROM {2} AS {1}) AS {3} ON {3}.[__rowid] = (SELECT {1}.rowid FROM {2} AS {1} WHERE {4})",
+                                     inner.Groups("cols").Value, x, table, name.Groups(1).Value, inner.Groups("rest").Value)
+            sql = sql.Substring(0, match.Index) & join & sql.Substring(close + 1 + name.Length)
+            start = match.Index + join.Length
+        Loop
     End Function
 
     ''' <summary>SELECT TOP (n) ... becomes SELECT ... LIMIT n at the end of that SELECT's own parentheses.</summary>

@@ -142,7 +142,8 @@ CREATE TABLE [dbo].[Transactions] (
     [Void] BIT NULL,
     [ReceiptVoid] BIT NULL,
     [CreatedDateStamp] DATETIME NULL,
-    [AffectsCash] BIT NOT NULL DEFAULT 0
+    [AffectsCash] BIT NOT NULL DEFAULT 0,
+    [Private] BIT NOT NULL DEFAULT 0
 )
 GO
 
@@ -203,6 +204,7 @@ CREATE TABLE [dbo].[WorkflowTasks] (
     [TaskName] NVARCHAR(MAX) NULL,
     [ReportSort] INT NULL,
     [Group] INT NULL,
+    [Type] INT NULL,
     [TaskKey] INT NULL
 )
 GO
@@ -396,6 +398,7 @@ CREATE TABLE [dbo].[Receipts] (
     [CashDrawerID] INT NULL,
     [UserID] INT NULL,
     [ReceiptNumber] NVARCHAR(MAX) NULL,
+    [Type] NVARCHAR(MAX) NULL,
     [ReceiptDateTime] DATETIME NULL,
     [CustomerID] INT NULL,
     [CustomerName] NVARCHAR(MAX) NULL,

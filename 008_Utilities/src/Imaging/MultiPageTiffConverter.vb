@@ -4,6 +4,7 @@ Imports System.Drawing.Imaging
 Imports Utilities.Contracts
 Imports Utilities.Extensions
 Imports Utilities.Imaging
+Imports BitMiracle.LibTiff.Classic
 Namespace Imaging
 ''' <summary>
 ''' Merges queued page images, in the order they were enqueued, into one CCITT Group 4 multi-page
@@ -60,11 +61,13 @@ Public Class MultiPageTiffConverter
         ' compression.
         Dim parentImage As Bitmap = dequeuedParent.Retrieve().ToBitonal()
         Dim tiffStream As New MemoryStream()
+        ' libgdiplus cannot write a multi-page TIFF, so LibTiff.NET encodes the pages.
+        Dim pages As New MemoryStream()
+        Dim tiff As Tiff = Tiff.ClientOpen("pages", "w", pages, New TiffStream())
         Try
 
-            ' The first page starts the TIFF in tiffStream. Every later page is appended through
-            ' parentImage.SaveAdd.
-            parentImage.Save(tiffStream, tiffEncoder, myEncoderParameters)
+            ' The first page starts the TIFF. Every later page is appended after it.
+            writePage(tiff, parentImage)
 
             While _imageFileHandlers.Count > 0
                 dequeuedChild = _imageFileHandlers.Dequeue()
@@ -72,12 +75,8 @@ Public Class MultiPageTiffConverter
 
                 Try
 
-                    ' FrameDimensionPage adds each child as a new page of the open file.
-                    myEncoderParameters.Param(0) = New EncoderParameter(myEncoder, EncoderValue.FrameDimensionPage)
-                    myEncoderParameters.Param(1) = New EncoderParameter(myEncoder, EncoderValue.CompressionCCITT4)
-
                     ' Page order follows queue order: the nth child dequeued becomes page n + 1.
-                    parentImage.SaveAdd(childImage, myEncoderParameters)
+                    writePage(tiff, childImage)
 
                 Finally
 
@@ -90,10 +89,9 @@ Public Class MultiPageTiffConverter
                 End Try
 
             End While
-            ' Flush finalizes the multi-frame file. Without it, tiffStream holds an incomplete
-            ' TIFF.
-            myEncoderParameters.Param(0) = New EncoderParameter(myEncoder, EncoderValue.Flush)
-            parentImage.SaveAdd(myEncoderParameters)
+            ' Closing finalizes the multi-page file.
+            tiff.Dispose()
+            tiffStream = New MemoryStream(pages.ToArray())
         Catch ex As Exception
             ' Records which files were being merged and on which machine. Throw then rethrows with
             ' the original stack.
@@ -109,6 +107,32 @@ Public Class MultiPageTiffConverter
         Return tiffStream
 
     End Function
+
+    ''' <summary>
+    ''' Writes one bitonal page (1 bit per pixel, 0 is black) as a CCITT Group 4 page.
+    ''' </summary>
+    Private Shared Sub writePage(ByVal tiff As Tiff, ByVal page As Bitmap)
+        tiff.SetField(TiffTag.IMAGEWIDTH, page.Width)
+        tiff.SetField(TiffTag.IMAGELENGTH, page.Height)
+        tiff.SetField(TiffTag.BITSPERSAMPLE, 1)
+        tiff.SetField(TiffTag.SAMPLESPERPIXEL, 1)
+        tiff.SetField(TiffTag.PHOTOMETRIC, Photometric.MINISBLACK)
+        tiff.SetField(TiffTag.COMPRESSION, Compression.CCITTFAX4)
+        tiff.SetField(TiffTag.ROWSPERSTRIP, page.Height)
+        tiff.SetField(TiffTag.XRESOLUTION, page.HorizontalResolution)
+        tiff.SetField(TiffTag.YRESOLUTION, page.VerticalResolution)
+        tiff.SetField(TiffTag.RESOLUTIONUNIT, ResUnit.INCH)
+        tiff.SetField(TiffTag.SUBFILETYPE, FileType.PAGE)
+
+        Dim bits = page.LockBits(New Rectangle(0, 0, page.Width, page.Height), ImageLockMode.ReadOnly, PixelFormat.Format1bppIndexed)
+        Dim row((page.Width + 7) \ 8 - 1) As Byte
+        For y = 0 To page.Height - 1
+            Runtime.InteropServices.Marshal.Copy(IntPtr.Add(bits.Scan0, y * bits.Stride), row, 0, row.Length)
+            tiff.WriteScanline(row, y)
+        Next
+        page.UnlockBits(bits)
+        tiff.WriteDirectory()
+    End Sub
 
 #Region "Properties"
 
