@@ -25,7 +25,7 @@ wait_port 14330
 wait_port 8080
 set +e
 mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
-    tests/bin/Debug/net48/Tests.dll -noshadow -xml tests/bin/results.xml "$@"
+    tests/bin/Debug/net48/Tests.dll -noshadow -parallel none -xml tests/bin/results.xml "$@"
 status=$?
 python3 - <<'PY'
 import xml.etree.ElementTree as ET

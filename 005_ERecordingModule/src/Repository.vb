@@ -37,13 +37,12 @@ Public Class Repository
     Private Shared _documentTaxesProvider As TaxProvider = Nothing
 
     ''' <summary>
-    ''' The client setting holds a template with {0} for the server and {1} for the database.
-    ''' The formatted result overwrites that setting, so after the first call the placeholders
-    ''' are gone. This must run before GetContext, which reads ConnectionInfo on every call.
+    ''' The client setting holds a template with {0} for the server and {1} for the database; the
+    ''' template is kept, so a later call can name another server or database. This must run
+    ''' before GetContext, which reads ConnectionInfo on every call.
     ''' </summary>
     Public Shared Sub CreateConnectionString(serverName As String, databaseName As String)
-        My.Settings.eRecordingClientConnectionString = String.Format(My.Settings.eRecordingClientConnectionString, serverName, databaseName)
-        ConnectionInfo = My.Settings.eRecordingClientConnectionString
+        ConnectionInfo = String.Format(My.Settings.eRecordingClientConnectionString, serverName, databaseName)
         ' Passes the same string on so the shared utilities layer connects to the same
         ' database.
         Utilities.Repository.CreateConnectionString(ConnectionInfo)
@@ -61,12 +60,10 @@ Public Class Repository
 
     ''' <summary>
     ''' The server setting template takes {0} server, {1} database, {2} user and {3} password.
-    ''' It is formatted in place like the client overload, and ConnectionInfo switches to the
-    ''' server string.
+    ''' It is kept like the client template, and ConnectionInfo switches to the server string.
     ''' </summary>
     Public Shared Sub CreateConnectionString(serverName As String, databaseName As String, userName As String, password As String)
-        My.Settings.eRecordingServerConnectionString = String.Format(My.Settings.eRecordingServerConnectionString, serverName, databaseName, userName, password)
-        ConnectionInfo = My.Settings.eRecordingServerConnectionString
+        ConnectionInfo = String.Format(My.Settings.eRecordingServerConnectionString, serverName, databaseName, userName, password)
         Utilities.Repository.CreateConnectionString(ConnectionInfo)
     End Sub
 

@@ -180,7 +180,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(), _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
-         Global.System.Configuration.DefaultSettingValueAttribute("Data Source={0};Initial Catalog={1};Integrated Security=True;MultipleActiveResultSets=True")> _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source={0};Initial Catalog={1};Integrated Security=True;MultipleActiveResultSets=True;Enlist=False")> _
         Public Property eRecordingClientConnectionString() As String
             Get
                 Return CType(Me("eRecordingClientConnectionString"), String)
@@ -192,7 +192,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(), _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
-         Global.System.Configuration.DefaultSettingValueAttribute("Data Source={0};Initial Catalog={1};User Id={2};Password={3};MultipleActiveResultSets=True")> _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source={0};Initial Catalog={1};User Id={2};Password={3};MultipleActiveResultSets=True;Enlist=False")> _
         Public Property eRecordingServerConnectionString() As String
             Get
                 Return CType(Me("eRecordingServerConnectionString"), String)

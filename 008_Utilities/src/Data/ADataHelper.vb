@@ -8,8 +8,8 @@ Namespace Data
 Public MustInherit Class ADataHelper
 
     ''' <summary>
-    ''' This is set once per AppDomain from Repository.ConnectionInfo. The query methods use it only
-    ''' as a source for the connection string.
+    ''' The last connection handed out by ConnectionItem. Every connection is made from
+    ''' Repository.ConnectionInfo as it stands, so a new connection string takes effect at once.
     ''' </summary>
     Private Shared _connection As IDbConnection = getConnection()
 
@@ -25,7 +25,7 @@ Public MustInherit Class ADataHelper
             Try
                 ' Every read replaces the shared field with a new, already opened connection. The
                 ' caller owns that connection and must close it.
-                _connection = New SqlConnection(_connection.ConnectionString)
+                _connection = New SqlConnection(Repository.ConnectionInfo)
                 _connection.Open()
             Catch ex As Exception
                 ' Failures to open surface as ApplicationException, with the original exception as
@@ -53,7 +53,7 @@ Public MustInherit Class ADataHelper
     Private Function createBaseConnection() As Common.DbConnection
         ' A new, unopened connection for each call. The caller opens it, and its Using disposes
         ' it.
-        Return New SqlClient.SqlConnection(_connection.ConnectionString)
+        Return New SqlClient.SqlConnection(Repository.ConnectionInfo)
     End Function
     ''' <summary>
     ''' This will Create a Base Data Adapter
@@ -66,7 +66,7 @@ Public MustInherit Class ADataHelper
         Dim dataTable As New DataTable()
         ' The adapter is given a connection string, not a connection. Fill therefore opens and
         ' closes its own connection.
-        adapter = New SqlDataAdapter(commandText, _connection.ConnectionString)
+        adapter = New SqlDataAdapter(commandText, Repository.ConnectionInfo)
         Return adapter
     End Function
     ''' <summary>

@@ -1,0 +1,151 @@
+Imports System.ServiceModel
+Imports DocuProPlugin
+Imports ERecordingPlugin
+Imports Utilities.Networking
+Imports Xunit
+
+''' <summary>
+''' The eRecording plugin started by a PluginHost, as the host page starts it, and called over WCF
+''' on this machine.
+''' </summary>
+Public Class ERecordingPluginFixture
+    Implements IDisposable
+
+    Public Const Port As String = "18736"
+    Public ReadOnly Host As New PluginHost()
+    Public ReadOnly Plugin As New ERecordingPlugin.Plugin()
+    Public ReadOnly HostMessages As New List(Of String)
+
+    Public Sub New()
+        Database.Connect()
+        Utilities.Repository.Options.ChangeOptionsValue("127.0.0.1", "erecording_server_address")
+        Utilities.Repository.Options.ChangeOptionsValue(Port, "erecording_server_port")
+        ' The client template (the one the plugin fills from the host's settings) signs in with the
+        ' stand-in's login, as a site sets it.
+        ERecordingModule.Repository.CreateConnectionString("Data Source={0};Initial Catalog={1};User Id=sa;Password=stand-in;MultipleActiveResultSets=True;Enlist=False")
+        Host.SetProperty("ServerName", Database.ServerName)
+        Host.SetProperty("DatabaseName", "eRecording")
+        Host.LoadPlugin(Plugin)
+        AddHandler Plugin.MessageToHost, Sub(message, data) HostMessages.Add(CStr(data))
+        Host.StartPlugin(Plugin)
+    End Sub
+
+    Public Function Service() As IERecordingPlugin
+        Return New ChannelFactory(Of IERecordingPlugin)(ServiceBindings.TCPBindings(), "net.tcp://127.0.0.1:" & Port).CreateChannel()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Host.UnloadPlugin(Plugin)
+    End Sub
+End Class
+
+Public Class ERecordingPluginTests
+    Implements IClassFixture(Of ERecordingPluginFixture)
+
+    Private ReadOnly _fixture As ERecordingPluginFixture
+
+    Public Sub New(fixture As ERecordingPluginFixture)
+        _fixture = fixture
+    End Sub
+
+    Private Shared Function Unique(prefix As String) As String
+        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    <Fact>
+    Public Sub ThePluginRunsInTheHost()
+        Assert.True(_fixture.Plugin.IsRunning())
+        Assert.Contains(_fixture.Plugin, _fixture.Host.Plugins)
+        Assert.Empty(_fixture.Plugin.CustomProperties)
+        Assert.Equal("127.0.0.1", Utilities.Repository.Options.GetValueFromOptions("erecording_server_address"))
+    End Sub
+
+    <Fact>
+    Public Sub APackageIsSubmittedAndItsServerIsNotified()
+        Dim code = Unique("V")
+        Packages.AddVendor(code, code & "-user", "pw")
+        Dim instrument = Unique("D")
+        Packages.AddInstrument(instrument, "Deed")
+        Dim number = Unique("PKG")
+        Dim received As New List(Of String)
+        Dim listener = New DuplexChannelFactory(Of IReceptionService)(New InstanceContext(New Listener(received)), ServiceBindings.TCPBindings(),
+                                                                       Utilities.OptionKeys.AKeys(Of ReceptionServiceValues).Instance.ServiceAddress).CreateChannel()
+        listener.RegisterServer("test server")
+
+        Dim response = XElement.Parse(_fixture.Service().SubmitPackage(PriaRequests.Request(number, code, instrument), code & "-user", "pw"))
+
+        Assert.Equal("Received", response.<STATUS>.@_Description)
+        Assert.False(ERecordingModule.Repository.Packages.IsPackageNewSubmission(number, code))
+        Assert.True(Threading.SpinWait.SpinUntil(Function() received.Any(Function(n) n.Contains(number)), 10000))
+        Assert.Contains(_fixture.HostMessages, Function(n) n.Contains(number))
+    End Sub
+
+    <Fact>
+    Public Sub WrongCredentialsAndInvalidPackagesAreAnsweredWithErrors()
+        Dim code = Unique("V")
+        Packages.AddVendor(code, code & "-user", "pw")
+        Dim service = _fixture.Service()
+
+        Dim refused = XElement.Parse(service.SubmitPackage(PriaRequests.Request(Unique("PKG"), code), code & "-user", "wrong"))
+        Dim invalid = XElement.Parse(service.SubmitPackage(PriaRequests.Request(Unique("PKG"), code, "NO-SUCH-TYPE"), code & "-user", "pw"))
+        Dim malformed = XElement.Parse(service.SubmitPackage("<REQUEST_GROUP>", code & "-user", "pw"))
+
+        Assert.Contains(refused...<RECORDING_ERROR>, Function(e) e.@_Description.Contains("credentials"))
+        Assert.Contains(invalid...<RECORDING_ERROR>, Function(e) e.@_Description.Contains("NO-SUCH-TYPE"))
+        Assert.Equal("Error", malformed.<STATUS>.@_Description)
+    End Sub
+
+    <Fact>
+    Public Sub StoredPackagesAndDocumentTypesAreRetrieved()
+        Dim code = Unique("V")
+        Packages.AddVendor(code, code & "-user", "pw")
+        Dim instrument = Unique("D")
+        Packages.AddInstrument(instrument, "Mortgage")
+        Dim number = Unique("PKG")
+        Dim service = _fixture.Service()
+        service.SubmitPackage(PriaRequests.Request(number, code, instrument), code & "-user", "pw")
+
+        Dim status = XElement.Parse(service.GetStatus(number, code & "-user", "pw"))
+        Assert.Equal("Received", status.<STATUS>.@_Description)
+        Assert.Equal(instrument, status...<PRIA_DOCUMENT>.@_Code)
+
+        Dim unknown = XElement.Parse(service.GetStatus("NO-SUCH-PACKAGE", code & "-user", "pw"))
+        Assert.Contains(unknown...<RECORDING_ERROR>, Function(e) e.@_Description.Contains("No package found"))
+
+        Dim types = XElement.Parse(service.GetDocumentTypes(code & "-user", "pw"))
+        Assert.Contains(types...<PRIA_DOCUMENT>, Function(d) d.@_Code = instrument AndAlso d.@RecordableDocumentType = "Mortgage")
+        Dim refused = XElement.Parse(service.GetDocumentTypes(code & "-user", "wrong"))
+        Assert.Empty(refused...<PRIA_DOCUMENT>)
+    End Sub
+
+    <Fact>
+    Public Sub SendConnectionInfoSwitchesTheDatabase()
+        Dim service = _fixture.Service()
+        Try
+            service.SendConnectionInfo(Database.ServerName, "Other", "sa", "stand-in")
+            Assert.Contains("Initial Catalog=Other", ERecordingModule.Repository.ConnectionInfo)
+            ' A fresh database: its own (empty) vendors, so the credentials are refused there.
+            Assert.False(ERecordingModule.Repository.Vendors.AreVendorCredentialsValid("nobody", "pw"))
+            Assert.Equal("no", Utilities.Repository.Options.GetValueFromOptions("use_long_time_format"))
+        Finally
+            service.SendConnectionInfo(Database.ServerName, "eRecording", "sa", "stand-in")
+        End Try
+    End Sub
+
+    Private Class Listener
+        Implements IClientCallback
+
+        Private ReadOnly _received As List(Of String)
+
+        Public Sub New(received As List(Of String))
+            _received = received
+        End Sub
+
+        Public Sub Received(notification As String) Implements IClientCallback.Received
+            SyncLock _received
+                _received.Add(notification)
+            End SyncLock
+        End Sub
+    End Class
+
+End Class
