@@ -2,49 +2,88 @@ Imports System.ServiceModel
 Imports DocuProPlugin
 Imports ERecordingPlugin
 Imports Utilities.Networking
+Imports Utilities.OptionKeys
 Imports Xunit
 
 ''' <summary>
-''' The eRecording plugin started by a PluginHost, as the host page starts it, and called over WCF
-''' on this machine.
+''' The server as the host page runs it: one PluginHost with the eRecording and notification
+''' plugins loaded and started, on this machine's addresses, called over WCF.
 ''' </summary>
-Public Class ERecordingPluginFixture
+Public Class ServerFixture
     Implements IDisposable
 
-    Public Const Port As String = "18736"
+    Public Const ERecordingPort As String = "18736"
+    Public Const NotificationPort As String = "18737"
     Public ReadOnly Host As New PluginHost()
     Public ReadOnly Plugin As New ERecordingPlugin.Plugin()
+    Public ReadOnly Notifications As New NotificationPlugin.Plugin()
     Public ReadOnly HostMessages As New List(Of String)
 
     Public Sub New()
         Database.Connect()
         Utilities.Repository.Options.ChangeOptionsValue("127.0.0.1", "erecording_server_address")
-        Utilities.Repository.Options.ChangeOptionsValue(Port, "erecording_server_port")
-        ' The client template (the one the plugin fills from the host's settings) signs in with the
-        ' stand-in's login, as a site sets it.
+        Utilities.Repository.Options.ChangeOptionsValue(ERecordingPort, "erecording_server_port")
+        Utilities.Repository.Options.ChangeOptionsValue("127.0.0.1", "notification_server_address")
+        Utilities.Repository.Options.ChangeOptionsValue(NotificationPort, "notification_server_port")
+        Utilities.Repository.Options.ChangeOptionsValue("", "connected_clients")
+        ' A heartbeat every 0.6 seconds (the interval is in minutes).
+        AKeys(Of NotificationPlugin.NotificationServiceValues).Instance.DefaultHeartbeatInterval = "0.01"
+        ''' The client template (the one the plugins fill from the host's settings) signs in with the
+        ''' stand-in's login, as a site sets it.
         ERecordingModule.Repository.CreateConnectionString("Data Source={0};Initial Catalog={1};User Id=sa;Password=stand-in;MultipleActiveResultSets=True;Enlist=False")
         Host.SetProperty("ServerName", Database.ServerName)
         Host.SetProperty("DatabaseName", "eRecording")
-        Host.LoadPlugin(Plugin)
+        For Each loaded As PluginView.IPluginView In {Plugin, Notifications}
+            Host.LoadPlugin(loaded)
+            Host.StartPlugin(loaded)
+        Next
         AddHandler Plugin.MessageToHost, Sub(message, data) HostMessages.Add(CStr(data))
-        Host.StartPlugin(Plugin)
     End Sub
 
     Public Function Service() As IERecordingPlugin
-        Return New ChannelFactory(Of IERecordingPlugin)(ServiceBindings.TCPBindings(), "net.tcp://127.0.0.1:" & Port).CreateChannel()
+        Return New ChannelFactory(Of IERecordingPlugin)(ServiceBindings.TCPBindings(), "net.tcp://127.0.0.1:" & ERecordingPort).CreateChannel()
+    End Function
+
+    ''' <summary>A server listening on a service for notifications, registered under the given address.</summary>
+    Public Function Listen(serviceAddress As String, registeredAs As String, received As List(Of String)) As IReceptionService
+        Dim channel = New DuplexChannelFactory(Of IReceptionService)(New InstanceContext(New Listener(received)), ServiceBindings.TCPBindings(), serviceAddress).CreateChannel()
+        channel.RegisterServer(registeredAs)
+        Return channel
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Host.UnloadPlugin(Notifications)
         Host.UnloadPlugin(Plugin)
     End Sub
+
+    Private Class Listener
+        Implements IClientCallback
+
+        Private ReadOnly _received As List(Of String)
+
+        Public Sub New(received As List(Of String))
+            _received = received
+        End Sub
+
+        Public Sub Received(notification As String) Implements IClientCallback.Received
+            SyncLock _received
+                _received.Add(notification)
+            End SyncLock
+        End Sub
+    End Class
 End Class
 
+<CollectionDefinition("Server")>
+Public Class ServerCollection
+    Implements ICollectionFixture(Of ServerFixture)
+End Class
+
+<Collection("Server")>
 Public Class ERecordingPluginTests
-    Implements IClassFixture(Of ERecordingPluginFixture)
 
-    Private ReadOnly _fixture As ERecordingPluginFixture
+    Private ReadOnly _fixture As ServerFixture
 
-    Public Sub New(fixture As ERecordingPluginFixture)
+    Public Sub New(fixture As ServerFixture)
         _fixture = fixture
     End Sub
 
@@ -68,9 +107,7 @@ Public Class ERecordingPluginTests
         Packages.AddInstrument(instrument, "Deed")
         Dim number = Unique("PKG")
         Dim received As New List(Of String)
-        Dim listener = New DuplexChannelFactory(Of IReceptionService)(New InstanceContext(New Listener(received)), ServiceBindings.TCPBindings(),
-                                                                       Utilities.OptionKeys.AKeys(Of ReceptionServiceValues).Instance.ServiceAddress).CreateChannel()
-        listener.RegisterServer("test server")
+        _fixture.Listen(AKeys(Of ReceptionServiceValues).Instance.ServiceAddress, "net.tcp://test-server/", received)
 
         Dim response = XElement.Parse(_fixture.Service().SubmitPackage(PriaRequests.Request(number, code, instrument), code & "-user", "pw"))
 
@@ -131,21 +168,5 @@ Public Class ERecordingPluginTests
             service.SendConnectionInfo(Database.ServerName, "eRecording", "sa", "stand-in")
         End Try
     End Sub
-
-    Private Class Listener
-        Implements IClientCallback
-
-        Private ReadOnly _received As List(Of String)
-
-        Public Sub New(received As List(Of String))
-            _received = received
-        End Sub
-
-        Public Sub Received(notification As String) Implements IClientCallback.Received
-            SyncLock _received
-                _received.Add(notification)
-            End SyncLock
-        End Sub
-    End Class
 
 End Class

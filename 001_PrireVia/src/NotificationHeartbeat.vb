@@ -10,6 +10,16 @@ Public Class NotificationHeartbeat : Implements IDisposable
 
     Public Event HeartbeatReady As EventHandler
 
+    ''' <summary>
+    ''' The timer raises HeartbeatReady every reoccurrence; it starts with BeginInterval.
+    ''' </summary>
+    Public Sub New(ByVal reoccurrence As TimeSpan)
+        ReoccurrenceTime = reoccurrence
+        DefaultMessage = getMessage()
+        _heartbeatTimer = New Timer(reoccurrence.TotalMilliseconds)
+        AddHandler _heartbeatTimer.Elapsed, Sub(sender, e) RaiseEvent HeartbeatReady(Me, EventArgs.Empty)
+    End Sub
+
     Public Property ReoccurrenceTime() As TimeSpan
         Get
             Return _heartbeatTimeSpan

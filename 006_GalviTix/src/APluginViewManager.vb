@@ -72,7 +72,7 @@ Public Class APluginViewManager
         End If
 
         plug.Name = "eRecording Plugin"
-        plug.Status = If(_currentPlugin.IsRunning, PluginStatusEnum.Active.ToString, PluginStatusEnum.Inactive.ToString)
+        plug.Status = If(_currentPlugin.IsRunning, PluginStatusEnum.Running.ToString, PluginStatusEnum.Stopped.ToString)
         plug.Version = getAddInVersion(_currentPlugin)
 
 
@@ -166,8 +166,8 @@ Public Class APluginViewManager
 
     End Sub
 
-    Private Sub PluginDeets_StopPluginRequested(ByVal plugin As IPluginView) Handles _pluginDetails.StopPluginRequested
-        _host.StopPlugin(plugin)
+    Private Sub PluginDeets_StopPluginRequested(ByVal pluginKey As String) Handles _pluginDetails.StopPluginRequested
+        _host.StopPlugin(_currentPlugin)
     End Sub
 
 #End Region

@@ -73,7 +73,7 @@ Partial Public Class eRecordingManager
         End If
 
         plug.Name = "eRecording Plugin"
-        plug.Status = If(_currentPlugin.IsRunning, PluginStatusEnum.Active.ToString, PluginStatusEnum.Inactive.ToString)
+        plug.Status = If(_currentPlugin.IsRunning, PluginStatusEnum.Running.ToString, PluginStatusEnum.Stopped.ToString)
         plug.Version = getAddInVersion(_currentPlugin)
 
 
@@ -144,8 +144,8 @@ Partial Public Class eRecordingManager
 
     End Sub
 
-    Private Sub PluginDeets_StopPluginRequested(ByVal plugin As IPluginView) Handles PluginDeets.StopPluginRequested
-        _host.StopPlugin(plugin)
+    Private Sub PluginDeets_StopPluginRequested(ByVal pluginKey As String) Handles PluginDeets.StopPluginRequested
+        _host.StopPlugin(_currentPlugin)
     End Sub
 
 #End Region

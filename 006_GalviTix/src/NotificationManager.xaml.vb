@@ -112,8 +112,8 @@ Partial Public Class NotificationManager
 
     End Sub
 
-    Private Sub PluginDeets_StopPluginRequested(ByVal plugin As PluginView.IPluginView) Handles PluginDeets.StopPluginRequested
-        _host.StopPlugin(plugin)
+    Private Sub PluginDeets_StopPluginRequested(ByVal pluginKey As String) Handles PluginDeets.StopPluginRequested
+        _host.StopPlugin(_currentPlugin)
     End Sub
 
     ''' <summary>

@@ -13,9 +13,9 @@ Partial Public Class PluginDetails
     Public Event StopPluginRequested(ByVal pluginKey As String)
 
     Private Sub OnActionButtonClick(ByVal sender As Object, ByVal e As RoutedEventArgs)
-        ' The DataContext is expected to be a BrateNoPlugin.Plugin, and each action button's Tag
+        ' The DataContext is expected to be a DocuProPlugin.Plugin, and each action button's Tag
         ' holds the action key. Any exception here is swallowed, and the click then does nothing.
-        Dim plugin As BrateNoPlugin.Plugin = Me.DataContext
+        Dim plugin As DocuProPlugin.Plugin = Me.DataContext
         Dim tag As String = String.Empty
 
         Try
@@ -28,9 +28,9 @@ Partial Public Class PluginDetails
 
     Private Sub PropGrid_CellEditEnding(ByVal sender As Object, ByVal e As Microsoft.Windows.Controls.DataGridCellEditEndingEventArgs) Handles PropGrid.CellEditEnding
         Dim value As String = String.Empty
-        ' The row's DataContext is a BrateNoPlugin.PluginProperty. The new value is read as the
+        ' The row's DataContext is a DocuProPlugin.PluginProperty. The new value is read as the
         ' editing element's TextBox.Text. Exceptions are dropped so that the edit still ends.
-        Dim [property] As BrateNoPlugin.PluginProperty = e.Row.DataContext
+        Dim [property] As DocuProPlugin.PluginProperty = e.Row.DataContext
 
         Try
             value = e.EditingElement.GetValue(TextBox.TextProperty)
@@ -42,7 +42,7 @@ Partial Public Class PluginDetails
     End Sub
 
     Private Sub btnToggleRunState_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles btnToggleRunState.Click
-        Dim plugin As BrateNoPlugin.Plugin = DirectCast(Me.DataContext(),BrateNoPlugin.Plugin)
+        Dim plugin As DocuProPlugin.Plugin = DirectCast(Me.DataContext(),DocuProPlugin.Plugin)
 
         ' The status must equal "Running" exactly. Any other value, such as "running" or
         ' "Stopped", is treated as stopped and requests a start.
@@ -59,7 +59,7 @@ Partial Public Class PluginDetails
         Try
             ' A context that is not a Plugin throws here and is caught. When the context is
             ' Nothing, the labels keep their old text.
-            Dim plugin As BrateNoPlugin.Plugin = DirectCast(e.NewValue(),BrateNoPlugin.Plugin)
+            Dim plugin As DocuProPlugin.Plugin = DirectCast(e.NewValue(),DocuProPlugin.Plugin)
 
             If plugin IsNot Nothing Then
                 ' The label and button text are set only when the DataContext changes. A status

@@ -101,10 +101,13 @@ namespace NotificationPlugin
             if (string.IsNullOrEmpty(_serviceAddress))
             {
 
-                _defaultPort = Utilities.Repository.Options.GetValueFromOptions(AKeys<ServiceDefaultKeys>.Instance.ServerPortKey);
+                // An empty port option falls back to the default port, and an empty address to
+                // this machine.
+                DefaultPort = Utilities.Repository.Options.GetValueFromOptions(AKeys<ServiceDefaultKeys>.Instance.ServerPortKey);
                 _serviceAddress = Utilities.Repository.Options.GetValueFromOptions(AKeys<ServiceDefaultKeys>.Instance.ServerAddressKey);
+                if (string.IsNullOrEmpty(_serviceAddress)) _serviceAddress = "localhost";
 
-                _serviceAddress = string.Format(_baseAddress, _serviceAddress, _defaultPort);
+                _serviceAddress = string.Format(_baseAddress, _serviceAddress, DefaultPort);
             }
             return _serviceAddress;
         }

@@ -46,20 +46,20 @@ Namespace DataAccess
             Dim notifyClients As List(Of INotificationClient)
 
 
-            Dim clients = From client In xmlData.ToQueryable _
-                          Select New With {.LastAccessed = client.@lastAccessed, _
-                                           .EndpointAddress = client.<Client>.<EndpointAddress>.Value, _
-                                           .MachineName = client.<Client>.<MachineName>.Value}
+            Dim clients = From client In xmlData.ToQueryable.<Client> _
+                          Select New With {.LastAccessed = client.@lastVerified, _
+                                           .EndpointAddress = client.<EndpointAddress>.Value, _
+                                           .MachineName = client.<MachineName>.Value}
 
             notifyClients = New List(Of INotificationClient)
 
-            ' Each client is built from its EndpointAddress alone, and entries without one are
-            ' skipped.
+            ' Each client is built from its EndpointAddress and machine name, and entries without an
+            ' address are skipped.
             For Each m In clients
                 If (m.EndpointAddress IsNot Nothing) Then
                     ' EndpointAddress requires an absolute URI and throws on other text, which
                     ' aborts loading of the whole list.
-                    nclient = New NotificationClient With {.EndpointAddress = New EndpointAddress(m.EndpointAddress)}
+                    nclient = New NotificationClient With {.EndpointAddress = New EndpointAddress(m.EndpointAddress), .MachineName = m.MachineName}
                     notifyClients.Add(nclient)
                 End If
 
