@@ -9,9 +9,7 @@ Imports ErrorObserver
 Public Class ObservedErrorHandler
 
     Public Sub ReportError(ByVal observed As IError)
-        SyncLock Repository.ObservedErrors
-            Repository.ObservedErrors.Add(observed)
-        End SyncLock
+        Repository.Keep(observed)
 
         SendMail(observed)
     End Sub

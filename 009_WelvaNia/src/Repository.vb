@@ -5,7 +5,7 @@ Imports ErrorObserver
 ''' </summary>
 Public Class Repository
     Private Shared _handler As ObservedErrorHandler = Nothing
-    Private Shared _observedErrors As New List(Of IError)
+    Private Shared ReadOnly _observedErrors As New List(Of IError)
 
     Public Shared ReadOnly Property Handler As ObservedErrorHandler
         Get
@@ -18,10 +18,21 @@ Public Class Repository
         End Get
     End Property
 
+    ''' <summary>
+    ''' A copy of the kept errors, so that it can be read while new errors arrive.
+    ''' </summary>
     Public Shared ReadOnly Property ObservedErrors As List(Of IError)
         Get
-            Return _observedErrors
+            SyncLock _observedErrors
+                Return New List(Of IError)(_observedErrors)
+            End SyncLock
         End Get
     End Property
+
+    Friend Shared Sub Keep(ByVal observed As IError)
+        SyncLock _observedErrors
+            _observedErrors.Add(observed)
+        End SyncLock
+    End Sub
 
 End Class
