@@ -24,8 +24,8 @@ wait_port 2525
 wait_port 14330
 wait_port 8080
 set +e
-mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
-    tests/bin/Debug/net48/Tests.dll -noshadow -parallel none -xml tests/bin/results.xml "$@"
+timeout 1800 mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
+    tests/bin/Debug/net48/Tests.dll -noshadow -appdomains denied -parallel none -xml tests/bin/results.xml "$@"
 status=$?
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
