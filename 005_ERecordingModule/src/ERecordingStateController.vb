@@ -32,6 +32,9 @@ Public Class ERecordingStateController
         ' Must be set before the workflow runs, because every step reaches callbacks and messages
         ' through it.
         package.StateController = Me
+        ' A package read back from storage has no queue manager yet: it is built from the package's
+        ' current queue, as a new submission's is when it is saved.
+        If package.QueueManager Is Nothing Then Repository.Workflows.InitializeQueueManagerForPackage(package)
         ' The steps come from the workflow defined for the package's current queue. Each call
         ' replaces the previous manager.
         _manager = New Utilities.Workflow.WorkflowManager(Of IRequestPackage)(package,

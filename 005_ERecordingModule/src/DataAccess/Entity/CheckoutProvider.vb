@@ -89,9 +89,11 @@ Friend Class CheckoutProvider
         Dim record As Checkout
 
         Using context = Repository.GetContext()
-            ' Only the first row matching the package id and item type 7 is read.
+            ' Only the latest checkout of the package (item type 7) is read; an expired one of
+            ' another user stays behind it.
             Dim query = From states In context.Checkouts
                         Where states.ItemID = request.ePackageId And states.ItemType = 7
+                        Order By states.Expiration Descending
                         Select states
 
             record = query.FirstOrDefault()

@@ -1,0 +1,197 @@
+Imports ERecordingModule
+Imports ERecordingModule.Domain
+Imports ERecordingModule.TypeDefinition
+Imports PRIA_Conversion
+Imports PRIA_Conversion.Version2
+Imports Utilities.Extensions
+Imports Xunit
+
+''' <summary>
+''' 005 as the county workstation calls it: queues and their workflows, resets, checkouts, queue
+''' lists and taxes, on the SQL Server stand-in.
+''' </summary>
+Public Class CountyWorkstationTests
+
+    Private Shared ReadOnly Clerk As New DocuProUser("clerk", 501, "Clerk Five", "Recording", 1, 4)
+
+    Public Sub New()
+        Database.Connect()
+        Manager.DocuProUser = Clerk
+    End Sub
+
+    Private Shared Function Unique(prefix As String) As String
+        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    Private Shared Function Insert(sql As String, ParamArray values() As Object) As Integer
+        Return CInt(Database.Execute(sql & "; SELECT SCOPE_IDENTITY()", values))
+    End Function
+
+    ''' <summary>
+    ''' An instrument whose schema has a review queue (steps given) and a final queue, and a package
+    ''' of that instrument submitted and saved; returns the queues and the package as the workstation
+    ''' reads it back.
+    ''' </summary>
+    Private Shared Function QueuedPackage(reviewSteps As String(), finalSteps As String(), ByRef review As Integer, ByRef final As Integer, Optional vendorCode As String = Nothing) As IRequestPackage
+        Dim code = If(vendorCode, Unique("V"))
+        If vendorCode Is Nothing Then Packages.AddVendor(code, code & "-user", "pw")
+        Dim instrument = Unique("D")
+        Dim schema = Insert("INSERT INTO WorkflowSchemas (Name) VALUES (@p0)", instrument)
+        Database.Execute("INSERT INTO Instruments (Code, Name, eRecord, Active, eRecordingSchemaID) VALUES (@p0, 'Deed', 1, 1, @p1)", instrument, schema)
+        review = Insert("INSERT INTO WorkflowTasks (TaskName, ReportSort, [Group], Type) VALUES ('Review', 1, 1, 2)")
+        final = Insert("INSERT INTO WorkflowTasks (TaskName, ReportSort, [Group], Type) VALUES ('Final', 99, 2, 2)")
+        For Each queue In {review, final}
+            Database.Execute("INSERT INTO WorkflowSchemaTasks (SchemaID, TaskID) VALUES (@p0, @p1)", schema, queue)
+            Dim steps = If(queue = review, reviewSteps, finalSteps)
+            For index = 0 To steps.Length - 1
+                Dim stepId = Insert("INSERT INTO WorkflowSteps (Name, Instance, Active, Sort) VALUES (@p0, @p1, 1, @p2)", steps(index), "ERecordingModule.Workflow." & steps(index), index + 1)
+                Database.Execute("INSERT INTO WorkflowTaskSteps (WorkflowTaskID, WorkflowStepID) VALUES (@p0, @p1)", queue, stepId)
+            Next
+        Next
+
+        Dim number = Unique("PKG")
+        Dim xml = PriaRequests.Request(number, code, instrument)
+        Dim submitted As IRequestPackage = New ERequestPackage(Date.Now) With {.Status = New Status With {.Description = StatusType.Received}, .OriginalXmlRequest = xml}
+        Call New RequestGroupFilter(submitted, xml.ToQueryable()).Process()
+        Repository.Packages.SaveNewlySubmittedPackage(submitted)
+
+        Dim stored = Repository.Packages.RetrievePackage(number, code)
+        Call New ConversionController().Rehydrate(stored)
+        Return stored
+    End Function
+
+    <Fact>
+    Public Sub APackageGoesThroughItsQueuesWorkflows()
+        Dim review, final As Integer
+        Dim package = QueuedPackage({"CreateReceipt", "ChargePublicTrustTax", "CheckAnnotations", "MovePackage", "CloseTab"}, {"RejectPackage", "ChangeStatus"}, review, final)
+        Assert.Equal(review, package.CurrentQueueId)
+        Utilities.Repository.Options.ChangeOptionsValue("4", "erecording_cash_drawer")
+        Utilities.Repository.Options.ChangeOptionsValue("3", "erecording_department")
+
+        Dim receipts As New List(Of Workflow.ReceiptEventArgs), sent As New List(Of StatusType), closed = 0
+        Dim controller As New ERecordingStateController()
+        controller.CreateReceiptCallback = Function(e)
+                                               receipts.Add(e)
+                                               Return True
+                                           End Function
+        controller.SendStatusCallback = Sub(e) sent.Add(e.Item.Status.Description)
+        controller.CloseTabCallback = Sub() closed += 1
+
+        Assert.Equal(Utilities.Workflow.StepStatus.Completed, controller.Process(package))
+        Assert.Equal(3, receipts.Single().Department)
+        Assert.Equal(4, receipts.Single().CashDrawer)
+        Assert.Equal(final, package.CurrentQueueId)
+        Assert.Equal(1, closed)
+        Assert.Equal(StatusType.Received, sent.Single())
+        Assert.Contains(Repository.History.GetHistoricalRecord(package), Function(h) h.Details.Contains("moved from the Review to the Final queue by Clerk Five"))
+        Repository.Packages.SavePackage(package)
+        Assert.Equal(final, CInt(Database.Execute("SELECT WorkflowTaskID FROM ePackage WHERE ePackageID = @p0", package.ePackageId)))
+
+        ' In the final queue a package without errors is accepted and leaves the queues.
+        Assert.Equal(Utilities.Workflow.StepStatus.Completed, controller.Process(package))
+        Assert.Equal(StatusType.Accepted, package.Status.Description)
+        Assert.Null(package.CurrentQueueId)
+        Assert.Equal(StatusType.Accepted, sent.Last())
+    End Sub
+
+    <Fact>
+    Public Sub APackageWithErrorsIsRejectedInItsQueue()
+        Dim review, final As Integer
+        Dim package = QueuedPackage({"RejectPackage", "ChangeStatus"}, {"CloseTab"}, review, final)
+        package.Status.Errors.Add(New RecordingError With {.Message = "Illegible page", .IsRejection = True})
+        Dim sent As New List(Of StatusType)
+        Dim controller As New ERecordingStateController() With {.SendStatusCallback = Sub(e) sent.Add(e.Item.Status.Description)}
+
+        controller.Process(package)
+
+        Assert.Equal(StatusType.Rejected, package.Status.Description)
+        Assert.Null(package.CurrentQueueId)
+        Assert.All(sent, Sub(s) Assert.Equal(StatusType.Rejected, s))
+    End Sub
+
+    <Fact>
+    Public Sub APackageIsResetToItsFirstQueue()
+        Dim review, final As Integer
+        Dim package = QueuedPackage({"MovePackage"}, {"CloseTab"}, review, final)
+        Utilities.Repository.Options.ChangeOptionsValue("[consideration] * 0.002", "erecording_deed_tax_formula")
+        Dim controller As New ERecordingStateController()
+        controller.Process(package)
+        Repository.Packages.SavePackage(package)
+
+        Dim reset = controller.Reset(package, New ConversionController())
+
+        Assert.Equal(review, reset)
+        Assert.Equal(review, CInt(Database.Execute("SELECT WorkflowTaskID FROM ePackage WHERE ePackageID = @p0", package.ePackageId)))
+        ' The images are read again from the package and kept with their content.
+        Dim primary = Repository.Images.RetrievePackageImages(package.ePackageId).First(Function(i) i.DocumentType = EmbeddedDocumentType.Primary AndAlso i.Image IsNot Nothing)
+        Assert.Equal(Packages.EncodedPage(), Convert.ToBase64String(primary.Image))
+        Assert.Equal(300D, CDec(Database.Execute("SELECT DeedTax FROM ePackageDocumentTaxes WHERE ePackageID = @p0", package.ePackageId)))
+        Assert.Contains(Repository.History.GetHistoricalRecord(package), Function(h) h.StatusType = StatusType.Reset)
+    End Sub
+
+    <Fact>
+    Public Sub ACheckedOutPackageIsHeldUntilItExpiresOrIsCheckedIn()
+        Dim review, final As Integer
+        Dim package = QueuedPackage({"CloseTab"}, {"CloseTab"}, review, final)
+        Database.Execute("INSERT INTO Users (UserID, UserName, FullName, CashDrawerID) VALUES (501, 'clerk', 'Clerk Five', 4)")
+        Database.Execute("INSERT INTO Users (UserID, UserName, FullName, CashDrawerID) VALUES (502, 'other', 'Other Clerk', 4)")
+
+        Repository.Checkouts.CheckOut(package)
+        Dim state = Repository.Checkouts.GetCheckOutInformation(Of IRequestPackage)(package)
+        Assert.Equal("Clerk Five", state.User.FullName)
+        Assert.Equal(Environment.MachineName, state.Workstation)
+
+        ' Another clerk cannot take it.
+        Manager.DocuProUser = New DocuProUser("other", 502, "Other Clerk", "Recording", 1, 4)
+        Assert.False(Repository.Checkouts.CanAccess(package))
+        Dim refused = Assert.Throws(Of InvalidOperationException)(Sub() Repository.Checkouts.CheckOut(package))
+        Assert.Contains("Clerk Five", refused.Message)
+
+        ' Once the checkout has expired, it is free again.
+        Database.Execute("UPDATE Checkouts SET Expiration = @p0 WHERE ItemID = @p1", Date.Now.AddHours(-1), package.ePackageId)
+        Assert.True(Repository.Checkouts.CanAccess(package))
+        Repository.Checkouts.CheckOut(package)
+        Assert.Equal("Other Clerk", Repository.Checkouts.GetCheckOutInformation(Of IRequestPackage)(package).User.FullName)
+
+        Repository.Checkouts.CheckIn(package)
+        Assert.Null(Repository.Checkouts.GetCheckOutInformation(Of IRequestPackage)(package))
+        Manager.DocuProUser = Clerk
+    End Sub
+
+    <Fact>
+    Public Sub AQueueListsItsPendingPackagesForItsClerks()
+        Dim review, final As Integer
+        Dim package = QueuedPackage({"CloseTab"}, {"CloseTab"}, review, final)
+        Dim pending = Repository.Packages.RetrievePendingPackageCount(Clerk.UserID)
+        Database.Execute("INSERT INTO UserWorkflowTasks (UserID, TaskID, DefaultView) VALUES (@p0, @p1, 1)", Clerk.UserID, review)
+
+        Assert.True(Repository.Workflows.IsUserAuthorizedForQueue(review, Clerk.UserID))
+        Assert.False(Repository.Workflows.IsUserAuthorizedForQueue(final, Clerk.UserID))
+        Dim filter As New Domain.PackageFilter With {.Pending = True, .QueueId = review, .User = Clerk}
+        Dim listed = Repository.Packages.GetPackagesForQueue(filter)
+        Assert.Equal(package.ePackageId, listed.Single().ePackageId)
+        Assert.Empty(Repository.Packages.GetPackagesForQueue(New Domain.PackageFilter With {.Pending = True, .QueueId = final, .User = Clerk}))
+        Assert.Equal(pending + 1, Repository.Packages.RetrievePendingPackageCount(Clerk.UserID))
+        Assert.True(Repository.Packages.UserHasUncheckedPackages(Clerk.UserID))
+    End Sub
+
+    <Fact>
+    Public Sub DocumentTaxesAreCalculatedFromTheFormulasAndKept()
+        Dim review, final As Integer
+        Dim package = QueuedPackage({"CloseTab"}, {"CloseTab"}, review, final)
+        Dim document = package.Package.Documents.Single()
+        Utilities.Repository.Options.ChangeOptionsValue("[consideration] * 0.002", "erecording_deed_tax_formula")
+        Utilities.Repository.Options.ChangeOptionsValue("", "erecording_mortgage_tax_formula")
+        document.Taxes = New DocumentTaxes()
+
+        Repository.Taxes.CalculateTaxes(document)
+        Assert.Equal(300D, document.Taxes.DeedTax.Value)
+        Assert.Null(document.Taxes.MortgageTax)
+        Repository.Taxes.InsertTaxes(document, package.ePackageId)
+
+        document.Taxes = New DocumentTaxes()
+        Repository.Taxes.RetrieveTaxes(document, package.ePackageId)
+        Assert.Equal(300D, document.Taxes.DeedTax.Value)
+    End Sub
+
+End Class
