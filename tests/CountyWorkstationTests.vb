@@ -2,8 +2,6 @@ Imports ERecordingModule
 Imports ERecordingModule.Domain
 Imports ERecordingModule.TypeDefinition
 Imports PRIA_Conversion
-Imports PRIA_Conversion.Version2
-Imports Utilities.Extensions
 Imports Xunit
 
 ''' <summary>
@@ -50,10 +48,7 @@ Public Class CountyWorkstationTests
         Next
 
         Dim number = Unique("PKG")
-        Dim xml = PriaRequests.Request(number, code, instrument)
-        Dim submitted As IRequestPackage = New ERequestPackage(Date.Now) With {.Status = New Status With {.Description = StatusType.Received}, .OriginalXmlRequest = xml}
-        Call New RequestGroupFilter(submitted, xml.ToQueryable()).Process()
-        Repository.Packages.SaveNewlySubmittedPackage(submitted)
+        PriaRequests.Submit(number, code, instrument)
 
         Dim stored = Repository.Packages.RetrievePackage(number, code)
         Call New ConversionController().Rehydrate(stored)

@@ -81,4 +81,13 @@ Public Module PriaRequests
                </REQUEST_GROUP>.ToString()
     End Function
 
+    ''' <summary>A request read by the filters and saved, as a new submission is; returns the saved request.</summary>
+    Public Function Submit(number As String, vendorCode As String, instrumentCode As String) As IRequestPackage
+        Dim xml = Request(number, vendorCode, instrumentCode)
+        Dim submitted As IRequestPackage = New ERequestPackage(Date.Now) With {.Status = New Status With {.Description = StatusType.Received}, .OriginalXmlRequest = xml}
+        Call New PRIA_Conversion.Version2.RequestGroupFilter(submitted, Utilities.Extensions.XMLExtensions.ToQueryable(xml)).Process()
+        Repository.Packages.SaveNewlySubmittedPackage(submitted)
+        Return submitted
+    End Function
+
 End Module

@@ -16,7 +16,7 @@ Namespace DataAccess.Entity
                               Join tasks In context.WorkflowTaskActionItems
                                   On actionItem.ID Equals tasks.ActionItemID
                               Where tasks.TaskID = queueId
-                              Select actionItem).OrderBy(Function(actionItem) actionItem.Sort).OrderBy(Function(action) action.Type)
+                              Select actionItem).OrderBy(Function(action) action.Type).ThenBy(Function(actionItem) actionItem.Sort)
 
 
                 For Each actionItem In result
