@@ -95,6 +95,11 @@ Public Class ERecordingPluginTests
     Public Sub ThePluginRunsInTheHost()
         Assert.True(_fixture.Plugin.IsRunning())
         Assert.Contains(_fixture.Plugin, _fixture.Host.Plugins)
+        Assert.True(_fixture.Host.StopPlugin(_fixture.Plugin))
+        Assert.False(_fixture.Plugin.IsRunning())
+        Assert.ThrowsAny(Of Exception)(Sub() _fixture.Service().GetDocumentTypes("nobody", "pw"))
+        Assert.True(_fixture.Host.StartPlugin(_fixture.Plugin))
+        Assert.True(_fixture.Plugin.IsRunning())
         Assert.Empty(_fixture.Plugin.CustomProperties)
         Assert.Equal("127.0.0.1", Utilities.Repository.Options.GetValueFromOptions("erecording_server_address"))
     End Sub
