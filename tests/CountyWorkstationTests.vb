@@ -118,8 +118,9 @@ Public Class CountyWorkstationTests
         Assert.Equal(review, reset)
         Assert.Equal(review, CInt(Database.Execute("SELECT WorkflowTaskID FROM ePackage WHERE ePackageID = @p0", package.ePackageId)))
         ' The images are read again from the package and kept with their content.
-        Dim primary = Repository.Images.RetrievePackageImages(package.ePackageId).First(Function(i) i.DocumentType = EmbeddedDocumentType.Primary AndAlso i.Image IsNot Nothing)
-        Assert.Equal(Packages.EncodedPage(), Convert.ToBase64String(primary.Image))
+        Dim primaries = Repository.Images.RetrievePackageImages(package.ePackageId).Where(Function(i) i.DocumentType = EmbeddedDocumentType.Primary).ToList()
+        Assert.NotEmpty(primaries)
+        Assert.All(primaries, Sub(i) Assert.Equal(Packages.EncodedPage(), Convert.ToBase64String(i.Image)))
         Assert.Equal(300D, CDec(Database.Execute("SELECT DeedTax FROM ePackageDocumentTaxes WHERE ePackageID = @p0", package.ePackageId)))
         Assert.Contains(Repository.History.GetHistoricalRecord(package), Function(h) h.StatusType = StatusType.Reset)
     End Sub

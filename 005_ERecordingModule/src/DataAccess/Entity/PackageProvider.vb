@@ -210,7 +210,7 @@ Namespace DataAccess.Entity
               ' saved again.
               primaryDocImage.Id = Nothing
               Dim primaryImage As Domain.EmbeddedDocument = primaryDocImage
-              primaryImage.Image = primaryImage.EncodedFile.AsArray()
+              primaryImage.Image = primaryImage.Image
               primaryImage.ePackageId = package.ePackageId
               primaryImage.DocumentSequence = primaryImage.DocumentSequence
               Repository.Images.SaveImage(primaryImage)
