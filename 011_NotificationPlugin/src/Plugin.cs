@@ -33,14 +33,9 @@ namespace NotificationPlugin
 
         public void StartPlugin()
         {
-            object serverName = null, databaseName = null;
-            GetProperty?.Invoke("ServerName", ref serverName);
-            GetProperty?.Invoke("DatabaseName", ref databaseName);
-            ERecordingModule.Repository.CreateConnectionString(Convert.ToString(serverName), Convert.ToString(databaseName));
+            Connect();
 
             var values = AKeys<NotificationServiceValues>.Instance;
-            Globals.DatabaseServer = Convert.ToString(serverName);
-            Globals.DatabaseName = Convert.ToString(databaseName);
             Globals.NotificationAddress = values.ServiceAddress;
             Globals.HeartbeatInterval = values.DefaultHeartbeatInterval;
 
@@ -78,12 +73,7 @@ namespace NotificationPlugin
 
         public void GlobalSettingsChanged()
         {
-            object serverName = null, databaseName = null;
-            GetProperty?.Invoke("ServerName", ref serverName);
-            GetProperty?.Invoke("DatabaseName", ref databaseName);
-            ERecordingModule.Repository.CreateConnectionString(Convert.ToString(serverName), Convert.ToString(databaseName));
-            Globals.DatabaseServer = Convert.ToString(serverName);
-            Globals.DatabaseName = Convert.ToString(databaseName);
+            Connect();
         }
 
         /// <summary>
@@ -97,6 +87,20 @@ namespace NotificationPlugin
         public string PerformCustomAction(string actionName)
         {
             return string.Format("The notification plugin has no action {0}.", actionName);
+        }
+
+        /// <summary>
+        /// Connects to the database that the host's global settings ServerName and DatabaseName
+        /// name, and notes it for error reports.
+        /// </summary>
+        private void Connect()
+        {
+            object serverName = null, databaseName = null;
+            GetProperty?.Invoke("ServerName", ref serverName);
+            GetProperty?.Invoke("DatabaseName", ref databaseName);
+            ERecordingModule.Repository.CreateConnectionString(Convert.ToString(serverName), Convert.ToString(databaseName));
+            Globals.DatabaseServer = Convert.ToString(serverName);
+            Globals.DatabaseName = Convert.ToString(databaseName);
         }
 
         private void Broadcast(string notification)
