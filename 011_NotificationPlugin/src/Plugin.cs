@@ -64,6 +64,8 @@ namespace NotificationPlugin
             }
             _heartbeat = null;
             _host = null;
+            // A heartbeat already under way when the plugin stops broadcasts nothing.
+            _service = null;
         }
 
         public bool IsRunning()
