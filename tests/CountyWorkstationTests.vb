@@ -17,10 +17,6 @@ Public Class CountyWorkstationTests
         Manager.DocuProUser = Clerk
     End Sub
 
-    Private Shared Function Unique(prefix As String) As String
-        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
     Private Shared Function Insert(sql As String, ParamArray values() As Object) As Integer
         Return CInt(Database.Execute(sql & "; SELECT SCOPE_IDENTITY()", values))
     End Function

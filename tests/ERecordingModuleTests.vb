@@ -13,10 +13,6 @@ Public Class ERecordingModuleTests
         Database.Connect()
     End Sub
 
-    Private Shared Function Unique(prefix As String) As String
-        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
     <Fact>
     Public Sub TheServerConnectionReachesBothLayers()
         Assert.Contains(Database.ServerName, Repository.ConnectionInfo)

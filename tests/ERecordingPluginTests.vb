@@ -87,10 +87,6 @@ Public Class ERecordingPluginTests
         _fixture = fixture
     End Sub
 
-    Private Shared Function Unique(prefix As String) As String
-        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
     <Fact>
     Public Sub ThePluginRunsInTheHost()
         Assert.True(_fixture.Plugin.IsRunning())

@@ -14,10 +14,6 @@ Public Class FilingTests
         Manager.DocuProUser = New DocuProUser("clerk", 501, "Clerk Five", "Recording", 1, 4)
     End Sub
 
-    Private Shared Function Unique(prefix As String) As String
-        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
     Private Shared Function Submitted(ByRef code As String) As IRequestPackage
         code = Unique("V")
         Packages.AddVendor(code, code & "-user", "pw")

@@ -36,7 +36,7 @@ Public Class ImagingTests
 
     <Fact>
     Public Sub PageFilesAreMergedIntoOneMultiPageTiff()
-        Dim book = "book" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim book = Unique("book")
         WritePage(book, "p1.tif", 30)
         WritePage(book, "p2.tif", 40)
         Dim keys = AKeys(Of ResourceKeys).Instance

@@ -67,11 +67,11 @@ Public Class NotificationPluginTests
     Public Sub ASubmittedPackageReachesTheNotificationClientsThroughTheHost()
         Dim received As New List(Of String)
         _fixture.Listen(Address, "net.tcp://county-server/", received)
-        Dim code = "V" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim code = Unique("V")
         Packages.AddVendor(code, code & "-user", "pw")
-        Dim instrument = "D" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim instrument = Unique("D")
         Packages.AddInstrument(instrument, "Deed")
-        Dim number = "PKG" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim number = Unique("PKG")
 
         _fixture.Service().SubmitPackage(PriaRequests.Request(number, code, instrument), code & "-user", "pw")
 

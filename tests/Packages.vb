@@ -8,6 +8,11 @@ Imports ERecordingModule.TypeDefinition
 ''' </summary>
 Public Module Packages
 
+    ''' <summary>A name no other test uses: the prefix and eight hex digits.</summary>
+    Public Function Unique(prefix As String) As String
+        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
     ''' <summary>A vendor added through the program's own vendor store; returns its id.</summary>
     Public Function AddVendor(code As String, username As String, password As String) As Integer
         Return Repository.Vendors.AddVendor(New Vendor With {.Name = "Vendor " & code, .Code = code, .CustomerId = 7,

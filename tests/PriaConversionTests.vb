@@ -15,10 +15,6 @@ Public Class PriaConversionTests
         Database.Connect()
     End Sub
 
-    Private Shared Function Unique(prefix As String) As String
-        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
     ''' <summary>A request read by the filters, as a new submission is.</summary>
     Private Shared Function Parse(xml As String) As IRequestPackage
         Dim request As IRequestPackage = New ERequestPackage(Date.Now) With {.Status = New Status With {.Description = StatusType.Received}, .OriginalXmlRequest = xml}
