@@ -88,11 +88,16 @@ Public Module PriaRequests
 
     ''' <summary>A request read by the filters and saved, as a new submission is; returns the saved request.</summary>
     Public Function Submit(number As String, vendorCode As String, instrumentCode As String) As IRequestPackage
-        Dim xml = Request(number, vendorCode, instrumentCode)
-        Dim submitted As IRequestPackage = New ERequestPackage(Date.Now) With {.Status = New Status With {.Description = StatusType.Received}, .OriginalXmlRequest = xml}
-        Call New PRIA_Conversion.Version2.RequestGroupFilter(submitted, Utilities.Extensions.XMLExtensions.ToQueryable(xml)).Process()
+        Dim submitted = Read(Request(number, vendorCode, instrumentCode))
         Repository.Packages.SaveNewlySubmittedPackage(submitted)
         Return submitted
+    End Function
+
+    ''' <summary>A request read by the filters, as a new submission is.</summary>
+    Public Function Read(xml As String) As IRequestPackage
+        Dim request As IRequestPackage = New ERequestPackage(Date.Now) With {.Status = New Status With {.Description = StatusType.Received}, .OriginalXmlRequest = xml}
+        Call New PRIA_Conversion.Version2.RequestGroupFilter(request, Utilities.Extensions.XMLExtensions.ToQueryable(xml)).Process()
+        Return request
     End Function
 
 End Module

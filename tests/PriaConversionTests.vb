@@ -3,7 +3,6 @@ Imports ERecordingModule.Domain
 Imports ERecordingModule.TypeDefinition
 Imports PRIA_Conversion
 Imports PRIA_Conversion.Version2
-Imports Utilities.Extensions
 Imports Xunit
 
 ''' <summary>
@@ -14,13 +13,6 @@ Public Class PriaConversionTests
     Public Sub New()
         Database.Connect()
     End Sub
-
-    ''' <summary>A request read by the filters, as a new submission is.</summary>
-    Private Shared Function Parse(xml As String) As IRequestPackage
-        Dim request As IRequestPackage = New ERequestPackage(Date.Now) With {.Status = New Status With {.Description = StatusType.Received}, .OriginalXmlRequest = xml}
-        Call New RequestGroupFilter(request, xml.ToQueryable()).Process()
-        Return request
-    End Function
 
     Private Shared Function Respond(type As ResponseType, request As IRequestPackage) As XElement
         Return New ResponseGroupBuilder(New EResponsePackage With {.ResponseType = type}, request).Build()
@@ -33,7 +25,7 @@ Public Class PriaConversionTests
         Dim instrument = Unique("D")
         Packages.AddInstrument(instrument, "Deed")
 
-        Dim request = Parse(PriaRequests.Request("PKG1", code, instrument))
+        Dim request = PriaRequests.Read(PriaRequests.Request("PKG1", code, instrument))
 
         Assert.Empty(request.Status.Errors)
         Assert.Equal(StatusType.Received, request.Status.Description)
@@ -59,9 +51,9 @@ Public Class PriaConversionTests
         Dim instrument = Unique("D")
         Packages.AddInstrument(instrument, "Deed")
 
-        Dim noDocument = Parse(PriaRequests.Request("PKG2", code, instrument, withDocument:=False))
-        Dim unknownType = Parse(PriaRequests.Request("PKG3", code, "NO-SUCH-TYPE"))
-        Dim noFile = Parse(PriaRequests.Request("PKG4", code, instrument, withFile:=False))
+        Dim noDocument = PriaRequests.Read(PriaRequests.Request("PKG2", code, instrument, withDocument:=False))
+        Dim unknownType = PriaRequests.Read(PriaRequests.Request("PKG3", code, "NO-SUCH-TYPE"))
+        Dim noFile = PriaRequests.Read(PriaRequests.Request("PKG4", code, instrument, withFile:=False))
 
         For Each incomplete In {noDocument, unknownType, noFile}
             Assert.Equal(StatusType.Error, incomplete.Status.Description)
@@ -82,7 +74,7 @@ Public Class PriaConversionTests
         Packages.AddVendor(code, code & "-user", "pw")
         Dim instrument = Unique("D")
         Packages.AddInstrument(instrument, "Warranty Deed")
-        Dim request = Parse(PriaRequests.Request(Unique("PKG"), code, instrument))
+        Dim request = PriaRequests.Read(PriaRequests.Request(Unique("PKG"), code, instrument))
 
         Dim initial = Respond(ResponseType.InitialDocumentStatus, request)
         Assert.Equal("RESPONSE_GROUP", initial.Name.LocalName)
@@ -101,8 +93,7 @@ Public Class PriaConversionTests
         Dim vendorId = Packages.AddVendor(code, code & "-user", "pw")
         Dim instrument = Unique("D")
         Packages.AddInstrument(instrument, "Deed")
-        Dim submitted = Parse(PriaRequests.Request(Unique("PKG"), code, instrument))
-        Repository.Packages.SaveNewlySubmittedPackage(submitted)
+        Dim submitted = PriaRequests.Submit(Unique("PKG"), code, instrument)
         Dim reasonId = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = "Legal description is missing"})
         submitted.Status = New Status With {.Description = StatusType.Rejected}
         submitted.Status.Errors.Add(New RecordingError With {.RejectionReasonId = reasonId, .Message = "Legal description is missing", .IsRejection = True})
@@ -131,8 +122,7 @@ Public Class PriaConversionTests
         Packages.AddVendor(code, code & "-user", "pw")
         Dim instrument = Unique("D")
         Packages.AddInstrument(instrument, "Deed")
-        Dim submitted = Parse(PriaRequests.Request(Unique("PKG"), code, instrument))
-        Repository.Packages.SaveNewlySubmittedPackage(submitted)
+        Dim submitted = PriaRequests.Submit(Unique("PKG"), code, instrument)
         ' The county records the document: its number, pages, book and page, and its fees.
         Dim docId = CInt(Database.Execute("INSERT INTO Documents (DocNumber, Pages, ReceiptID, RecordDateTime) VALUES (@p0, 2, 0, @p1); SELECT SCOPE_IDENTITY()", "2026-000123", New Date(2026, 12, 2, 9, 30, 0)))
         Database.Execute("INSERT INTO ePackageDocuments (ePackageID, DocID, DocumentSequence) VALUES (@p0, @p1, 1)", submitted.ePackageId, docId)
