@@ -113,10 +113,10 @@ Public Class CountyWorkstationTests
 
         Assert.Equal(review, reset)
         Assert.Equal(review, CInt(Database.Execute("SELECT WorkflowTaskID FROM ePackage WHERE ePackageID = @p0", package.ePackageId)))
-        ' The images are read again from the package and kept with their content.
-        Dim primaries = Repository.Images.RetrievePackageImages(package.ePackageId).Where(Function(i) i.DocumentType = EmbeddedDocumentType.Primary).ToList()
-        Assert.NotEmpty(primaries)
-        Assert.All(primaries, Sub(i) Assert.Equal(Packages.EncodedPage(), Convert.ToBase64String(i.Image)))
+        ' The images are read again from the package and each is stored once, with its type and content.
+        Dim images = Repository.Images.RetrievePackageImages(package.ePackageId).OrderBy(Function(i) i.DocumentType).ToList()
+        Assert.Equal("Primary Secondary", String.Join(" ", images.Select(Function(i) i.DocumentType)))
+        Assert.All(images, Sub(i) Assert.Equal(Packages.EncodedPage(), Convert.ToBase64String(i.Image)))
         Assert.Equal(300D, CDec(Database.Execute("SELECT DeedTax FROM ePackageDocumentTaxes WHERE ePackageID = @p0", package.ePackageId)))
         Assert.Contains(Repository.History.GetHistoricalRecord(package), Function(h) h.StatusType = StatusType.Reset)
     End Sub

@@ -106,6 +106,9 @@ Public Class ERecordingPluginTests
         Packages.AddVendor(code, code & "-user", "pw")
         Dim instrument = Unique("D")
         Packages.AddInstrument(instrument, "Deed")
+        Dim fees = CInt(Database.Execute("INSERT INTO FeeStructures (Name, Active) VALUES (@p0, 1); SELECT SCOPE_IDENTITY()", instrument))
+        Database.Execute("UPDATE Instruments SET FeeStructureID = @p0 WHERE Code = @p1", fees, instrument)
+        Database.Execute("INSERT INTO FeeItems (FeeStructureID, Name, Formula, Active) VALUES (@p0, @p1, @p2, 1)", fees, "Public Trust Tax", "2.75 * 2")
         Dim number = Unique("PKG")
         Dim received As New List(Of String)
         _fixture.Listen(AKeys(Of ReceptionServiceValues).Instance.ServiceAddress, "net.tcp://test-server/", received)
@@ -114,6 +117,8 @@ Public Class ERecordingPluginTests
 
         Assert.Equal("Received", response.<STATUS>.@_Description)
         Assert.False(ERecordingModule.Repository.Packages.IsPackageNewSubmission(number, code))
+        ' The document has no deed or mortgage tax; its public trust tax is stored all the same.
+        Assert.Equal(5.5D, CDec(Database.Execute("SELECT t.PublicTrustTax FROM ePackageDocumentTaxes t JOIN ePackage p ON p.ePackageID = t.ePackageID WHERE p.PackageNumber = @p0", number)))
         Assert.True(Threading.SpinWait.SpinUntil(Function() received.Any(Function(n) n.Contains(number)), 10000))
         Assert.Contains(_fixture.HostMessages, Function(n) n.Contains(number))
     End Sub
@@ -127,10 +132,17 @@ Public Class ERecordingPluginTests
         Dim refused = XElement.Parse(service.SubmitPackage(PriaRequests.Request(Unique("PKG"), code), code & "-user", "wrong"))
         Dim invalid = XElement.Parse(service.SubmitPackage(PriaRequests.Request(Unique("PKG"), code, "NO-SUCH-TYPE"), code & "-user", "pw"))
         Dim malformed = XElement.Parse(service.SubmitPackage("<REQUEST_GROUP>", code & "-user", "pw"))
+        ' A package that names another vendor is refused and not stored.
+        Dim other = Unique("V"), number = Unique("PKG"), instrument = Unique("D")
+        Packages.AddVendor(other, other & "-user", "pw")
+        Packages.AddInstrument(instrument, "Deed")
+        Dim foreign = XElement.Parse(service.SubmitPackage(PriaRequests.Request(number, other, instrument), code & "-user", "pw"))
 
         Assert.Contains(refused...<RECORDING_ERROR>, Function(e) e.@_Description.Contains("credentials"))
         Assert.Contains(invalid...<RECORDING_ERROR>, Function(e) e.@_Description.Contains("NO-SUCH-TYPE"))
         Assert.Equal("Error", malformed.<STATUS>.@_Description)
+        Assert.Contains(foreign...<RECORDING_ERROR>, Function(e) e.@_Description.Contains("credentials"))
+        Assert.True(ERecordingModule.Repository.Packages.IsPackageNewSubmission(number, other))
     End Sub
 
     <Fact>

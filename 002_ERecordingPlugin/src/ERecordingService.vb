@@ -30,6 +30,10 @@ Public Class ERecordingService
             End If
 
             Call New RequestGroupFilter(request, PRIA_Package.ToQueryable()).Process()
+            ' A package is filed only under the vendor whose credentials came with it.
+            If request.SubmittingParty IsNot Nothing AndAlso request.SubmittingParty.Id <> Repository.Vendors.GetVendor(userName, password).Id Then
+                Return Respond(ResponseType.InitialDocumentStatus, Failed(request, "Vendor credentials are not correct."))
+            End If
             If request.Status.Errors.Count = 0 Then
                 Repository.Packages.SaveNewlySubmittedPackage(request)
                 _plugin.Notify(String.Format("Package {0} was received from {1}.", request.PackageNumber, request.SubmittingParty.UnparsedName), request.PackageNumber)

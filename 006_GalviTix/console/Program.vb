@@ -36,13 +36,22 @@ Module Program
                 Case "show"
                     Show()
                 Case "set"
+                    If words.Length < 2 Then
+                        Console.WriteLine("Usage: set <key> <value>")
+                        Continue Do
+                    End If
                     ' As the global bar and the plugin details do; running plugins take new global
                     ' settings at once.
                     Host.SetProperty(words(1), If(words.Length > 2, words(2), String.Empty))
                     If Host.GlobalProperties().ContainsKey(words(1)) Then Host.NotifyOfGlobalPropertyChange()
                     Show()
                 Case "action"
-                    Console.WriteLine(Plugins(CInt(words(1)) - 1).Value.PerformCustomAction(If(words.Length > 2, words(2), String.Empty)))
+                    Dim number As Integer
+                    If words.Length < 2 OrElse Not Integer.TryParse(words(1), number) OrElse number < 1 OrElse number > Plugins.Count Then
+                        Console.WriteLine("Usage: action <plugin number 1 to {0}> <action>", Plugins.Count)
+                        Continue Do
+                    End If
+                    Console.WriteLine(Plugins(number - 1).Value.PerformCustomAction(If(words.Length > 2, words(2), String.Empty)))
                 Case Else
                     Console.WriteLine("Unknown command: {0}", words(0))
             End Select

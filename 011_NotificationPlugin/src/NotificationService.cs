@@ -25,7 +25,7 @@ namespace NotificationPlugin
             {
                 _callbacks[address.Uri] = callback;
                 var clients = PrireVia.Repository.Clients.GetAllClients().Where(c => c.EndpointAddress.Uri != address.Uri).ToList();
-                clients.Add(new NotificationClient { EndpointAddress = address, MachineName = Environment.MachineName });
+                clients.Add(new NotificationClient { EndpointAddress = address, MachineName = address.Uri.Host });
                 PrireVia.Repository.Clients.StoreAllClients(clients);
                 Globals.CurrentNumberOfClients = clients.Count.ToString();
             }

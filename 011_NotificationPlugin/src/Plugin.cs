@@ -50,7 +50,7 @@ namespace NotificationPlugin
 
             // The interval is in minutes.
             _heartbeat = new NotificationHeartbeat(TimeSpan.FromMinutes(double.Parse(values.DefaultHeartbeatInterval, System.Globalization.CultureInfo.InvariantCulture)));
-            _heartbeat.HeartbeatReady += (sender, e) => Broadcast(new BroadcastFactory().CreateXmlNotification(_heartbeat.DefaultMessage).ToString());
+            _heartbeat.HeartbeatReady += (sender, e) => Broadcast(new BroadcastFactory().CreateXmlNotification(((NotificationHeartbeat)sender).DefaultMessage).ToString());
             _heartbeat.BeginInterval();
         }
 
@@ -109,7 +109,7 @@ namespace NotificationPlugin
         {
             try
             {
-                if (_service != null) _service.Broadcast(notification);
+                _service?.Broadcast(notification);
             }
             catch (Exception ex)
             {

@@ -10,7 +10,7 @@ Public Class DatabaseFolder
     Public Sub New(schema As String, folder As String)
         _schema = schema
         _folder = folder
-        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        ' Database files already in the folder are kept, as a database server keeps its data.
         Directory.CreateDirectory(folder)
     End Sub
 

@@ -198,7 +198,11 @@ Namespace DataAccess.Entity
         ' The flag is cleared before Rehydrate is called. FindDocuments then reads the documents
         ' that call produces.
         package.IsRehydrated = False
+        ' With ePackageId 0 the converter reads the images from the XML alone and stores none, so
+        ' each image is saved once below.
+        package.ePackageId = 0
         packageConverter.Rehydrate(package)
+        package.ePackageId = dbPackage.ePackageID
         documents = package.FindDocuments().ToList()
 
         For Each doc In documents

@@ -35,14 +35,20 @@ Namespace DataAccess.Entity
         End Function
 
         ''' <summary>
-        ''' Puts the document's public trust tax on its taxes and on its stored tax row, if it has
-        ''' one.
+        ''' Puts the document's public trust tax on its taxes and on its stored tax row, which is
+        ''' made when the document has none.
         ''' </summary>
         Public Sub ChargePublicTrustTax(document As IERecordDocument, ePackageID As Integer)
             Dim amount = document.PublicTrustTaxAmount
             If amount = 0D Then Return
             document.Taxes.PublicTrustTax = amount
-            _provider.UpdateTaxes(document, ePackageID)
+            Using context = Repository.GetContext()
+                If context.ePackageDocumentTaxes.FirstOrDefault(Function(t) t.ePackageID = ePackageID AndAlso t.DocSequence = document.Sequence) IsNot Nothing Then
+                    _provider.UpdateTaxes(document, ePackageID)
+                Else
+                    _provider.InsertTaxes(document, ePackageID)
+                End If
+            End Using
         End Sub
 
         ''' <summary>
