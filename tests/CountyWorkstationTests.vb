@@ -31,9 +31,9 @@ Public Class CountyWorkstationTests
         If vendorCode Is Nothing Then Packages.AddVendor(code, code & "-user", "pw")
         Dim instrument = Unique("D")
         Dim schema = Insert("INSERT INTO WorkflowSchemas (Name) VALUES (@p0)", instrument)
-        Database.Execute("INSERT INTO Instruments (Code, Name, eRecord, Active, eRecordingSchemaID) VALUES (@p0, 'Deed', 1, 1, @p1)", instrument, schema)
-        review = Insert("INSERT INTO WorkflowTasks (TaskName, ReportSort, [Group], Type) VALUES ('Review', 1, 1, 2)")
-        final = Insert("INSERT INTO WorkflowTasks (TaskName, ReportSort, [Group], Type) VALUES ('Final', 99, 2, 2)")
+        Database.Execute("INSERT INTO Instruments (Code, Name, eRecord, Active, eRecordingSchemaID) VALUES (@p0, @p1, @p2, @p3, @p4)", instrument, "Deed", True, True, schema)
+        review = Insert("INSERT INTO WorkflowTasks (TaskName, ReportSort, [Group], Type) VALUES (@p0, @p1, @p2, @p3)", "Review", 1, 1, 2)
+        final = Insert("INSERT INTO WorkflowTasks (TaskName, ReportSort, [Group], Type) VALUES (@p0, @p1, @p2, @p3)", "Final", 99, 2, 2)
         For Each queue In {review, final}
             Database.Execute("INSERT INTO WorkflowSchemaTasks (SchemaID, TaskID) VALUES (@p0, @p1)", schema, queue)
             Dim steps = If(queue = review, reviewSteps, finalSteps)
@@ -125,8 +125,8 @@ Public Class CountyWorkstationTests
     Public Sub ACheckedOutPackageIsHeldUntilItExpiresOrIsCheckedIn()
         Dim review, final As Integer
         Dim package = QueuedPackage({"CloseTab"}, {"CloseTab"}, review, final)
-        Database.Execute("INSERT INTO Users (UserID, UserName, FullName, CashDrawerID) VALUES (501, 'clerk', 'Clerk Five', 4)")
-        Database.Execute("INSERT INTO Users (UserID, UserName, FullName, CashDrawerID) VALUES (502, 'other', 'Other Clerk', 4)")
+        Database.Execute("INSERT INTO Users (UserID, UserName, FullName, CashDrawerID) VALUES (@p0, @p1, @p2, @p3)", 501, "clerk", "Clerk Five", 4)
+        Database.Execute("INSERT INTO Users (UserID, UserName, FullName, CashDrawerID) VALUES (@p0, @p1, @p2, @p3)", 502, "other", "Other Clerk", 4)
 
         Repository.Checkouts.CheckOut(package)
         Dim state = Repository.Checkouts.GetCheckOutInformation(Of IRequestPackage)(package)

@@ -95,27 +95,4 @@ Public Class ERecordingModuleTests
         Assert.Equal(StatusType.Error, Repository.Packages.RetrievePackage("none", code).Status.Description)
     End Sub
 
-    <Fact>
-    Public Sub ARejectedPackageComesBackWithItsRejections()
-        Dim code = Unique("V")
-        Dim vendorId = Packages.AddVendor(code, code & "-user", "pw")
-        Dim instrument = Unique("D")
-        Packages.AddInstrument(instrument, "Deed")
-        Dim reason = Unique("Legal description is missing ")
-        Dim reasonId = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = reason})
-        Dim request = Packages.NewPackage(Unique("PKG"), vendorId, code, instrument)
-        Repository.Packages.SaveNewlySubmittedPackage(request)
-
-        request.Status = New Status With {.Description = StatusType.Rejected}
-        request.Status.Errors.Add(New RecordingError With {.RejectionReasonId = reasonId, .Message = reason, .IsRejection = True})
-        Repository.Rejections.SavePackageRejections(request, request.Status)
-        Database.Execute("UPDATE ePackage SET StatusID = 4 WHERE ePackageID = @p0", request.ePackageId)
-
-        Dim rejected = Repository.Packages.RetrieveRejected(request.PackageNumber, code)
-        Assert.Equal(StatusType.Rejected, rejected.Status.Description)
-        Assert.Contains(rejected.Status.Errors, Function(e) e.RejectionReasonId = reasonId)
-        Assert.Contains(Repository.Rejections.GetRejectionReasons(), Function(r) r.Message = reason)
-        Assert.Equal(StatusType.Rejected, Repository.Status.GetPackageStatus(request.ePackageId).Description)
-    End Sub
-
 End Class

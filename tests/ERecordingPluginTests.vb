@@ -106,9 +106,9 @@ Public Class ERecordingPluginTests
         Packages.AddVendor(code, code & "-user", "pw")
         Dim instrument = Unique("D")
         Packages.AddInstrument(instrument, "Deed")
-        Dim fees = CInt(Database.Execute("INSERT INTO FeeStructures (Name, Active) VALUES (@p0, 1); SELECT SCOPE_IDENTITY()", instrument))
+        Dim fees = CInt(Database.Execute("INSERT INTO FeeStructures (Name, Active) VALUES (@p0, @p1); SELECT SCOPE_IDENTITY()", instrument, True))
         Database.Execute("UPDATE Instruments SET FeeStructureID = @p0 WHERE Code = @p1", fees, instrument)
-        Database.Execute("INSERT INTO FeeItems (FeeStructureID, Name, Formula, Active) VALUES (@p0, @p1, @p2, 1)", fees, "Public Trust Tax", "2.75 * 2")
+        Database.Execute("INSERT INTO FeeItems (FeeStructureID, Name, Formula, Active) VALUES (@p0, @p1, @p2, @p3)", fees, "Public Trust Tax", "2.75 * 2", True)
         Dim number = Unique("PKG")
         Dim received As New List(Of String)
         _fixture.Listen(AKeys(Of ReceptionServiceValues).Instance.ServiceAddress, "net.tcp://test-server/", received)
@@ -116,6 +116,8 @@ Public Class ERecordingPluginTests
         Dim response = XElement.Parse(_fixture.Service().SubmitPackage(PriaRequests.Request(number, code, instrument), code & "-user", "pw"))
 
         Assert.Equal("Received", response.<STATUS>.@_Description)
+        Assert.Equal(number, response...<PACKAGE>.@_Identifier)
+        Assert.Equal("Status", response...<PRIA_RESPONSE>.@_Type)
         Assert.False(ERecordingModule.Repository.Packages.IsPackageNewSubmission(number, code))
         ' The document has no deed or mortgage tax; its public trust tax is stored all the same.
         Assert.Equal(5.5D, CDec(Database.Execute("SELECT t.PublicTrustTax FROM ePackageDocumentTaxes t JOIN ePackage p ON p.ePackageID = t.ePackageID WHERE p.PackageNumber = @p0", number)))
@@ -163,6 +165,7 @@ Public Class ERecordingPluginTests
         Assert.Contains(unknown...<RECORDING_ERROR>, Function(e) e.@_Description.Contains("No package found"))
 
         Dim types = XElement.Parse(service.GetDocumentTypes(code & "-user", "pw"))
+        Assert.Equal("DocumentTypes", types.<PRIA_RESPONSE>.@_Type)
         Assert.Contains(types...<PRIA_DOCUMENT>, Function(d) d.@_Code = instrument AndAlso d.@RecordableDocumentType = "Mortgage")
         Dim refused = XElement.Parse(service.GetDocumentTypes(code & "-user", "wrong"))
         Assert.Empty(refused...<PRIA_DOCUMENT>)

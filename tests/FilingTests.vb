@@ -48,6 +48,7 @@ Public Class FilingTests
         ' Read back, the package's XML comes from the archive.
         Dim stored = Repository.Packages.RetrieveRejected(package.PackageNumber, code)
         Assert.Equal(XElement.Parse(package.OriginalXmlRequest).ToString(), stored.OriginalXmlRequest)
+        Assert.Equal(StatusType.Rejected, stored.Status.Description)
         Assert.Equal(reason.Message, stored.Status.Errors.Single().Message)
     End Sub
 
@@ -121,8 +122,8 @@ Public Class FilingTests
 
     <Fact>
     Public Sub ADocumentsChargesAreItsFees()
-        Dim docId = CInt(Database.Execute("INSERT INTO Documents (DocNumber, Pages, ReceiptID) VALUES ('2026-000200', 1, 0); SELECT SCOPE_IDENTITY()"))
-        Dim fee = CInt(Database.Execute("INSERT INTO FeeItems (Name, Active) VALUES ('Recording Fee', 1); SELECT SCOPE_IDENTITY()"))
+        Dim docId = CInt(Database.Execute("INSERT INTO Documents (DocNumber, Pages, ReceiptID) VALUES (@p0, @p1, @p2); SELECT SCOPE_IDENTITY()", "2026-000200", 1, 0))
+        Dim fee = CInt(Database.Execute("INSERT INTO FeeItems (Name, Active) VALUES (@p0, @p1); SELECT SCOPE_IDENTITY()", "Recording Fee", True))
         Database.Execute("INSERT INTO Transactions (DocumentID, FeeItemID, Amount, PaymentType, Void) VALUES (@p0, @p1, -25.00, 'charge', 0)", docId, fee)
         Database.Execute("INSERT INTO Transactions (DocumentID, FeeItemID, Amount, PaymentType, Void) VALUES (@p0, NULL, -3.50, 'charge', 0)", docId)
         Database.Execute("INSERT INTO Transactions (DocumentID, FeeItemID, Amount, PaymentType, Void) VALUES (@p0, @p1, -9.00, 'charge', 1)", docId, fee)
@@ -136,7 +137,7 @@ Public Class FilingTests
 
     <Fact>
     Public Sub AQueuesValidationItemsComeByTypeThenSortOrder()
-        Dim queue = CInt(Database.Execute("INSERT INTO WorkflowTasks (TaskName, ReportSort, [Group], Type) VALUES ('Validate', 1, 1, 2); SELECT SCOPE_IDENTITY()"))
+        Dim queue = CInt(Database.Execute("INSERT INTO WorkflowTasks (TaskName, ReportSort, [Group], Type) VALUES (@p0, @p1, @p2, @p3); SELECT SCOPE_IDENTITY()", "Validate", 1, 1, 2))
         For Each item In {Tuple.Create("Helper pages checked", 1, 2), Tuple.Create("Fees are correct", 2, 1), Tuple.Create("Names match", 1, 1)}
             Dim id = CInt(Database.Execute("INSERT INTO ActionItems (Title, Active, Sort, Type) VALUES (@p0, 1, @p1, @p2); SELECT SCOPE_IDENTITY()", item.Item1, item.Item2, item.Item3))
             Database.Execute("INSERT INTO WorkflowTaskActionItems (TaskID, ActionItemID) VALUES (@p0, @p1)", queue, id)

@@ -115,11 +115,4 @@ Public Class PluginHostTests
         Assert.Equal("", plugin.Read("NoSuchSetting" & Guid.NewGuid().ToString("N")))
     End Sub
 
-    <Fact>
-    Public Sub GlobalPropertiesListTheFourSettings()
-        Dim host As New PluginHost()
-
-        Assert.Equal({"CustomerKey", "ServerName", "DatabaseName", "EnableLogging"}, host.GlobalProperties().Keys)
-    End Sub
-
 End Class

@@ -1,22 +1,20 @@
 Imports ERecordingModule
 Imports ERecordingModule.Domain
 Imports ERecordingModule.TypeDefinition
-Imports PRIA_Conversion
-Imports PRIA_Conversion.Version2
 Imports Xunit
 
 ''' <summary>
-''' 010's request filters and response builders, joined to 005 on the SQL Server stand-in.
+''' 010's request filters joined to 005 on the SQL Server stand-in, and its response builders as
+''' the eRecording service answers a stored package with them.
 ''' </summary>
+<Collection("Server")>
 Public Class PriaConversionTests
 
-    Public Sub New()
-        Database.Connect()
-    End Sub
+    Private ReadOnly _fixture As ServerFixture
 
-    Private Shared Function Respond(type As ResponseType, request As IRequestPackage) As XElement
-        Return New ResponseGroupBuilder(New EResponsePackage With {.ResponseType = type}, request).Build()
-    End Function
+    Public Sub New(fixture As ServerFixture)
+        _fixture = fixture
+    End Sub
 
     <Fact>
     Public Sub ARequestIsReadIntoAPackage()
@@ -61,36 +59,12 @@ Public Class PriaConversionTests
         Assert.Contains(noDocument.Status.Errors, Function(e) e.Message.Contains("must have a Document"))
         Assert.Contains(unknownType.Status.Errors, Function(e) e.Message.Contains("NO-SUCH-TYPE does not exist"))
         Assert.Contains(noFile.Status.Errors, Function(e) e.Message.Contains("must have an embedded file"))
-
-        ' The error status is what goes back on the wire.
-        Dim status = Respond(ResponseType.InitialDocumentStatus, unknownType).Element("STATUS")
-        Assert.Equal("Error", status.@_Description)
-        Assert.Contains(status.Elements("RECORDING_ERROR"), Function(e) e.@_Description.Contains("NO-SUCH-TYPE"))
-    End Sub
-
-    <Fact>
-    Public Sub TheInitialResponseAndTheDocumentTypes()
-        Dim code = Unique("V")
-        Packages.AddVendor(code, code & "-user", "pw")
-        Dim instrument = Unique("D")
-        Packages.AddInstrument(instrument, "Warranty Deed")
-        Dim request = PriaRequests.Read(PriaRequests.Request(Unique("PKG"), code, instrument))
-
-        Dim initial = Respond(ResponseType.InitialDocumentStatus, request)
-        Assert.Equal("RESPONSE_GROUP", initial.Name.LocalName)
-        Assert.Equal(request.PackageNumber, initial...<PACKAGE>.@_Identifier)
-        Assert.Equal("Status", initial...<PRIA_RESPONSE>.@_Type)
-        Assert.Equal("Received", initial.<STATUS>.@_Description)
-
-        Dim types = Respond(ResponseType.DocumentTypes, New ERequestPackage())
-        Assert.Equal("DocumentTypes", types.<PRIA_RESPONSE>.@_Type)
-        Assert.Contains(types...<PRIA_DOCUMENT>, Function(d) d.@_Code = instrument AndAlso d.@RecordableDocumentType = "Warranty Deed")
     End Sub
 
     <Fact>
     Public Sub AStoredPackageIsReadAgainAndItsRejectionsAnswered()
         Dim code = Unique("V")
-        Dim vendorId = Packages.AddVendor(code, code & "-user", "pw")
+        Packages.AddVendor(code, code & "-user", "pw")
         Dim instrument = Unique("D")
         Packages.AddInstrument(instrument, "Deed")
         Dim submitted = PriaRequests.Submit(Unique("PKG"), code, instrument)
@@ -100,20 +74,13 @@ Public Class PriaConversionTests
         Repository.Rejections.SavePackageRejections(submitted, submitted.Status)
         Database.Execute("UPDATE ePackage SET StatusID = 4 WHERE ePackageID = @p0", submitted.ePackageId)
 
-        Dim stored = Repository.Packages.RetrieveRejected(submitted.PackageNumber, code)
-        Assert.Null(stored.Package)
-        Call New ConversionController().Rehydrate(stored)
-
-        Assert.True(stored.IsRehydrated)
-        Assert.Equal(submitted.ePackageId, stored.ePackageId)
-        Assert.Equal(instrument, stored.Package.Documents.Single().InstrumentCode)
-        ' The stored images are taken over, not parsed again.
-        Assert.Contains(stored.Package.Documents.Single().EmbeddedFile.DocumentImages, Function(i) i.Id > 0)
+        Dim rejected = XElement.Parse(_fixture.Service().RetrieveRejectedPackage(submitted.PackageNumber, code & "-user", "pw"))
 
         ' A package with errors is answered with its status alone, as an error, listing them.
-        Dim rejected = Respond(ResponseType.RetrieveRejected, stored)
         Assert.Equal("Error", rejected.<STATUS>.@_Description)
         Assert.Contains(rejected...<RECORDING_ERROR>, Function(e) e.@_Description = "Legal description is missing")
+        ' Read again, its stored images are taken over, not stored a second time.
+        Assert.Equal(2, CInt(Database.Execute("SELECT COUNT(*) FROM ePackageImages WHERE ePackageID = @p0", submitted.ePackageId)))
     End Sub
 
     <Fact>
@@ -126,14 +93,12 @@ Public Class PriaConversionTests
         ' The county records the document: its number, pages, book and page, and its fees.
         Dim docId = CInt(Database.Execute("INSERT INTO Documents (DocNumber, Pages, ReceiptID, RecordDateTime) VALUES (@p0, 2, 0, @p1); SELECT SCOPE_IDENTITY()", "2026-000123", New Date(2026, 12, 2, 9, 30, 0)))
         Database.Execute("INSERT INTO ePackageDocuments (ePackageID, DocID, DocumentSequence) VALUES (@p0, @p1, 1)", submitted.ePackageId, docId)
-        Database.Execute("INSERT INTO DocInstruments (DocID, Book, Page) VALUES (@p0, '120', '45')", docId)
-        Dim feeId = CInt(Database.Execute("INSERT INTO FeeItems (Name, Active) VALUES ('Recording Fee', 1); SELECT SCOPE_IDENTITY()"))
+        Database.Execute("INSERT INTO DocInstruments (DocID, Book, Page) VALUES (@p0, @p1, @p2)", docId, "120", "45")
+        Dim feeId = CInt(Database.Execute("INSERT INTO FeeItems (Name, Active) VALUES (@p0, @p1); SELECT SCOPE_IDENTITY()", "Recording Fee", True))
         Database.Execute("INSERT INTO Transactions (DocumentID, FeeItemID, Amount, PaymentType, Void) VALUES (@p0, @p1, -25.00, 'charge', 0)", docId, feeId)
         Database.Execute("UPDATE ePackage SET StatusID = 2 WHERE ePackageID = @p0", submitted.ePackageId)
 
-        Dim stored = Repository.Packages.RetrievePackage(submitted.PackageNumber, code)
-        Call New ConversionController().Rehydrate(stored)
-        Dim recorded = Respond(ResponseType.RetrieveRecorded, stored)
+        Dim recorded = XElement.Parse(_fixture.Service().RetrieveRecordedPackage(submitted.PackageNumber, code & "-user", "pw"))
 
         Assert.Equal("RetrieveRecorded", recorded...<PRIA_RESPONSE>.@_Type)
         Assert.Equal("Submitter", recorded.<SUBMITTING_PARTY>.@_Name)

@@ -82,8 +82,7 @@ Public MustInherit Class AProcessor
         ' If Status or its Errors list is null, the error is dropped and nothing is rethrown.
         If Not _requestPackage.Status Is Nothing AndAlso Not _requestPackage.Status.Errors Is Nothing Then
             _requestPackage.Status.Errors.Add(New Domain.RecordingError() With {.Exception = ex, .PRIADocumentIndex = documentSequence})
-            ' Any recorded error sets the status to ValidationError and overwrites the earlier
-            ' description.
+            ' Any recorded error sets the status to Error and overwrites the earlier description.
             _requestPackage.Status.Description = TypeDefinition.StatusType.Error
         End If
     End Sub

@@ -1,3 +1,4 @@
+' Part of the stand-in for SQL Server (stubs/SqlServer; Program.vb says what it does).
 ' The databases: one SQLite file each, made from the schema on first use.
 Imports System.IO
 Imports Microsoft.Data.Sqlite

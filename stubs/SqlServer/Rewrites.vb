@@ -1,3 +1,4 @@
+' Part of the stand-in for SQL Server (stubs/SqlServer; Program.vb says what it does).
 ' The T-SQL that the project's own SQL, Entity Framework's SQL Server output and the schema use,
 ' rewritten for SQLite.
 Imports System.Text

@@ -1,3 +1,4 @@
+' Part of the stand-in for SQL Server (stubs/SqlServer; Program.vb says what it does).
 ' One client connection: the login, then batches, RPC calls and transaction requests, each
 ' answered with the tokens SqlClient reads.
 Imports System.Net.Sockets
@@ -149,7 +150,6 @@ Public Class TdsSession
         Try
             Using command = _connection.CreateCommand()
                 command.CommandText = Rewrites.ToSqlite(sql)
-                If Environment.GetEnvironmentVariable("STAND_IN_TRACE") IsNot Nothing Then Console.Error.WriteLine("SQL: " & command.CommandText)
                 command.Transaction = _transaction
                 command.Parameters.AddRange(parameters)
                 Using reader = command.ExecuteReader()

@@ -1,3 +1,4 @@
+' Part of the stand-in for SQL Server (stubs/SqlServer; Program.vb says what it does).
 ' TDS packets: reads whole client messages and writes server messages split into packets.
 Imports System.IO
 Imports System.Text

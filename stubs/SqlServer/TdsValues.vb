@@ -1,3 +1,4 @@
+' Part of the stand-in for SQL Server (stubs/SqlServer; Program.vb says what it does).
 ' Typed values: RPC parameters in, result columns out.
 Imports System.Numerics
 Imports System.Text

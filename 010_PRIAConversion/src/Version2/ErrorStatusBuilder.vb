@@ -15,7 +15,7 @@ Public Class ErrorStatusBuilder
         Dim recordingErrorElement As XName = ns.GetName("RECORDING_ERROR")
         Dim messageAttr As XName = ns.GetName("_TypeOtherDescription")
 
-        ' Any status other than Accepted is overwritten to Failed on the request itself. Later
+        ' Any status other than Accepted is overwritten to Error on the request itself. Later
         ' builders reading this status see the changed value.
         If OriginalRequest.Status.Description <> TypeDefinition.StatusType.Accepted Then
             OriginalRequest.Status.Description = TypeDefinition.StatusType.Error

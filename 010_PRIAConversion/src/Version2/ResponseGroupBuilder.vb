@@ -16,14 +16,14 @@ Public Class ResponseGroupBuilder
         Dim versionAttr As XName = ns + "PRIAVersionIdentifier"
 
         Select Case ResponsePackage.ResponseType
-            ' An Original request is answered as Accepted. A Recordable status is kept, and any
-            ' other status becomes Accepted.
+            ' An InitialDocumentStatus request is answered as Status. A Received status is kept,
+            ' and any other status becomes Accepted.
             Case ResponseType.InitialDocumentStatus
                 ResponsePackage.ResponseType = ResponseType.Status
                 ResponsePackage.Status = If(OriginalRequest.Status.Description = StatusType.Received, OriginalRequest.Status.Description, StatusType.Accepted)
                 ResponsePackage.ePackageId = OriginalRequest.ePackageId
                 ResponsePackage.Package = OriginalRequest.Package
-                ' This PRIA response queues no document builders, unlike the Accepted case.
+                ' This PRIA response queues no document builders, unlike the Status case.
                 QueuedSteps.Add(New PriaResponseBuilder(ResponsePackage, OriginalRequest))
                 QueuedSteps.Add(New GetStatusBuilder(ResponsePackage, OriginalRequest))
 
@@ -102,7 +102,7 @@ Public Class ResponseGroupBuilder
                 ResponsePackage.ePackageId = OriginalRequest.ePackageId
                 ResponsePackage.Status = OriginalRequest.Status.Description
 
-                ' Same rule as Completed: errors send only the status element.
+                ' Same rule as RetrieveRecorded: errors send only the status element.
                 If OriginalRequest.Status.Errors.Count > 0 Then
                     Dim statBuilder As New GetStatusBuilder(ResponsePackage, OriginalRequest)
                     QueuedSteps.Add(statBuilder)
@@ -119,8 +119,8 @@ Public Class ResponseGroupBuilder
                     QueuedSteps.Add(privateResponse)
                 End If
 
-            ' Query copies no package, id or status onto the response; only the document types are
-            ' built.
+            ' DocumentTypes copies no package, id or status onto the response; only the document
+            ' types are built.
             Case ResponseType.DocumentTypes
                 ResponsePackage.ResponseType = ResponseType.DocumentTypes
 
