@@ -14,14 +14,6 @@ Public Class FilingTests
         Manager.DocuProUser = New DocuProUser("clerk", 501, "Clerk Five", "Recording", 1, 4)
     End Sub
 
-    Private Shared Function Submitted(ByRef code As String) As IRequestPackage
-        code = Unique("V")
-        Packages.AddVendor(code, code & "-user", "pw")
-        Dim instrument = Unique("D")
-        Packages.AddInstrument(instrument, "Deed")
-        Return PriaRequests.Submit(Unique("PKG"), code, instrument)
-    End Function
-
     Private Shared Function Archived(status As StatusType, package As IRequestPackage) As String
         Dim row = Database.Execute("SELECT XMLRelativePath || '|' || XMLFileName FROM ePackage WHERE ePackageID = @p0", package.ePackageId).ToString().Split("|"c)
         Return IO.Path.Combine(Database.ResourcePath, "eRecording", status.ToString(), row(0).Replace("\", "/"), row(1))
@@ -30,7 +22,7 @@ Public Class FilingTests
     <Fact>
     Public Sub ARejectedPackageIsFiledWithItsRejections()
         Dim code As String = Nothing
-        Dim package = Submitted(code)
+        Dim package = PriaRequests.Submitted(code)
         Dim reasonId = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = Unique("Missing notary seal ")})
         Dim reason = Repository.Rejections.GetRejectionReasons().Single(Function(r) r.RejectionReasonId = reasonId)
 
@@ -55,7 +47,7 @@ Public Class FilingTests
     <Fact>
     Public Sub AnAcceptedPackageIsFiledAndAVoidedReceiptOverturnsIt()
         Dim code As String = Nothing
-        Dim package = Submitted(code)
+        Dim package = PriaRequests.Submitted(code)
         package.Status.Description = StatusType.Accepted
         Repository.Packages.SavePackage(package)
         Dim accepted = Archived(StatusType.Accepted, package)
@@ -74,7 +66,7 @@ Public Class FilingTests
     <Fact>
     Public Sub APackageStillInReviewIsUpdatedInPlace()
         Dim code As String = Nothing
-        Dim package = Submitted(code)
+        Dim package = PriaRequests.Submitted(code)
         package.SubmitterName = "Renamed Title Company"
 
         Repository.Packages.SavePackage(package)
@@ -154,7 +146,7 @@ Public Class FilingTests
     <Fact>
     Public Sub APackagesHistoryIsKeptOldestFirst()
         Dim code As String = Nothing
-        Dim package = Submitted(code)
+        Dim package = PriaRequests.Submitted(code)
         Repository.History.CreateHistoricalRecord(New HistoricalRecord With {.ePackageId = package.ePackageId, .StatusId = StatusType.Error, .UserId = 501,
                                                                               .EventDateTime = Date.Now.AddMinutes(1), .Details = "Scanner jam", .Workstation = "desk-2"})
 

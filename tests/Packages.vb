@@ -93,6 +93,15 @@ Public Module PriaRequests
         Return submitted
     End Function
 
+    ''' <summary>A request of a new vendor (its code is given back) and a new deed type, submitted as <see cref="Submit"/> does.</summary>
+    Public Function Submitted(ByRef code As String) As IRequestPackage
+        code = Unique("V")
+        Packages.AddVendor(code, code & "-user", "pw")
+        Dim instrument = Unique("D")
+        Packages.AddInstrument(instrument, "Deed")
+        Return Submit(Unique("PKG"), code, instrument)
+    End Function
+
     ''' <summary>A request read by the filters, as a new submission is.</summary>
     Public Function Read(xml As String) As IRequestPackage
         Dim request As IRequestPackage = New ERequestPackage(Date.Now) With {.Status = New Status With {.Description = StatusType.Received}, .OriginalXmlRequest = xml}

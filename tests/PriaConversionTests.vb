@@ -63,11 +63,8 @@ Public Class PriaConversionTests
 
     <Fact>
     Public Sub AStoredPackageIsReadAgainAndItsRejectionsAnswered()
-        Dim code = Unique("V")
-        Packages.AddVendor(code, code & "-user", "pw")
-        Dim instrument = Unique("D")
-        Packages.AddInstrument(instrument, "Deed")
-        Dim submitted = PriaRequests.Submit(Unique("PKG"), code, instrument)
+        Dim code As String = Nothing
+        Dim submitted = PriaRequests.Submitted(code)
         Dim reasonId = Repository.Rejections.SaveRejectionReason(New RecordingError With {.Message = "Legal description is missing"})
         submitted.Status = New Status With {.Description = StatusType.Rejected}
         submitted.Status.Errors.Add(New RecordingError With {.RejectionReasonId = reasonId, .Message = "Legal description is missing", .IsRejection = True})
@@ -85,11 +82,8 @@ Public Class PriaConversionTests
 
     <Fact>
     Public Sub ARecordedPackageIsAnsweredWithItsEndorsementAndImage()
-        Dim code = Unique("V")
-        Packages.AddVendor(code, code & "-user", "pw")
-        Dim instrument = Unique("D")
-        Packages.AddInstrument(instrument, "Deed")
-        Dim submitted = PriaRequests.Submit(Unique("PKG"), code, instrument)
+        Dim code As String = Nothing
+        Dim submitted = PriaRequests.Submitted(code)
         ' The county records the document: its number, pages, book and page, and its fees.
         Dim docId = CInt(Database.Execute("INSERT INTO Documents (DocNumber, Pages, ReceiptID, RecordDateTime) VALUES (@p0, 2, 0, @p1); SELECT SCOPE_IDENTITY()", "2026-000123", New Date(2026, 12, 2, 9, 30, 0)))
         Database.Execute("INSERT INTO ePackageDocuments (ePackageID, DocID, DocumentSequence) VALUES (@p0, @p1, 1)", submitted.ePackageId, docId)
