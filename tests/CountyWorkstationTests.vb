@@ -56,6 +56,9 @@ Public Class CountyWorkstationTests
         Dim review, final As Integer
         Dim package = QueuedPackage({"CreateReceipt", "ChargePublicTrustTax", "CheckAnnotations", "MovePackage", "CloseTab"}, {"RejectPackage", "ChangeStatus"}, review, final)
         Assert.Equal(review, package.CurrentQueueId)
+        Dim steps As New DataAccess.Entity.WorkflowDefinitionRepository(review)
+        steps.FindGroup()
+        Assert.Equal("CheckAnnotations", steps("ERecordingModule.Workflow.CheckAnnotations").Name)
         Utilities.Repository.Options.ChangeOptionsValue("4", "erecording_cash_drawer")
         Utilities.Repository.Options.ChangeOptionsValue("3", "erecording_department")
 
@@ -132,6 +135,9 @@ Public Class CountyWorkstationTests
         Dim state = Repository.Checkouts.GetCheckOutInformation(Of IRequestPackage)(package)
         Assert.Equal("Clerk Five", state.User.FullName)
         Assert.Equal(Environment.MachineName, state.Workstation)
+        ' Its own clerk can use it, and keeps it.
+        Assert.True(Repository.Checkouts.CanAccess(package))
+        Assert.NotNull(Repository.Checkouts.GetCheckOutInformation(Of IRequestPackage)(package))
 
         ' Another clerk cannot take it.
         Manager.DocuProUser = New DocuProUser("other", 502, "Other Clerk", "Recording", 1, 4)
@@ -142,12 +148,19 @@ Public Class CountyWorkstationTests
         ' Once the checkout has expired, it is free again.
         Database.Execute("UPDATE Checkouts SET Expiration = @p0 WHERE ItemID = @p1", Date.Now.AddHours(-1), package.ePackageId)
         Assert.True(Repository.Checkouts.CanAccess(package))
+        Assert.Equal(0, CInt(Database.Execute("SELECT COUNT(*) FROM Checkouts WHERE ItemID = @p0 AND UserID = @p1", package.ePackageId, 501)))
         Repository.Checkouts.CheckOut(package)
         Assert.Equal("Other Clerk", Repository.Checkouts.GetCheckOutInformation(Of IRequestPackage)(package).User.FullName)
 
         Repository.Checkouts.CheckIn(package)
         Assert.Null(Repository.Checkouts.GetCheckOutInformation(Of IRequestPackage)(package))
+
+        ' A checkout by a user with no user record is refused with the same message.
+        Manager.DocuProUser = New DocuProUser("gone", 509, "Gone Clerk", "Recording", 1, 4)
+        Repository.Checkouts.CheckOut(package)
         Manager.DocuProUser = Clerk
+        Assert.Throws(Of InvalidOperationException)(Sub() Repository.Checkouts.CheckOut(package))
+        Repository.Checkouts.CheckIn(package)
     End Sub
 
     <Fact>

@@ -69,7 +69,7 @@ Public Class ERecordingModuleTests
         Next
 
         Assert.True(Repository.Packages.IsPackageNewSubmission(number, code))
-        Repository.Packages.SaveNewlySubmittedPackage(request)
+        Assert.True(Repository.Packages.SaveNewlySubmittedPackage(request))
 
         Assert.True(request.ePackageId > 0)
         Assert.False(Repository.Packages.IsPackageNewSubmission(number, code))
@@ -81,6 +81,7 @@ Public Class ERecordingModuleTests
         Using tiff = BitMiracle.LibTiff.Classic.Tiff.ClientOpen("combined", "r", New IO.MemoryStream(combined.Image), New BitMiracle.LibTiff.Classic.TiffStream())
             Assert.Equal(2, tiff.NumberOfDirectories())
         End Using
+        Assert.Equal(1, combined.DocumentSequence)
         Assert.Equal(StatusType.Received, Repository.History.GetHistoricalRecord(request).Single().StatusType)
 
         Dim stored = Repository.Packages.RetrievePackage(number, code)
@@ -93,6 +94,27 @@ Public Class ERecordingModuleTests
         Assert.ThrowsAny(Of Exception)(Sub() Repository.Packages.SaveNewlySubmittedPackage(Packages.NewPackage(number, vendorId, code, instrument)))
         ' An unknown package comes back as an error status, not an exception.
         Assert.Equal(StatusType.Error, Repository.Packages.RetrievePackage("none", code).Status.Description)
+    End Sub
+
+    <Fact>
+    Public Sub ApprovalQueuePhasesAndCommentsFollowWhatWasSet()
+        ' An approved document reads unapproved only while one of its items is unvalidated.
+        Dim item As New Domain.ActionItem With {.Title = "Signature"}
+        Dim document As New ERecordDocument With {.ActionItems = New List(Of IActionItem) From {item}, .IsApproved = True}
+        Assert.False(document.IsApproved)
+        item.IsValidated = True
+        Assert.True(document.IsApproved)
+        Assert.True(document.Validate())
+
+        ' Two phases before the final one are both kept.
+        Dim manager As IQueueManager = New QueueManager(Nothing, Nothing)
+        manager.AddWorkflowsToQueues(New List(Of IQueueDefinition) From {
+            New QueueDefinition(New QueueTask With {.Priority = 1, .Group = 1}, Nothing, Nothing),
+            New QueueDefinition(New QueueTask With {.Priority = 2, .Group = 2}, Nothing, Nothing)})
+        Assert.Equal({1, 2}, manager.QueuePhases.Select(Function(q) q.Queue.Priority))
+
+        Dim request As New ERequestPackage(Date.Now) With {.Comments = "Call the submitter"}
+        Assert.True(request.HasComments)
     End Sub
 
 End Class

@@ -109,6 +109,21 @@ Public Class ErrorServiceTests
         Assert.Equal("outer", fromException.Message)
         Assert.Equal(GetType(ZENRATOR_ApplicationException).FullName, fromException.Type)
         Assert.Empty(fromException.Cookies)
+
+        ' A request's query string converts with a bare value under the empty name, and its
+        ' collections serialize with their address.
+        Dim query As New Specialized.NameValueCollection()
+        query.Add(Nothing, "bare")
+        query.Add("id", "7")
+        Dim request As New HttpCollections(query.ToDictionary(), Nothing, Nothing, New Dictionary(Of String, String), "http://host/page")
+        Assert.Equal("bare", request.QueryString(""))
+        Assert.Equal("7", request.QueryString("id"))
+        Dim serializer As New Runtime.Serialization.DataContractSerializer(GetType(HttpCollections))
+        Using stream As New MemoryStream()
+            serializer.WriteObject(stream, request)
+            stream.Position = 0
+            Assert.Equal("http://host/page", DirectCast(serializer.ReadObject(stream), HttpCollections).Url)
+        End Using
     End Sub
 
 End Class

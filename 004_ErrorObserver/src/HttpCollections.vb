@@ -67,10 +67,13 @@ Public Class HttpCollections
     End Property
 
     <DataMember()> _
-    Public ReadOnly Property Url() As String
+    Public Property Url() As String
         Get
             Return _url
         End Get
+        Private Set(ByVal value As String)
+            _url = value
+        End Set
     End Property
 
     ''' <summary>

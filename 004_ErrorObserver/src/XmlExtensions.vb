@@ -287,11 +287,10 @@ Public Module XmlExtensions
 
         For i As Integer = 0 To collection.Count - 1
             Dim value As String = String.Empty
-            ' The indexer joins multiple values with commas. A key with no value still stores " |
-            ' ".
-            value &= collection(i) & " | "
-            ' An entry added with a Nothing key makes Dictionary.Add throw ArgumentNullException.
-            dict.Add(collection.GetKey(i), value)
+            ' The indexer joins multiple values with commas.
+            value &= collection(i)
+            ' A bare value without a name has a Nothing key; it is stored under the empty key.
+            dict.Add(If(collection.GetKey(i), String.Empty), value)
         Next
 
         Return dict

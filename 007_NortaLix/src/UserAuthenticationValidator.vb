@@ -3,9 +3,9 @@ Imports System.Security
 Public Class UserAuthenticationValidator
     Inherits UserNamePasswordValidator
 
-    'Implement a static field for holding the property value
-    Private Shared _userName As String = String.Empty
-    Private Shared _password As String = String.Empty
+    'Implement a static field for holding the property value, one per thread so that concurrent clients keep their own
+    <ThreadStatic> Private Shared _userName As String = String.Empty
+    <ThreadStatic> Private Shared _password As String = String.Empty
 
     'Expose the property value through a read-only static property
     Public Shared ReadOnly Property UserName() As String
@@ -32,7 +32,9 @@ Public Class UserAuthenticationValidator
 
 
     Public Shared Function UserAuthenticated(ByVal username As String, ByVal password As String) As Boolean
-        If ((username = "J") AndAlso (password = "M")) Then
+        'The account comes from the AuthenticationUserName and AuthenticationPassword app settings; none is built in
+        Dim settings = System.Configuration.ConfigurationManager.AppSettings
+        If Not String.IsNullOrEmpty(settings("AuthenticationUserName")) AndAlso ((username = settings("AuthenticationUserName")) AndAlso (password = settings("AuthenticationPassword"))) Then
             Return True
         Else
             Throw New SecurityException("Access denied.")

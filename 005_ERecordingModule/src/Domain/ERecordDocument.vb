@@ -176,12 +176,10 @@ Namespace Domain
         Private _isApproved As Nullable(Of Boolean)
         Public Property IsApproved As Nullable(Of Boolean) Implements IERecordDocument.IsApproved
             Get
-                ' Reading this has a side effect. A stored True is overwritten with False whenever
-                ' any action item is not validated. That False stays even after the items are
-                ' later validated, until the property is set again. A Nothing value is left as
-                ' Nothing.
+                ' A stored True reads as False while any action item is not validated; the stored
+                ' value is kept. A Nothing value is left as Nothing.
                 If _isApproved Then
-                    _isApproved = If((Not AllActionItemsApproved), False, _isApproved)
+                    Return If((Not AllActionItemsApproved), False, _isApproved)
                 End If
 
                 Return _isApproved
@@ -230,8 +228,7 @@ Namespace Domain
         Public Overrides Function Validate() As Boolean
             'If document is marked as approved return true
             If IsApproved IsNot Nothing AndAlso IsApproved = True Then
-                ' Reading IsApproved has already turned True into False if any action item is
-                ' unvalidated. So this early exit is taken only when the document is approved and
+                ' IsApproved reads False while any action item is unvalidated. So this early exit is taken only when the document is approved and
                 ' every item is validated.
                 Return True
             End If

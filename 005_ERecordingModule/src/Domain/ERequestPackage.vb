@@ -402,11 +402,11 @@ Namespace Domain
         End Property
 
         ''' <summary>
-        ''' Reads the inner Package's Comments, not this object's Comments, so Package must be set.
+        ''' Reads this object's Comments.
         ''' </summary>
         Public ReadOnly Property HasComments As Boolean Implements IRequestPackage.HasComments
             Get
-                Return Not String.IsNullOrWhiteSpace(Me._package.Comments)
+                Return Not String.IsNullOrWhiteSpace(Me._comments)
             End Get
         End Property
 
@@ -533,6 +533,7 @@ Namespace Domain
                     ' Releases the raw request text so this object no longer holds it after
                     ' disposal.
                     Me.OriginalXmlRequest = String.Empty
+                    If _queueManager IsNot Nothing Then RemoveHandler _queueManager.MoveToNextQueueCompleted, AddressOf UpdateQueueId
                     ' Collects, runs pending finalizers, then collects again so that objects
                     ' released by those finalizers are reclaimed too.
                     GC.Collect()

@@ -122,7 +122,7 @@ Public Class QueueManager
             ' Runs of adjacent same-group definitions collapse into the last one of the run, which
             ' gains the earlier documents. For example, priorities 1(g1), 2(g1), 3(g2) and 99(g3)
             ' give [2 holding 1's documents, 3, 99]. Nothing after the first termination phase is
-            ' kept.
+            ' kept; the last definition is kept when no termination phase comes before it.
             For i As Integer = 1 To definitions.Count - 1
                 Dim current As IQueueDefinition = definitions(i)
                 Dim previous As IQueueDefinition = definitions(i - 1)
@@ -134,7 +134,7 @@ Public Class QueueManager
                     current.Documents.AddRange(previous.Documents)
                 End If
 
-                If current.Queue.IsTermination Then
+                If current.Queue.IsTermination OrElse i = definitions.Count - 1 Then
                     finalDefinitions.Add(current)
                     Exit For
                 End If

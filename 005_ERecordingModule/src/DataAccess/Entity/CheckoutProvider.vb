@@ -28,7 +28,7 @@ Friend Class CheckoutProvider
         Else
             ' _state was filled by the isPackageCheckedOut call above, so it names the current
             ' holder.
-            Throw New InvalidOperationException(String.Format("Package is already checked out to: {0} on workstation: {1}", _state.User.FullName, _state.Workstation))
+            Throw New InvalidOperationException(String.Format("Package is already checked out to: {0} on workstation: {1}", If(_state.User Is Nothing, String.Empty, _state.User.FullName), _state.Workstation))
         End If
     End Sub
 
@@ -59,8 +59,8 @@ Friend Class CheckoutProvider
         Dim count As Integer = 0
 
         ' Relies on _state from the last lookup. The row is deleted only when that checkout
-        ' belongs to the current user; otherwise nothing happens.
-        If _state.User IsNot Nothing AndAlso _state.User.UserID = Manager.DocuProUser.UserID Then
+        ' belongs to the current user or has expired; otherwise nothing happens.
+        If _state.User IsNot Nothing AndAlso (_state.User.UserID = Manager.DocuProUser.UserID OrElse isCheckoutExpired(_state)) Then
             Dim sqlCheckouts As New Sql.CheckoutSqlProvider
             sqlCheckouts.DeleteCheckoutedOutPackageForUser(request.ePackageId, CInt(_state.User.UserID))
         End If
@@ -76,10 +76,9 @@ Friend Class CheckoutProvider
             Return False
         End If
 
-        ' A checkout held by this same user, machine and application instance is released and
-        ' treated as free, so the same session can check the package out again.
+        ' A checkout held by this same user, machine and application instance is treated as
+        ' free and kept, so the same session can use the package and check it out again.
         If (isCheckedOutToCurrentUser(_state) AndAlso isCheckedOutToCurrentWorkstation(_state) AndAlso isCheckoutToCurrentInstance(_state)) Then
-            Repository.Checkouts.RemoveCheckOutForPackage(request)
             Return False
         End If
         Return True

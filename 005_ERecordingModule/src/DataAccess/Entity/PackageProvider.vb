@@ -166,6 +166,7 @@ Namespace DataAccess.Entity
     ''' </summary>
     Public Overrides Function ResetPackage(package As IRequestPackage, packageConverter As IConversionController) As Integer
       Dim startingWorkflowId = Me.GetStartingWorkflowId(package)
+      Dim failure As Exception = Nothing
 
       Using context As brateno_eRecordingEntities = Repository.GetContext()
         ' This throws if the package id is not stored.
@@ -206,8 +207,8 @@ Namespace DataAccess.Entity
         documents = package.FindDocuments().ToList()
 
         For Each doc In documents
-          ' An exception here skips the rest of this document's images and taxes, but the loop
-          ' still goes on to the next document.
+          ' An exception here skips the rest of this document's images and taxes; the loop still
+          ' goes on to the next document, and the first exception is thrown after it.
           Try
             For Each primaryDocImage In (From docImage In doc.EmbeddedFile.DocumentImages Where docImage.DocumentType = EmbeddedDocumentType.Primary).ToList()
               ' Clearing Id detaches the image from the row that was deleted above, before it is
@@ -224,8 +225,8 @@ Namespace DataAccess.Entity
             Dim secondaryDocImage As IEmbeddedDocument
             Dim imageCount = secondaryDocImages.Count
             ' With no secondary images nothing is saved. One image is stored as is under
-            ' doc.Sequence. Several are combined into a single secondary image that takes the
-            ' first image's DocumentSequence.
+            ' doc.Sequence. Several are combined into a single secondary image that also takes
+            ' doc.Sequence.
             If imageCount = 1 Then
               secondaryDocImage = secondaryDocImages(0)
               secondaryDocImage.Image = secondaryDocImage.EncodedFile.AsArray()
@@ -245,7 +246,7 @@ Namespace DataAccess.Entity
                 Dim newDoc = New Domain.EmbeddedDocument With {
                     .Image = returnMS.ToArray(),
                     .ePackageId = package.ePackageId,
-                    .DocumentSequence = secondaryDocImages(0).DocumentSequence,
+                    .DocumentSequence = doc.Sequence,
                     .DocumentType = EmbeddedDocumentType.Secondary}
                 Repository.Images.SaveImage(newDoc)
               End Using
@@ -260,13 +261,14 @@ Namespace DataAccess.Entity
             End If
             Repository.Taxes.ChargePublicTrustTax(doc, package.ePackageId)
           Catch ex As Exception
-
+            If failure Is Nothing Then failure = ex
           End Try
 
         Next
       End Using
-      ' This is raised once per reset after the context is closed, even if some documents failed
-      ' above.
+      If failure IsNot Nothing Then Throw New ApplicationException("The package could not be reset.", failure)
+      ' This is raised once per reset after the context is closed, only when every document was
+      ' rebuilt above.
       package.StateController.RaiseSendStatus(New Utilities.Contracts.TypeEventArgs(Of IRequestPackage)(package))
 
       ' This returns the workflow task the package was reset to.

@@ -18,7 +18,7 @@ Public Class WorkflowDefinitionRepository
     Default Public Property Item(ByVal key As Object) As Utilities.IWorkflowDefinition Implements Utilities.Contracts.IRepository(Of Utilities.IWorkflowDefinition).Item
         Get
             If _steps IsNot Nothing Then
-                Dim wfstep As IWorkflowDefinition = _steps.Find(Function(wf) wf.StepOrder)
+                Dim wfstep As IWorkflowDefinition = _steps.Find(Function(wf) wf.ClassInstanceName = key)
                 If wfstep IsNot Nothing Then Return wfstep
             End If
             Return New WorkflowDefinition

@@ -16,6 +16,7 @@ Friend Class HistorySqlProvider
 
         Dim i As Integer = Insert(Of Integer)("INSERT INTO ePackageHistory (StatusID, ePackageID, DateTime, UserID, Title, Details, Workstation) VALUES (@StatusID,@ePackageID,@DateTime,@UserID,@Title,@Details,@Workstation) SELECT SCOPE_IDENTITY()",
                                                      GetHistoryParameters(record))
+        Return i > 0
     End Function
 
     ''' <summary>

@@ -54,6 +54,7 @@ Friend Class PackageProvider
             If package.Status.Errors.Count > 0 Then
                 Repository.Rejections.SavePackageRejections(package, package.Status)
             End If
+            SavePackage = True
         Else
             'raise an error
             Throw New InvalidOperationException("Packages must have an existing ePackageId to be resaved. Use SaveNewPackage instead.")
@@ -128,9 +129,8 @@ Friend Class PackageProvider
                         Dim minorSecondaryDocumenttoInsert = New Domain.EmbeddedDocument
                         minorSecondaryDocumenttoInsert.Image = FinalCombined.ToArray
                         minorSecondaryDocumenttoInsert.ePackageId = ePackageID
-                        ' The sequence comes from the first secondary image as received, while the
-                        ' other branches use doc.Sequence.
-                        minorSecondaryDocumenttoInsert.DocumentSequence = imageList(0).DocumentSequence
+                        ' The combined image takes the document's sequence, as the other branches do.
+                        minorSecondaryDocumenttoInsert.DocumentSequence = doc.Sequence
                         minorSecondaryDocumenttoInsert.DocumentType = EmbeddedDocumentType.Secondary
                         Repository.Images.SaveImage(minorSecondaryDocumenttoInsert)
 
@@ -149,6 +149,7 @@ Friend Class PackageProvider
             Next
             ' The Received history entry is written only after all documents are saved.
             Repository.History.CreateHistoricalRecord(package, StatusType.Received)
+            SaveNewPackage = True
         Else
             SaveNewPackage = False
         End If

@@ -18,6 +18,7 @@ Friend Class RejectionsProvider
     ''' </summary>
     Public Function SavePackageRejections(package As IRequestPackage, status As IStatus) As Boolean
         Dim n As Integer = -1
+        Dim failure As Exception = Nothing
         If status Is Nothing Then Exit Function
         If status.Errors Is Nothing Then Exit Function
         ' Old rows go first so a resave does not duplicate them. The delete stays in effect even
@@ -26,14 +27,16 @@ Friend Class RejectionsProvider
         For Each i As IRecordingError In status.Errors
             Dim qs As String = "INSERT INTO ePackageRejections (ePackageID, DocumentSequence, eRejectionReasonID, eRejectionText) VALUES (@ePackageID, @DocumentSequence, @eRejectionReasonID, @eRejectionText) SELECT SCOPE_IDENTITY()"
 
-            Try 'Trap any irregularities e.g. a null value or other DB error so that so things don't blow apart and users think nothing happened
+            Try 'Trap any irregularities e.g. a null value or other DB error so that the other rejections are still saved; the first one is thrown below
                 n = CInt(Insert(Of Integer)(qs, getPackageRejectionParameters(package, i)))
             Catch ex As Exception
                 n = -1
+                If failure Is Nothing Then failure = ex
             End Try
         Next
-        ' The result reflects only the last insert: True when it returned an identity above zero,
-        ' whatever happened to earlier ones. An empty error list returns False after deleting.
+        If failure IsNot Nothing Then Throw New ApplicationException("A package rejection could not be saved.", failure)
+        ' Every insert succeeded here: True when the last returned an identity above zero. An
+        ' empty error list returns False after deleting.
         SavePackageRejections = n > 0
     End Function
 

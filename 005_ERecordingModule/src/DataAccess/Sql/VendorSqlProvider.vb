@@ -22,6 +22,7 @@ Namespace DataAccess.Sql
         ''' </summary>
         Friend Function ChangeVendorInfo(changedVendor As IVendor) As Boolean
             Update("UPDATE eVendors SET VendorName = @VendorName, VendorCode = @VendorCode, CustomerID = @CustomerID, PaymentType = @PaymentType, Password = @Password, Username = @Username WHERE eVendorID = @eVendorID", getVendorParameters(changedVendor))
+            Return True
         End Function
 
         ''' <summary>
@@ -33,6 +34,7 @@ Namespace DataAccess.Sql
             parameters.Add(New Parameter("@Password", DbType.String, encryptedPassword))
 
             Update("UPDATE eVendors SET  Password = @Password WHERE eVendorID = @eVendorID", parameters)
+            Return True
         End Function
 
 #Region "Private Methods"

@@ -110,6 +110,7 @@ Namespace DataAccess.Test
         End Function
 
         Private Function getCheckOutState(request As IRequestPackage) As ICheckoutState(Of IRequestPackage)
+            If staticData Is Nothing Then Return Nothing
             Dim state = (From states In staticData Where states.Item.ePackageId = request.ePackageId Select states).FirstOrDefault()
             Return state
         End Function
@@ -131,7 +132,7 @@ Namespace DataAccess.Test
         End Function
 
         Private Function isCheckedOutToCurrentWorkstation(state As ICheckoutState(Of IRequestPackage)) As Boolean
-            If state.Workstation <> Environment.MachineName Then
+            If state.Workstation = Environment.MachineName Then
                 Return True
             End If
             Return False

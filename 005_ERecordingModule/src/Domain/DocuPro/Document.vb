@@ -171,6 +171,7 @@ Namespace Domain.DocuPro
             End Get
             Set(value As String)
                 _receiptNumber = value
+                Me.NotifyPropertyChanged("ReceiptNumber")
             End Set
         End Property
 

@@ -52,7 +52,7 @@ Namespace Domain.DocuPro
                     Return New BinaryTiffConverter(edoc.Image)
                 End If
             End If
-            Return createDocuProImageConverter(document.Images)
+            Return createDocuProImageConverter(If(document Is Nothing, New List(Of IDocumentImage), document.Images))
         End Function
 
         ''' <summary>
