@@ -125,6 +125,18 @@ Public Class CountyWorkstationTests
     End Sub
 
     <Fact>
+    Public Sub AFailedStepFailsItsQueuesWorkflow()
+        Dim review, final As Integer
+        Dim package = QueuedPackage({"CloseTab", "CreateReceipt"}, {"CloseTab"}, review, final)
+        Dim controller As New ERecordingStateController()
+        controller.CreateReceiptCallback = Function(e) As Boolean
+                                               Throw New InvalidOperationException("No cash drawer")
+                                           End Function
+
+        Assert.Equal(Utilities.Workflow.StepStatus.Failed, controller.Process(package))
+    End Sub
+
+    <Fact>
     Public Sub ACheckedOutPackageIsHeldUntilItExpiresOrIsCheckedIn()
         Dim review, final As Integer
         Dim package = QueuedPackage({"CloseTab"}, {"CloseTab"}, review, final)

@@ -28,4 +28,18 @@ Public Class OptionsStoreTests
         Assert.Null(options.GetValueFromOptions("erecording_partyname_casing"))
     End Sub
 
+    <Fact>
+    Public Sub TimesAndTagsAreFormattedAsTyped()
+        Repository.Options.ChangeOptionsValue("yes", "use_long_time_format")
+        Try
+            Assert.Equal("10:30:15 AM", Extensions.FormattingExtensions.AutoFormatTime("10:30:15AM"))
+        Finally
+            Repository.Options.ChangeOptionsValue("no", "use_long_time_format")
+        End Try
+
+        Dim text = "[field2:4]-[field2]"
+        Extensions.FormattingExtensions.ReplaceTags(text, "field2", "7")
+        Assert.Equal("0007-7", text)
+    End Sub
+
 End Class

@@ -68,7 +68,7 @@ Public Module PriaRequests
                                             <CONSIDERATION _Amount="150000"/>
                                             <GRANTOR _UnparsedName="John Doe" _City="Springfield"/>
                                             <GRANTEE _UnparsedName="Jane Roe"/>
-                                            <PROPERTY><_LEGAL_DESCRIPTION _ID="3"><PLATTED_LAND PropertyLotIdentifier="12"/></_LEGAL_DESCRIPTION></PROPERTY>
+                                            <PROPERTY><_LEGAL_DESCRIPTION _ID="3"><PLATTED_LAND PropertyLotIdentifier="12" PropertyBlockIdentifier="4"/></_LEGAL_DESCRIPTION></PROPERTY>
                                             <%= file %>
                                         </PRIA_DOCUMENT>, Nothing)
         Return <REQUEST_GROUP PRIAVersionIdentifier="2.4.1">

@@ -37,6 +37,7 @@ Public Class PriaConversionTests
         Assert.Equal("John Doe", document.Grantors.Single().UnparsedName)
         Assert.Equal("Jane Roe", document.Grantees.Single().UnparsedName)
         Assert.Equal("12", document.Legals.Lot)
+        Assert.Equal("4", document.Legals.Block)
         Assert.Equal(EmbeddedDocumentType.Primary, document.EmbeddedFile.PrimaryImage.DocumentType)
         Assert.True(document.EmbeddedFile.HasHelperImages)
         Assert.Equal(25D, request.Package.Payment.Amount)
@@ -78,6 +79,17 @@ Public Class PriaConversionTests
         Assert.Contains(rejected...<RECORDING_ERROR>, Function(e) e.@_Description = "Legal description is missing")
         ' Read again, its stored images are taken over, not stored a second time.
         Assert.Equal(2, CInt(Database.Execute("SELECT COUNT(*) FROM ePackageImages WHERE ePackageID = @p0", submitted.ePackageId)))
+    End Sub
+
+    <Fact>
+    Public Sub AStatusAnswerListsEachDocumentsOwnRejections()
+        Dim request = Packages.NewPackage(Unique("PKG"), 0, "V", "DEED")
+        request.Package.Documents.Add(New ERecordDocument With {.Sequence = 2, .InstrumentCode = "DEED"})
+        request.Status.Errors.Add(New RecordingError With {.Message = "Unsigned", .IsRejection = True, .PRIADocumentIndex = 2})
+
+        Dim answer = New PRIA_Conversion.Version2.ResponseGroupBuilder(New EResponsePackage With {.ResponseType = ResponseType.Status}, request).Build()
+
+        Assert.Equal({0, 1}, answer...<PRIA_DOCUMENT>.Select(Function(d) d.<REJECTION_REASON>.Count()))
     End Sub
 
     <Fact>

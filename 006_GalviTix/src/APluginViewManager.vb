@@ -96,9 +96,6 @@ Public Class APluginViewManager
             ' was bound before.
             _pluginList.DataContext = Nothing
             _pluginList.DataContext = plugins
-            ' The last assignment wins, so the list ends up bound to the single plug and not to
-            ' the plugins list.
-            _pluginList.DataContext = plug
         End If
 
         ' Keep Seletion Saved
@@ -151,10 +148,10 @@ Public Class APluginViewManager
 
     Private Sub PluginDeets_ActionClicked(ByVal pluginKey As String, ByVal actionKey As String) Handles _pluginDetails.ActionClicked
         ' This will be link back to the method in the service that calls the proper one.
+        ' A click while an earlier action is still running is ignored.
+        If _actionWorker.IsBusy Then Return
         ShowWorking()
 
-        ' A click while an earlier action is still running makes RunWorkerAsync throw
-        ' InvalidOperationException.
         _actionWorker.RunWorkerAsync(New KeyValuePair(Of String, String)(pluginKey, actionKey))
     End Sub
 
@@ -227,9 +224,8 @@ Public Class APluginViewManager
 
     Private Sub _actionWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _actionWorker.RunWorkerCompleted
         DoneWorking()
-        ' If DoWork threw, reading e.Result rethrows that error wrapped in a
-        ' TargetInvocationException.
-        MessageBox.Show(e.Result.ToString)
+        ' If DoWork threw, its error is shown instead of the result.
+        MessageBox.Show(If(e.Error IsNot Nothing, e.Error.Message, e.Result.ToString))
     End Sub
 
 #End Region
@@ -237,14 +233,14 @@ Public Class APluginViewManager
 #Region " Helpers "
 
     ''' <summary>
-    ''' AddInAttribute.Version is a string converted to Decimal here, so "2.1" gives 2.1, while a
-    ''' value with more than one dot cannot convert and throws.
+    ''' AddInAttribute.Version is a string read as a number up to its second dot, so "2.1" and
+    ''' "2.1.0.0" give 2.1.
     ''' </summary>
     Private Function getAddInVersion(ByVal plugin As IPluginView) As Decimal
         Dim attributes() As Object = plugin.GetType.GetCustomAttributes(True)
         For Each attribute As Object In attributes
             If TypeOf attribute Is Global.System.AddIn.AddInAttribute Then
-                Return attribute.Version
+                Return CDec(Val(attribute.Version))
             End If
         Next
         ' 0 when the type carries no AddInAttribute.

@@ -129,10 +129,10 @@ Partial Public Class eRecordingManager
 
     Private Sub PluginDeets_ActionClicked(ByVal pluginKey As String, ByVal actionKey As String) Handles PluginDeets.ActionClicked
         ' This will be link back to the method in the service that calls the proper one.
+        ' A click while an earlier action is still running is ignored.
+        If _actionWorker.IsBusy Then Return
         ShowWorking()
 
-        ' A click while an earlier action is still running makes RunWorkerAsync throw
-        ' InvalidOperationException.
         _actionWorker.RunWorkerAsync(New KeyValuePair(Of String, String)(pluginKey, actionKey))
     End Sub
 
@@ -211,6 +211,7 @@ Partial Public Class eRecordingManager
     ''' </summary>
     Private Sub _actionWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _actionWorker.RunWorkerCompleted
         DoneWorking()
+        If e.Error IsNot Nothing Then MessageBox.Show(e.Error.Message)
     End Sub
 
 #End Region
@@ -218,14 +219,14 @@ Partial Public Class eRecordingManager
 #Region " Helpers "
 
     ''' <summary>
-    ''' AddInAttribute.Version is a string converted to Decimal, so "2.1" gives 2.1 and a value with
-    ''' more than one dot throws.
+    ''' AddInAttribute.Version is a string read as a number up to its second dot, so "2.1" and
+    ''' "2.1.0.0" give 2.1.
     ''' </summary>
     Private Function getAddInVersion(ByVal plugin As IPluginView) As Decimal
         Dim attributes() As Object = plugin.GetType.GetCustomAttributes(True)
         For Each attribute As Object In attributes
             If TypeOf attribute Is Global.System.AddIn.AddInAttribute Then
-                Return attribute.Version
+                Return CDec(Val(attribute.Version))
             End If
         Next
         Return 0

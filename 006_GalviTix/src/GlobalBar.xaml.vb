@@ -24,14 +24,16 @@ Partial Public Class GlobalBar
     ''' </summary>
     Private Sub PropGrid_CellEditEnding(ByVal sender As Object, ByVal e As Microsoft.Windows.Controls.DataGridCellEditEndingEventArgs) Handles PropGrid.CellEditEnding
         Dim value As String = String.Empty
+        ' A cancelled edit sends nothing to the host.
+        If e.EditAction <> Microsoft.Windows.Controls.DataGridEditAction.Commit Then Return
         Dim curProp As PluginProperty = DirectCast(e.Row.DataContext, PluginProperty)
-        ' If reading the edited text fails, no PropertyChanged event is raised.
+        ' If reading the edited text or storing it fails, the error is shown.
         Try
             value = CStr(e.EditingElement.GetValue(System.Windows.Controls.TextBox.TextProperty))
 
             RaiseEvent PropertyChanged(curProp.Key, value)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 

@@ -74,6 +74,6 @@ Partial Public Class HostPage
 #End Region
 
     Private Sub BackButton_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles BackButton.Click
-        NavigationService.GoBack()
+        If NavigationService IsNot Nothing AndAlso NavigationService.CanGoBack Then NavigationService.GoBack()
     End Sub
 End Class

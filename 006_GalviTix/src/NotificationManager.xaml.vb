@@ -178,16 +178,18 @@ Partial Public Class NotificationManager
     ''' </summary>
     Private Sub _actionWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _actionWorker.RunWorkerCompleted
         DoneWorking()
+        If e.Error IsNot Nothing Then MessageBox.Show(e.Error.Message)
     End Sub
 
 
     ''' <summary>
-    ''' Returns 0 when the add-in type carries no AddInAttribute.
+    ''' Reads the version as a number up to its second dot. Returns 0 when the add-in type carries
+    ''' no AddInAttribute.
     ''' </summary>
     Private Function getAddInVersion(ByVal plugin As PluginView.IPluginView) As Decimal
         For Each attrib In plugin.GetType.GetCustomAttributes(True)
             If TypeOf attrib Is AddInAttribute Then
-                Return attrib.Version
+                Return CDec(Val(attrib.Version))
             End If
         Next
 

@@ -167,7 +167,7 @@ Public Class SafeObservableCollection(Of T)
         If Thread.CurrentThread Is _dispatcher.Thread Then
             Return doRemove(item)
         Else
-            Dim operation As DispatcherOperation = _dispatcher.BeginInvoke(New Func(Of T, Boolean)(AddressOf doRemove), item)
+            Return CBool(_dispatcher.Invoke(New Func(Of T, Boolean)(AddressOf doRemove), item))
         End If
 
     End Function
@@ -180,7 +180,13 @@ Public Class SafeObservableCollection(Of T)
     Public Function GetEnumerator() As System.Collections.Generic.IEnumerator(Of T) _
         Implements System.Collections.Generic.IEnumerable(Of T).GetEnumerator
 
-        Return _collection.GetEnumerator
+        ' A copy taken under the reader lock, so changes made meanwhile do not break it.
+        sync.AcquireReaderLock(-1)
+        Try
+            Return New List(Of T)(_collection).GetEnumerator
+        Finally
+            sync.ReleaseReaderLock()
+        End Try
 
     End Function
 
@@ -220,10 +226,18 @@ Public Class SafeObservableCollection(Of T)
     Default Public Property Item(ByVal index As Integer) As T Implements System.Collections.Generic.IList(Of T).Item
         Get
             sync.AcquireReaderLock(-1)
-            Item = _collection(index)
-            sync.ReleaseReaderLock()
+            Try
+                Item = _collection(index)
+            Finally
+                sync.ReleaseReaderLock()
+            End Try
         End Get
         Set(ByVal value As T)
+            ' Replaced on the dispatcher thread, as the other changes are.
+            If Thread.CurrentThread IsNot _dispatcher.Thread Then
+                _dispatcher.BeginInvoke(Sub() Me(index) = value)
+                Exit Property
+            End If
             sync.AcquireWriterLock(-1)
             ' An index at or past the end is ignored without an exception, and no event is raised.
             If _collection.Count = 0 OrElse _collection.Count <= index Then
@@ -231,7 +245,9 @@ Public Class SafeObservableCollection(Of T)
                 Exit Property
             End If
 
+            Dim oldItem As T = _collection(index)
             _collection(index) = value
+            RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Replace, value, oldItem, index))
             sync.ReleaseWriterLock()
         End Set
     End Property
@@ -256,7 +272,7 @@ Public Class SafeObservableCollection(Of T)
 
     Public Function GetEnumerator1() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
 
-        Return _collection.GetEnumerator
+        Return GetEnumerator()
     End Function
 
     ''' <summary>
@@ -318,10 +334,13 @@ Public Class SafeObservableCollection(Of T)
     Private Sub doInsert(ByVal index As Integer, ByVal item As T)
         sync.AcquireWriterLock(-1)
         ' The event carries the index, so bound views insert at the same position. The index must
-        ' lie in 0 to Count.
-        _collection.Insert(index, item)
-        RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Add, item, index))
-        sync.ReleaseWriterLock()
+        ' lie in 0 to Count; the lock is released whatever happens.
+        Try
+            _collection.Insert(index, item)
+            RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Add, item, index))
+        Finally
+            sync.ReleaseWriterLock()
+        End Try
     End Sub
 
     ''' <summary>

@@ -13,10 +13,8 @@ Public Class Repository
 #End Region
 
     Public Shared Sub CreateConnectionString(ByVal serverName As String, ByVal databaseName As String, ByVal userName As String, ByVal password As String)
-        ' Fills placeholders {0} to {3} and writes the result back over the stored template. A
-        ' later call then formats the already filled string, not the original placeholders.
-        My.Settings.DefaultConnectionString = String.Format(My.Settings.DefaultConnectionString, serverName, databaseName, userName, password)
-        ConnectionInfo = My.Settings.DefaultConnectionString
+        ' Fills placeholders {0} to {3}; the stored template is kept for a later call.
+        ConnectionInfo = String.Format(My.Settings.DefaultConnectionString, serverName, databaseName, userName, password)
     End Sub
 
     Public Shared Sub SetApplicationId(ByVal parentId As String)

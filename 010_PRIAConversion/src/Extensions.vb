@@ -106,6 +106,7 @@ Friend Module Extensions
 
         Const PLATTED_LAND As String = "PLATTED_LAND"
         Const PropertyLotIdentifier As String = "PropertyLotIdentifier"
+        Const PropertyBlockIdentifier As String = "PropertyBlockIdentifier"
         Const PropertySubdivisionIdentifier As String = "PropertySubdivisionIdentifier"
 
         Const UNPLATTED_LAND As String = "UNPLATTED_LAND"
@@ -121,7 +122,7 @@ Friend Module Extensions
             ' UNPLATTED_LAND children. A missing or non-numeric ID or subdivision becomes 0.
             Return New Domain.Legal() With {.Id = value.AttributeValue(ID).ToInteger(),
                                             .Lot = value.Elements(PLATTED_LAND).AttributeValue(PropertyLotIdentifier),
-                                            .Block = value.Elements(PLATTED_LAND).AttributeValue(PropertyLotIdentifier),
+                                            .Block = value.Elements(PLATTED_LAND).AttributeValue(PropertyBlockIdentifier),
                                             .SubDivisionId = value.Elements(PLATTED_LAND).AttributeValue(PropertySubdivisionIdentifier).ToInteger(),
                                             .Range = value.Elements(UNPLATTED_LAND).AttributeValue(PropertyRangeIdentifier),
                                             .Section = value.Elements(UNPLATTED_LAND).AttributeValue(PropertySectionIdentifier),

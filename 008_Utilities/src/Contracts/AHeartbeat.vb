@@ -51,7 +51,7 @@ Public Class AHeartbeat
     End Sub
 
     Public Overridable Sub StopInterval()
-        Me.HeartbeatTimer.Stop()
+        If Me.HeartbeatTimer IsNot Nothing Then Me.HeartbeatTimer.Stop()
     End Sub
 
     Private disposedValue As Boolean

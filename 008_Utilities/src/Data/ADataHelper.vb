@@ -147,6 +147,7 @@ Public MustInherit Class ADataHelper
                 Return reader.GetDecimal(index)
             End If
         Catch ex As Exception
+            Throw New Exception("A Data Error occurred on Column: " + reader.GetName(index), ex)
         End Try
     End Function
     ''' <summary>
@@ -160,6 +161,7 @@ Public MustInherit Class ADataHelper
                 Return reader.GetDecimal(index)
             End If
         Catch ex As Exception
+            Throw New Exception("A Data Error occurred on Column: " + reader.GetName(index), ex)
         End Try
     End Function
 

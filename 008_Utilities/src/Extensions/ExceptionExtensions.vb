@@ -22,6 +22,7 @@ Public Module ExceptionExtensions
                     counter = x
                 Else
                     myName += x.ToString
+                    Exit For
                 End If
             Next
             If Not exception.Data.Contains(myName) Then

@@ -141,7 +141,9 @@ Public Module Extensions
             ' not be used after the call.
             Dim buf = image.AsArray()
             ms.Write(buf, 0, buf.Length)
-            actual = CType(System.Drawing.Image.FromStream(ms), Bitmap)
+            ' Read from a stream of its own that stays open for the bitmap's lifetime, as GDI+
+            ' reads from it.
+            actual = CType(System.Drawing.Image.FromStream(New MemoryStream(buf)), Bitmap)
             'the original image is no longer needed. Dispose of it
             image.Dispose()
             image = Nothing
@@ -162,6 +164,7 @@ Public Module Extensions
             g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBilinear
             g.DrawImage(actual, New Rectangle(0, 0, result.Width, result.Height), 0, 0, actual.Width, actual.Height, GraphicsUnit.Pixel)
             g.Dispose()
+            actual.Dispose()
         Else
             result = actual
         End If
@@ -195,7 +198,9 @@ Public Module Extensions
     Public Function ToImage(ByVal array As Byte()) As Bitmap
         Using ms As New MemoryStream()
             ms.Write(array, 0, array.Length)
-            Dim img As Bitmap = CType(Image.FromStream(ms), Bitmap)
+            ' Read from a stream of its own that stays open for the bitmap's lifetime, as GDI+
+            ' reads from it.
+            Dim img As Bitmap = CType(Image.FromStream(New MemoryStream(array)), Bitmap)
             Return img
         End Using
     End Function
@@ -208,6 +213,7 @@ Public Module Extensions
         Dim copy = New Bitmap(bmp.Width, bmp.Height)
         Dim g As Graphics = Graphics.FromImage(copy)
         g.DrawImage(bmp, New Rectangle(0, 0, copy.Width, copy.Height), 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel)
+        g.Dispose()
         bmp.Dispose()
         Return copy
 

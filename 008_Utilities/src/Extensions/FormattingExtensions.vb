@@ -164,9 +164,9 @@ Public Module FormattingExtensions
 
                 'strip the time apart with simple string functions.
                 lvs_measure_extract = Right(timeToFormat, 2).ToUpper
-                ' The last three characters, a space and the marker, are cut off. For 9:30:00 AM
-                ' this leaves 9:30:00, which splits into seconds 00, hour 9 and minutes 30.
-                timeToFormat = timeToFormat.Substring(0, timeToFormat.Length - 3)
+                ' The marker and any space before it are cut off. For 9:30:00 AM and 10:30:00AM
+                ' this leaves 9:30:00 and 10:30:00, which split into seconds, hour and minutes.
+                timeToFormat = timeToFormat.Substring(0, timeToFormat.Length - 2).TrimEnd()
 
                 lvsSecondsExtract = Right(timeToFormat, timeToFormat.Length - (timeToFormat.LastIndexOf(":") + 1))
                 lvsTimeMinusSeconds = timeToFormat.Substring(0, timeToFormat.Length - (lvsSecondsExtract.Length + 1))
@@ -324,9 +324,10 @@ Public Module FormattingExtensions
 
         For Each match As Match In regEx.Matches(formattableText)
             Dim value = match.Value
-            ' Without digits the width is 0 and the value goes in unpadded. [id:4] with 7 gives
-            ' 0007. PadLeft never truncates, so 12345 stays whole.
-            Dim padding As Integer = CInt(Val(numberExtract.Match(value).Value))
+            ' The width is read from the digits after the colon only. Without them the width is 0
+            ' and the value goes in unpadded. [id:4] with 7 gives 0007. PadLeft never truncates,
+            ' so 12345 stays whole.
+            Dim padding As Integer = CInt(Val(numberExtract.Match(match.Groups(1).Value).Value))
             Dim paddedValue As String = ""
             If padding > 0 Then
                 paddedValue = replacementValue.PadLeft(padding, "0"c)

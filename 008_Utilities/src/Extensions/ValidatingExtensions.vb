@@ -30,8 +30,8 @@ Public Module ValidatingExtensions
 
         ' 1753-01-01 is the earliest value a SQL Server datetime column accepts.
         Dim minValue As DateTime = New DateTime(1753, 1, 1)
-        ' The upper bound is midnight on 9999-01-01, so any later moment in 9999 returns False.
-        Dim maxValue As New DateTime(9999, 1, 1)
+        ' 9999-12-31 23:59:59.997 is the latest value a SQL Server datetime column accepts.
+        Dim maxValue As New DateTime(9999, 12, 31, 23, 59, 59, 997)
 
         If dateValue.Value >= minValue AndAlso dateValue.Value <= maxValue Then
             Return True

@@ -52,7 +52,11 @@ Public Class ImageFileHandler
     Public Function Retrieve() As Drawing.Bitmap Implements Contracts.IFileHandler(Of Drawing.Bitmap).Retrieve
         If File.Exists(Me.AbsolutePath) Then
             Using fileToGet As FileStream = File.Open(Me.AbsolutePath, IO.FileMode.Open, IO.FileAccess.Read)
-                Return Image.FromStream(fileToGet)
+                ' Read from a copy in memory that stays open for the bitmap's lifetime, as GDI+
+                ' reads from it after the file is closed.
+                Dim copy As New MemoryStream()
+                fileToGet.CopyTo(copy)
+                Return Image.FromStream(copy)
             End Using
         Else
             ' A missing file is not an error. Callers get the MissingPage placeholder, so a merged

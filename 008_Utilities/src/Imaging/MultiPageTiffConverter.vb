@@ -59,7 +59,9 @@ Public Class MultiPageTiffConverter
         dequeuedParent = _imageFileHandlers.Dequeue() 'Get the first file for the parent tiff
         ' Every page, parent and child, passes through ToBitonal before it is saved with CCITT4
         ' compression.
-        Dim parentImage As Bitmap = dequeuedParent.Retrieve().ToBitonal()
+        Dim parentRetrieved As Bitmap = dequeuedParent.Retrieve()
+        Dim parentImage As Bitmap = parentRetrieved.ToBitonal()
+        parentRetrieved.Dispose()
         Dim tiffStream As New MemoryStream()
         ' libgdiplus cannot write a multi-page TIFF, so LibTiff.NET encodes the pages.
         Dim pages As New MemoryStream()
@@ -71,7 +73,9 @@ Public Class MultiPageTiffConverter
 
             While _imageFileHandlers.Count > 0
                 dequeuedChild = _imageFileHandlers.Dequeue()
-                Dim childImage As Bitmap = dequeuedChild.Retrieve().ToBitonal()
+                Dim childRetrieved As Bitmap = dequeuedChild.Retrieve()
+                Dim childImage As Bitmap = childRetrieved.ToBitonal()
+                childRetrieved.Dispose()
 
                 Try
 
@@ -92,6 +96,7 @@ Public Class MultiPageTiffConverter
             ' Closing finalizes the multi-page file.
             tiff.Dispose()
             tiffStream = New MemoryStream(pages.ToArray())
+            parentImage.Dispose()
         Catch ex As Exception
             ' Records which files were being merged and on which machine. Throw then rethrows with
             ' the original stack.

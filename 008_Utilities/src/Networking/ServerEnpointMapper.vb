@@ -87,10 +87,10 @@ Public Class ServerEnpointMapper
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function TCPAddress() As String
-        ' Uses the host value from the values constructor, or the local IPv4 address when it is
-        ' empty.
+        ' Uses the host and port values from the values constructor, or the local IPv4 address and
+        ' the options or default port when they are empty.
         Dim hostAddress = assignDefaultAddressIfNull(_serviceAddressValue)
-        Dim portNumber = findPortNumber(_serviceAddressKey)
+        Dim portNumber = If(String.IsNullOrEmpty(_servicePortValue), findPortNumber(_serviceAddressKey), _servicePortValue)
 
         Return CombineIntoTCPAddress(hostAddress, portNumber)
     End Function

@@ -154,6 +154,7 @@ Public Class ServiceBindings
         ' Uses the same MaxDataSize cap as the TCP binding.
         binding.MaxBufferPoolSize = bindingValues.MaxDataSize
         binding.MaxReceivedMessageSize = bindingValues.MaxDataSize
+        binding.MaxBufferSize = bindingValues.MaxDataSize
 
         ' No transport or message security is applied, so this binding fits plain http addresses.
         binding.Security.Mode = BasicHttpSecurityMode.None
@@ -175,25 +176,26 @@ Public Class ServiceBindings
         ' * provided by the AutoGenServiceLib
         Dim sbehavior As ServiceMetadataBehavior = host.Description.Behaviors.Find(Of ServiceMetadataBehavior)()
         ' An existing metadata behavior is reused unchanged, and HttpGetEnabled is set only on a
-        ' newly created one.
+        ' newly created one, when the host has an http base address.
         If sbehavior Is Nothing Then
             ' * The host.Description class object contains default behaviours
             ' * for the WCF Service, but if those behaviors don't exist, create them yourself.
             sbehavior = New ServiceMetadataBehavior()
-            sbehavior.HttpGetEnabled = True
+            sbehavior.HttpGetEnabled = host.BaseAddresses.Any(Function(address) address.Scheme = Uri.UriSchemeHttp)
 
         End If
 
-        ' Behaviors and endpoints can only be added before the host is opened.
+        ' Behaviors and endpoints can only be added before the host is opened. The behavior is
+        ' added once, whatever the number of base addresses.
         For Each baseAddress In host.BaseAddresses
             Select Case baseAddress.Scheme
                 Case "net.tcp"
                     Dim mexBinding = MetadataExchangeBindings.CreateMexTcpBinding()
-                    host.Description.Behaviors.Add(sbehavior)
+                    If Not host.Description.Behaviors.Contains(sbehavior) Then host.Description.Behaviors.Add(sbehavior)
                     host.AddServiceEndpoint(GetType(IMetadataExchange), mexBinding, "MEX")
                 Case "http"
                     Dim wsHttpBinding = MetadataExchangeBindings.CreateMexHttpBinding()
-                    host.Description.Behaviors.Add(sbehavior)
+                    If Not host.Description.Behaviors.Contains(sbehavior) Then host.Description.Behaviors.Add(sbehavior)
                     host.AddServiceEndpoint(GetType(IMetadataExchange), wsHttpBinding, "MEX")
             End Select
         Next

@@ -21,7 +21,7 @@ Public Class ResourceKeys
 
     Public ReadOnly Property eRecordingSubPath As String Implements IResourceKeys.eRecordingSubPath
         Get
-            Return "\eRecording'"
+            Return "\eRecording"
         End Get
     End Property
 

@@ -53,14 +53,15 @@ Namespace Workflow
                             Next
                         End If
 
-                        ' Any status other than Completed stops the remaining steps; Cancelled is
-                        ' also returned as the result.
+                        ' Any status other than Completed stops the remaining steps and is returned
+                        ' as the result.
                         If actionStatus = StepStatus.Completed Then
                             stepStatus = StepStatus.Completed
                         ElseIf actionStatus = StepStatus.Cancelled Then
                             stepStatus = StepStatus.Cancelled
                             StopProcess(String.Empty)
                         Else
+                            stepStatus = actionStatus
                             StopProcess(String.Empty)
                         End If
                     End If

@@ -31,9 +31,9 @@ Namespace Workflow
             End Get
             Set(ByVal value As String)
                 Me._classInstanceName = value
-                ' A non-empty value must contain a dot, or Substring throws; for example,
-                ' "Docs.Steps.Ocr" sets AssemblyName to "Docs".
-                If Not String.IsNullOrEmpty(Me._classInstanceName) Then
+                ' A value with a dot sets AssemblyName; for example, "Docs.Steps.Ocr" sets
+                ' AssemblyName to "Docs".
+                If Not String.IsNullOrEmpty(Me._classInstanceName) AndAlso Me._classInstanceName.Contains(".") Then
                     Me._assemblyName = Me._classInstanceName.Substring(0, Me._classInstanceName.IndexOf("."))
                 End If
             End Set

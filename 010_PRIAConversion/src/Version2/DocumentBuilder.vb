@@ -18,10 +18,11 @@ Public Class DocumentBuilder
         Dim instrumentNumberIdentifierAttr As XName = ns.GetName("_Code")
 
         Dim childElements As List(Of XElement) = New List(Of XElement)()
-        ' Only errors flagged as rejections become REJECTION_REASON elements. Other errors are
-        ' reported by ErrorStatusBuilder instead. Each reason comes before all queued-step output.
+        ' Only errors flagged as rejections become REJECTION_REASON elements, those of this document
+        ' and those tied to no document. Other errors are reported by ErrorStatusBuilder instead.
+        ' Each reason comes before all queued-step output.
         For Each rerror In OriginalRequest.Status.Errors
-            If rerror.IsRejection Then
+            If rerror.IsRejection AndAlso (Not rerror.PRIADocumentIndex.HasValue OrElse rerror.PRIADocumentIndex.Value = _document.Sequence) Then
                 childElements.Add(<REJECTION_REASON>
                                       <%= rerror.Message %>
                                   </REJECTION_REASON>)

@@ -30,6 +30,7 @@ Public Class ResponseGroupBuilder
             Case ResponseType.Status
                 ResponsePackage.ResponseType = ResponseType.Status
                 ResponsePackage.Package = OriginalRequest.Package
+                ResponsePackage.ePackageId = OriginalRequest.ePackageId
                 ResponsePackage.Status = OriginalRequest.Status.Description
 
                 Dim privateResponse As New PriaResponseBuilder(ResponsePackage, OriginalRequest)
