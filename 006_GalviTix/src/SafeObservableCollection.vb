@@ -235,7 +235,7 @@ Public Class SafeObservableCollection(Of T)
         Set(ByVal value As T)
             ' Replaced on the dispatcher thread, as the other changes are.
             If Thread.CurrentThread IsNot _dispatcher.Thread Then
-                _dispatcher.BeginInvoke(Sub() Me(index) = value)
+                _dispatcher.BeginInvoke(Sub() Me.Item(index) = value)
                 Exit Property
             End If
             sync.AcquireWriterLock(-1)
