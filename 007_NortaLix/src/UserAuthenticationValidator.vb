@@ -34,7 +34,8 @@ Public Class UserAuthenticationValidator
     Public Shared Function UserAuthenticated(ByVal username As String, ByVal password As String) As Boolean
         'The account comes from the AuthenticationUserName and AuthenticationPassword app settings; none is built in
         Dim settings = System.Configuration.ConfigurationManager.AppSettings
-        If Not String.IsNullOrEmpty(settings("AuthenticationUserName")) AndAlso ((username = settings("AuthenticationUserName")) AndAlso (password = settings("AuthenticationPassword"))) Then
+        Dim accountName As String = settings("AuthenticationUserName")
+        If Not String.IsNullOrEmpty(accountName) AndAlso ((username = accountName) AndAlso (password = settings("AuthenticationPassword"))) Then
             Return True
         Else
             Throw New SecurityException("Access denied.")

@@ -228,8 +228,8 @@ Namespace Domain
         Public Overrides Function Validate() As Boolean
             'If document is marked as approved return true
             If IsApproved IsNot Nothing AndAlso IsApproved = True Then
-                ' IsApproved reads False while any action item is unvalidated. So this early exit is taken only when the document is approved and
-                ' every item is validated.
+                ' IsApproved reads False while any action item is unvalidated. So this early exit
+                ' is taken only when the document is approved and every item is validated.
                 Return True
             End If
 

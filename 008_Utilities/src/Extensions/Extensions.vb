@@ -136,18 +136,14 @@ Public Module Extensions
         Dim g As Graphics
 
         Dim actual = image
-        Using ms As New MemoryStream()
-            ' The caller's bitmap is copied through a BMP byte array and then disposed. It must
-            ' not be used after the call.
-            Dim buf = image.AsArray()
-            ms.Write(buf, 0, buf.Length)
-            ' Read from a stream of its own that stays open for the bitmap's lifetime, as GDI+
-            ' reads from it.
-            actual = CType(System.Drawing.Image.FromStream(New MemoryStream(buf)), Bitmap)
-            'the original image is no longer needed. Dispose of it
-            image.Dispose()
-            image = Nothing
-        End Using
+        ' The caller's bitmap is copied through a BMP byte array and then disposed. It must not be
+        ' used after the call. The copy is read from a stream that stays open for the bitmap's
+        ' lifetime, as GDI+ reads from it.
+        Dim buf = image.AsArray()
+        actual = CType(System.Drawing.Image.FromStream(New MemoryStream(buf)), Bitmap)
+        'the original image is no longer needed. Dispose of it
+        image.Dispose()
+        image = Nothing
 
         If actual.Width > MaxWidth Then ratioX = CDec((MaxWidth) / (actual.Width))
         If actual.Height > MaxHeight Then ratioY = CDec((MaxHeight) / (actual.Height))
@@ -196,13 +192,9 @@ Public Module Extensions
 
     <Extension()> _
     Public Function ToImage(ByVal array As Byte()) As Bitmap
-        Using ms As New MemoryStream()
-            ms.Write(array, 0, array.Length)
-            ' Read from a stream of its own that stays open for the bitmap's lifetime, as GDI+
-            ' reads from it.
-            Dim img As Bitmap = CType(Image.FromStream(New MemoryStream(array)), Bitmap)
-            Return img
-        End Using
+        ' The stream stays open for the bitmap's lifetime, as GDI+ reads from it.
+        Dim img As Bitmap = CType(Image.FromStream(New MemoryStream(array)), Bitmap)
+        Return img
     End Function
 
     <Extension()> _

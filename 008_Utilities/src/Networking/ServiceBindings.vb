@@ -182,20 +182,18 @@ Public Class ServiceBindings
             ' * for the WCF Service, but if those behaviors don't exist, create them yourself.
             sbehavior = New ServiceMetadataBehavior()
             sbehavior.HttpGetEnabled = host.BaseAddresses.Any(Function(address) address.Scheme = Uri.UriSchemeHttp)
-
+            ' Added once, whatever the number of base addresses.
+            host.Description.Behaviors.Add(sbehavior)
         End If
 
-        ' Behaviors and endpoints can only be added before the host is opened. The behavior is
-        ' added once, whatever the number of base addresses.
+        ' Behaviors and endpoints can only be added before the host is opened.
         For Each baseAddress In host.BaseAddresses
             Select Case baseAddress.Scheme
                 Case "net.tcp"
                     Dim mexBinding = MetadataExchangeBindings.CreateMexTcpBinding()
-                    If Not host.Description.Behaviors.Contains(sbehavior) Then host.Description.Behaviors.Add(sbehavior)
                     host.AddServiceEndpoint(GetType(IMetadataExchange), mexBinding, "MEX")
                 Case "http"
                     Dim wsHttpBinding = MetadataExchangeBindings.CreateMexHttpBinding()
-                    If Not host.Description.Behaviors.Contains(sbehavior) Then host.Description.Behaviors.Add(sbehavior)
                     host.AddServiceEndpoint(GetType(IMetadataExchange), wsHttpBinding, "MEX")
             End Select
         Next
