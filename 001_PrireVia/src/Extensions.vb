@@ -56,7 +56,6 @@ Module Extensions
     <System.Runtime.CompilerServices.Extension()> _
     Public Function ToXml(ByVal notification As INotification) As XElement
         Dim xDocNotification As XElement
-        Dim xDocItem As XElement
 
         With XNamespace.Get("")
             Dim qNotification As XName = .GetName("Notification")
@@ -78,13 +77,11 @@ Module Extensions
 
             xDocNotification.Add( _
             New XElement(qData, notification.Data))
-
-            xDocItem = xDocNotification
         End With
 
 
 
-        Return xDocItem
+        Return xDocNotification
     End Function
 
     <System.Runtime.CompilerServices.Extension()> _

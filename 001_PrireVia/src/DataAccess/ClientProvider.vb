@@ -19,15 +19,11 @@ Namespace DataAccess
             xmlClients = Utilities.Repository.Options.GetValueFromOptions(Services.ConnectedClientsKey)
 
             'convert to INotificationClient objects
-            Dim clients As List(Of INotificationClient) = _
-                convertXmlToClients(xmlClients)
-
-            Return clients
+            Return convertXmlToClients(xmlClients)
         End Function
 
         Public Overrides Function GetAllClients(ByVal xmlClients As Utilities.INotificationClientValues) As System.Collections.Generic.List(Of INotificationClient)
-            Dim clients As List(Of INotificationClient) = convertXmlToClients(xmlClients.ClientsValue)
-            Return clients
+            Return convertXmlToClients(xmlClients.ClientsValue)
         End Function
 
         ''' <summary>
@@ -35,9 +31,7 @@ Namespace DataAccess
         ''' are gone after saving.
         ''' </summary>
         Public Overrides Sub StoreAllClients(ByVal clients As System.Collections.Generic.List(Of INotificationClient))
-            Dim xmlClients As String = convertClientsToXml(clients)
-
-            Utilities.Repository.Options.ChangeOptionsValue(xmlClients, Services.ConnectedClientsKey)
+            Utilities.Repository.Options.ChangeOptionsValue(convertClientsToXml(clients), Services.ConnectedClientsKey)
         End Sub
 
         Private Function convertXmlToClients(ByVal xmlData As String) As List(Of INotificationClient)
