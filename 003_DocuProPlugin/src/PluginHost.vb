@@ -99,11 +99,10 @@ Public Class PluginHost
 
     Public Sub GetProperty(ByVal propertyName As String, ByRef value As Object)
         'Lookup the value from our registry here.
-        Dim regvalue As New Object
-        regvalue = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\ZENRATOR\DocuProServer", propertyName, "")
+        Dim regvalue As Object = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\ZENRATOR\DocuProServer", propertyName, "")
         ' A missing value returns the "" default and a missing key returns Nothing. Appending ""
         ' turns Nothing into a String.
-        value = CStr(regvalue & "")
+        value = regvalue & ""
     End Sub
 
     Public Sub SetProperty(ByVal propertyName As String, ByVal value As Object)
