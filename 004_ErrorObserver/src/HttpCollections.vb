@@ -7,12 +7,12 @@ Public Class HttpCollections
     ''' Each IDictionary must be a Dictionary(Of String, String) or Nothing. DirectCast throws
     ''' InvalidCastException for any other type.
     ''' </summary>
-    Sub New(ByVal querystring As IDictionary, ByVal serverVaribles As IDictionary, _
+    Sub New(ByVal querystring As IDictionary, ByVal serverVariables As IDictionary, _
        ByVal form As IDictionary, ByVal cookies As Dictionary(Of String, String), _
        ByVal url As String)
 
         _queryString = DirectCast(querystring, Dictionary(Of String, String))
-        _serverVariables = DirectCast(serverVaribles, Dictionary(Of String, String))
+        _serverVariables = DirectCast(serverVariables, Dictionary(Of String, String))
         _form = DirectCast(form, Dictionary(Of String, String))
         _cookies = cookies
         _url = url

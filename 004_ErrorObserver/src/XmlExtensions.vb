@@ -10,7 +10,7 @@ Public Module XmlExtensions
     ''' Method for casting a list of <see cref="IError" /> objects to
     ''' a list of XML strings containing the data from each <paramref name="error"/>
     ''' </summary>
-    ''' <param name="errors">The <see cref="List(Of IError)">List</see> of <see cref="ZENRATOR_ObservedError"/> objects to be converted to XML</param>
+    ''' <param name="errors">The <see cref="List(Of IError)">List</see> of <see cref="IError"/> objects to be converted to XML</param>
     ''' <returns>A <see cref="List(Of String)">List</see> of XML strings</returns>
     <System.Runtime.CompilerServices.Extension()> _
     Public Function ToListOfXml(ByVal errors As List(Of IError)) As List(Of String)
@@ -30,8 +30,6 @@ Public Module XmlExtensions
     ''' <returns>System.String.</returns>
     <System.Runtime.CompilerServices.Extension()> _
     Public Function ToXmlString(ByVal baseEx As IError) As String
-        Dim xml As String = ""
-
         Dim xdoc = New XDocument(New XDeclaration("1.0", "utf-8", Nothing), Nothing)
         ' The empty namespace keeps element names unqualified, so lookups by plain name in ToError
         ' find them.
@@ -90,9 +88,7 @@ Public Module XmlExtensions
 
         ' XDocument.ToString omits the XML declaration, so the returned string starts at the
         ' Exception element.
-        xml = xdoc.ToString
-
-        Return xml
+        Return xdoc.ToString
     End Function
 
     ''' <summary>
@@ -101,8 +97,6 @@ Public Module XmlExtensions
     ''' <returns>System.String.</returns>
     <System.Runtime.CompilerServices.Extension()> _
     Public Function ToXmlString(ByVal exception As ZENRATOR_ApplicationException) As String
-        Dim xml As String = ""
-
         ' Message, stack trace, data, target and type come from the innermost exception. Source
         ' and the HTTP collections come from the outer exception.
         Dim ex As Exception = exception.GetBaseException
@@ -159,9 +153,7 @@ Public Module XmlExtensions
                                                               New XElement(v, dt.Value))), _
                                 New XElement(url, exception.HttpCollection.Url)))
 
-        xml = xdoc.ToString
-
-        Return xml
+        Return xdoc.ToString
     End Function
 
     ''' <summary>
