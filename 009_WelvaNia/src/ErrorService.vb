@@ -5,17 +5,15 @@ Public Class ErrorService
     Implements IErrorService
 
     Sub ReportError(ByVal errorData As String) Implements IErrorService.ReportError
-        Dim handler = Repository.Handler
         ' Plain text is wrapped in an exception so the handler receives an ErrorDataItem built
         ' from it.
         Dim appException As New ZENRATOR_ApplicationException(errorData)
-        handler.ReportError(New ErrorDataItem(appException, appException.HttpCollection))
+        Repository.Handler.ReportError(New ErrorDataItem(appException, appException.HttpCollection))
     End Sub
 
     Sub ReportErrorUseXml(ByVal xmlError As String) Implements IErrorService.ReportErrorUseXml
         Try
-            Dim err = xmlError.ToError
-            Repository.Handler.ReportError(err)
+            Repository.Handler.ReportError(xmlError.ToError)
         Catch ex As Exception
             Throw
         End Try
