@@ -19,8 +19,7 @@ namespace NotificationPlugin
             try
             {
 
-                var errorHandler = new ErrorHandler();
-                errorHandler.Report(error, "DocuPro Server Notification service");
+                new ErrorHandler().Report(error, "DocuPro Server Notification service");
                 // Returning true tells WCF the error was handled; false only when building the
                 // report itself throws.
                 return true;

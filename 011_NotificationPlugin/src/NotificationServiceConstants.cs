@@ -1,4 +1,3 @@
-using System.Security.Cryptography;
 using Utilities.Contracts;
 using Utilities.OptionKeys;
 
@@ -103,8 +102,8 @@ namespace NotificationPlugin
 
                 // An empty port option falls back to the default port, and an empty address to
                 // this machine.
-                DefaultPort = Utilities.Repository.Options.GetValueFromOptions(AKeys<ServiceDefaultKeys>.Instance.ServerPortKey);
-                _serviceAddress = Utilities.Repository.Options.GetValueFromOptions(AKeys<ServiceDefaultKeys>.Instance.ServerAddressKey);
+                DefaultPort = Utilities.Repository.Options.GetValueFromOptions(AKeys<NotificationServiceKeys>.Instance.ServerPortKey);
+                _serviceAddress = Utilities.Repository.Options.GetValueFromOptions(AKeys<NotificationServiceKeys>.Instance.ServerAddressKey);
                 if (string.IsNullOrEmpty(_serviceAddress)) _serviceAddress = "localhost";
 
                 _serviceAddress = string.Format(_baseAddress, _serviceAddress, DefaultPort);
@@ -116,7 +115,7 @@ namespace NotificationPlugin
     /// <summary>
     /// Maps the generic service key names to the notification server's option keys.
     /// </summary>
-    public class ServiceDefaultKeys : AKeys<ServiceDefaultKeys>, IServiceKeys
+    public class NotificationServiceKeys : AKeys<NotificationServiceKeys>, IServiceKeys
     {
         public string DefaultPort { get { return "8737"; } }
         private bool _storeAddressWhenChanged = true;
