@@ -17,7 +17,7 @@ Public Class NetworkingTests
 
     <Fact>
     Public Sub AGivenPortIsUsedForTheAddress()
-        Dim mapper As New ServerEnpointMapper(New GivenValues With {.ServiceAddressValue = "server", .ServicePortValue = "9100", .DefaultPort = "8737"})
+        Dim mapper As New ServerEndpointMapper(New GivenValues With {.ServiceAddressValue = "server", .ServicePortValue = "9100", .DefaultPort = "8737"})
         Assert.Equal("net.tcp://server:9100", mapper.TCPAddress())
     End Sub
 

@@ -2,7 +2,7 @@ Imports Utilities.Contracts
 Imports Utilities.OptionKeys
 
 ''' <summary>
-''' The option keys of the eRecording service's address and port, for ServerEnpointMapper.
+''' The option keys of the eRecording service's address and port, for ServerEndpointMapper.
 ''' </summary>
 Public Class ERecordingServiceKeys
     Inherits AKeys(Of ERecordingServiceKeys)

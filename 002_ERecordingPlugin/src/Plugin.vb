@@ -31,7 +31,7 @@ Public Class Plugin
         Connect()
 
         Dim keys = AKeys(Of ERecordingServiceKeys).Instance
-        Dim address = New ServerEnpointMapper(keys).ConfigureTCPAddress(Utilities.Repository.Options.GetValueFromOptions(keys.ServerAddressKey))
+        Dim address = New ServerEndpointMapper(keys).ConfigureTCPAddress(Utilities.Repository.Options.GetValueFromOptions(keys.ServerAddressKey))
         _eRecordingHost = OpenHost(New ERecordingService(Me), GetType(IERecordingPlugin), address)
 
         _reception = New ReceptionService()

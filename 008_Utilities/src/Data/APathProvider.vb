@@ -22,7 +22,7 @@ Public MustInherit Class APathProvider
             Return String.Format("{0}/{1}", homeFolder, subPathFolder)
         End Get
     End Property
-    Public MustOverride Property DocurProResourcePath As String
+    Public MustOverride Property DocuProResourcePath As String
 
 End Class
 End Namespace

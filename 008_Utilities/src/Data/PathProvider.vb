@@ -7,7 +7,7 @@ Public Class PathProvider
     ''' <summary>
     ''' Reads and writes the same option key that SubPath uses as its root.
     ''' </summary>
-    Public Overrides Property DocurProResourcePath() As String
+    Public Overrides Property DocuProResourcePath() As String
         Get
             Return Utilities.Repository.Options.GetValueFromOptions(AKeys(Of ResourceKeys).Instance.BrateNoResourcePath)
         End Get

@@ -23,12 +23,12 @@ Namespace Workflow
 
             ' DirectCast needs FindGroup to return an actual List(Of IWorkflowDefinition); any
             ' other IList throws InvalidCastException.
-            Dim workflowDefinitons As List(Of IWorkflowDefinition) = DirectCast(_repository.FindGroup(), List(Of IWorkflowDefinition))
+            Dim workflowDefinitions As List(Of IWorkflowDefinition) = DirectCast(_repository.FindGroup(), List(Of IWorkflowDefinition))
             ' OrderBy is stable, so definitions with equal StepOrder keep the repository's order.
-            workflowDefinitons = workflowDefinitons.OrderBy(Function(wf) wf.StepOrder).ToList()
+            workflowDefinitions = workflowDefinitions.OrderBy(Function(wf) wf.StepOrder).ToList()
 
             Dim hasUserDefinedSteps As Boolean = False
-            For Each workflowDefinition As IWorkflowDefinition In workflowDefinitons
+            For Each workflowDefinition As IWorkflowDefinition In workflowDefinitions
                 If workflowDefinition.Enabled Then
 
                     ' Any enabled user-defined definition throws here, so none may be enabled.
@@ -50,15 +50,15 @@ Namespace Workflow
                                            ByVal parameters() As Object) As IWorkflowStepper
             ' This instance only supplies the type, and a second one is built with the parameters,
             ' so step classes need both constructors.
-            Dim stepDefinion As Object = GetStepDefinition(definition)
+            Dim stepDefinition As Object = GetStepDefinition(definition)
             Dim fullyQualifiedStepper As Object
 
             ' The constructor always passes one parameter; the parameterless branch serves only
             ' empty or Nothing arrays.
             If parameters IsNot Nothing AndAlso parameters.Count > 0 Then
-                fullyQualifiedStepper = Activator.CreateInstance(stepDefinion.GetType, parameters)
+                fullyQualifiedStepper = Activator.CreateInstance(stepDefinition.GetType, parameters)
             Else
-                fullyQualifiedStepper = Activator.CreateInstance(stepDefinion.GetType)
+                fullyQualifiedStepper = Activator.CreateInstance(stepDefinition.GetType)
             End If
 
             Return DirectCast(fullyQualifiedStepper, IWorkflowStepper)

@@ -9,7 +9,7 @@ Namespace Networking
 ''' Builds net.tcp addresses from a host and a port. Missing parts come from the options store or a
 ''' default, and results are optionally written back.
 ''' </summary>
-Public Class ServerEnpointMapper
+Public Class ServerEndpointMapper
 
     Public Const TCPBindingType As String = "TCP"
     Public Const HTTPBinding As String = "Http"
@@ -47,7 +47,7 @@ Public Class ServerEnpointMapper
         _servicePortValue = values.ServicePortValue
         _defaultPort = values.DefaultPort
 
-        'Never store the address after changes as this costructor is for retrieving only.
+        'Never store the address after changes as this constructor is for retrieving only.
         _storeAddressAfterChanges = False
     End Sub
 
