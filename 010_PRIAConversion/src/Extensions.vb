@@ -17,10 +17,9 @@ Friend Module Extensions
     Public Function IsInteger(ByVal value As String) As Boolean
         If String.IsNullOrEmpty(value) Then Return False
 
-        Dim temp As String = value
         Dim number As Integer = 0
 
-        Return Integer.TryParse(temp, number)
+        Return Integer.TryParse(value, number)
 
     End Function
 
@@ -222,10 +221,9 @@ Friend Module Extensions
     Public Function ToNullableDecimal(ByVal value As String) As Decimal?
         If String.IsNullOrEmpty(value) Then Return Nothing
 
-        Dim temp As String = value
         Dim money As Decimal = 0
 
-        If Decimal.TryParse(temp, money) Then Return money
+        If Decimal.TryParse(value, money) Then Return money
 
         Return Nothing
     End Function
@@ -280,7 +278,6 @@ Friend Module Extensions
     End Function
 
     <Runtime.CompilerServices.Extension()> _
-    <Exstension()> _
     Public Function ToQueryable(ByVal xmlByteArray() As Byte) As IQueryable(Of XElement)
         Dim stream As MemoryStream
         Dim reader As XmlReader

@@ -19,18 +19,18 @@ Public Class PriaResponseBuilder
         Dim packageRoot As XName = ns + "PACKAGE"
         Dim identifierAttr As XName = ns + "_Identifier"
 
-        Dim _internalXmls As New List(Of XElement)
+        Dim internalXmls As New List(Of XElement)
 
         ' Built in insertion order; an empty queue yields an empty PACKAGE.
         For Each internalBuilder In QueuedSteps
-            _internalXmls.Add(internalBuilder.Build())
+            internalXmls.Add(internalBuilder.Build())
         Next
 
         Return <RESPONSE ResponseDateTime=<%= ResponsePackage.DateTimeOfText %>>
                    <RESPONSE_DATA>
-                       <PRIA_RESPONSE _Type=<%=CType(ResponsePackage.ResponseType, ERecordingModule.TypeDefinition.ResponseType).ToString %>>
+                       <PRIA_RESPONSE _Type=<%= ResponsePackage.ResponseType.ToString %>>
                            <PACKAGE _Identifier=<%=OriginalRequest.PackageNumber %>>
-                               <%= From builder In _internalXmls.AsQueryable Select builder %>
+                               <%= From builder In internalXmls.AsQueryable Select builder %>
                            </PACKAGE>
                        </PRIA_RESPONSE>
                    </RESPONSE_DATA>
