@@ -61,7 +61,7 @@ Public Class ERecordingStateController
     ''' </summary>
     Friend Sub RaiseCreateReceiptEvent(args As ReceiptEventArgs)
         If CreateReceiptCallback IsNot Nothing Then
-            Dim createRet = CreateReceiptCallback.Invoke(args)
+            CreateReceiptCallback.Invoke(args)
         End If
     End Sub
 

@@ -9,7 +9,7 @@ Public Interface IRelatedStamp
     Property Width As Double
     Property DocumentSequence As Integer
     Property PageNumber As Integer
-    Property LowestSequece As Integer
+    Property LowestSequence As Integer
     ReadOnly Property TempText As String
     Property IsUserAdded As Boolean
 End Interface

@@ -109,7 +109,7 @@ Public Class RelatedStamp
         End Set
     End Property
 
-    Property LowestSequece As Integer Implements IRelatedStamp.LowestSequece
+    Property LowestSequence As Integer Implements IRelatedStamp.LowestSequence
         Get
             Return _lowestSequence
         End Get
@@ -121,9 +121,9 @@ Public Class RelatedStamp
     Public ReadOnly Property TempText As String Implements IRelatedStamp.TempText
         Get
             ' "&" binds looser than "+", so the number is summed first. DocumentSequence 0 with
-            ' LowestSequece 0 gives "D1:DocNum"; DocumentSequence 2 with LowestSequece 1 gives
+            ' LowestSequence 0 gives "D1:DocNum"; DocumentSequence 2 with LowestSequence 1 gives
             ' "D2:DocNum".
-            Return "D" & Me.DocumentSequence + If(LowestSequece <> 0, 0, 1) & ":" & StampType
+            Return "D" & Me.DocumentSequence + If(LowestSequence <> 0, 0, 1) & ":" & StampType
         End Get
     End Property
 End Class

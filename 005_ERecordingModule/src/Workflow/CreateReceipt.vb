@@ -39,7 +39,7 @@ Public Class CreateReceipt
                 ' this step through the event args.
                 Dim cashDrawerId = Repository.Options.GetValueFromOptions(Of Integer)("erecording_cash_drawer")
                 Dim departmentId = Repository.Options.GetValueFromOptions(Of Integer)("erecording_department")
-                _requestPackage.StateController.RaiseCreateReceiptEvent(New Workflow.ReceiptEventArgs(_requestPackage, departmentId, cashDrawerId, CType(Me, Utilities.Workflow.IWorkflowStepper)))
+                _requestPackage.StateController.RaiseCreateReceiptEvent(New Workflow.ReceiptEventArgs(_requestPackage, departmentId, cashDrawerId, Me))
             End If
             If _status = TypeDefinition.StepStatus.Running Then
                 _status = TypeDefinition.StepStatus.Completed

@@ -58,9 +58,9 @@ Namespace DataAccess.Entity
         ''' WorkflowOptionsTest.GetEnabledWorkflows.
         ''' </summary>
         Public Overrides Function GetWorkflowEnabledSteps() As IEnumerable(Of Utilities.IWorkflowDefinition)
-            Dim allWorklows = WorkflowOptionsTest.GetEnabledWorkflows()
+            Dim allWorkflows = WorkflowOptionsTest.GetEnabledWorkflows()
 
-            Dim XmlRoot = allWorklows.ToXmlElements()
+            Dim XmlRoot = allWorkflows.ToXmlElements()
 
             Dim workflowSteps = From workflowStep In XmlRoot.Elements("Workflow").Elements("Step")
                                 Select Name = workflowStep.@name,

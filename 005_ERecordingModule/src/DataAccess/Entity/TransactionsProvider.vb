@@ -4,7 +4,7 @@ Namespace DataAccess.Entity
     Friend Class TransactionsProvider : Inherits ATransactionProvider
 
         Public Overrides Function GetAllTransactions(documentId As Integer) As IEnumerable(Of IFee)
-            Dim friendReturn As New List(Of IFee)
+            Dim fees As New List(Of IFee)
 
             Using context = Repository.GetContext()
                 ' The group join keeps transactions that have no matching fee item.
@@ -25,13 +25,13 @@ Namespace DataAccess.Entity
                     ' Charges are stored as negative amounts and flipped here, so -25.00 becomes
                     ' 25.00.
                     fee.Amount = (resp.Tranx.Amount * -1)
-                    friendReturn.Add(fee)
+                    fees.Add(fee)
 
                 Next
             End Using
 
 
-            Return friendReturn
+            Return fees
         End Function
 
 

@@ -68,8 +68,8 @@ Public Class WorkflowDefinitionRepository
     ''' Returns the built-in default step list as XML text for the current queue.
     ''' </summary>
     Private Function GetEnabledWorkflows() As String
-        Dim mydoc1 As XDocument
-        mydoc1 = <?xml version="1.0" encoding="utf-8"?>
+        Dim workflows As XDocument
+        workflows = <?xml version="1.0" encoding="utf-8"?>
                  <Workflows>
                      <Workflow name="Process eRecording Package">
                          <Step name="Create Receipt">
@@ -93,7 +93,7 @@ Public Class WorkflowDefinitionRepository
         ' the three-step default above.
         Select Case _currentQueueId
             Case 7
-                mydoc1 = <?xml version="1.0" encoding="utf-8"?>
+                workflows = <?xml version="1.0" encoding="utf-8"?>
                  <Workflows>
                      <Workflow name="Process eRecording Package">
                          <Step name="Close tab">
@@ -109,7 +109,7 @@ Public Class WorkflowDefinitionRepository
                      </Workflow>
                  </Workflows>
             Case 8
-                mydoc1 = <?xml version="1.0" encoding="utf-8"?>
+                workflows = <?xml version="1.0" encoding="utf-8"?>
                          <Workflows>
                              <Workflow name="Process eRecording Package">
                                  <Step name="Close tab">
@@ -128,7 +128,7 @@ Public Class WorkflowDefinitionRepository
 
         End Select
 
-        Return mydoc1.ToString()
+        Return workflows.ToString()
     End Function
 
     ReadOnly Property ExecutingAssembly As String Implements Utilities.Workflow.IWorkflowDefinitionRepository.ExecutingAssembly

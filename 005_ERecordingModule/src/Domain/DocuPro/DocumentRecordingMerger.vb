@@ -16,16 +16,14 @@ Namespace Domain.DocuPro
             Dim documents As List(Of IDocument) = Repository.Documents.GetPackageDocuments(package.ePackageId)
             Repository.Endorsements.CreateEndorsementsForPackage(package, documents)
             For Each doc In package.Package.Documents
-                ' The loop variable is copied to a local so the lambda doesn't capture it.
-                Dim i = doc
                 ' Documents pair by sequence. If none matches, docupro is Nothing, and only the
                 ' package-image path can serve that document.
-                Dim docupro = documents.Find(Function(d) d.DocumentSequence = i.Sequence)
+                Dim docupro = documents.Find(Function(d) d.DocumentSequence = doc.Sequence)
                 For Each edoc In doc.EmbeddedFile.DocumentImages
                     If edoc.DocumentType <> TypeDefinition.EmbeddedDocumentType.Primary Then
                         Continue For
                     End If
-                    Dim tifImage = ImageRetrievelFactory(edoc, docupro)
+                    Dim tifImage = ImageRetrievalFactory(edoc, docupro)
                     ' When there are no valid files, the embedded document keeps whatever encoded
                     ' file it already had.
                     If tifImage.HasValidFilesToConvert Then
@@ -40,7 +38,7 @@ Namespace Domain.DocuPro
         ''' A primary image stored with the package for the same sequence takes priority. Otherwise
         ''' the document's page files are merged.
         ''' </summary>
-        Private Function ImageRetrievelFactory(embeddedImage As IEmbeddedDocument, document As IDocument) As ITiffConverter
+        Private Function ImageRetrievalFactory(embeddedImage As IEmbeddedDocument, document As IDocument) As ITiffConverter
             If _embeddedImages Is Nothing Then
                 _embeddedImages = Repository.Images.RetrievePackageImages(embeddedImage.ePackageId)
             End If
@@ -65,9 +63,7 @@ Namespace Domain.DocuPro
             If images.Count > 1 Then
                 Dim highPage = (From qimage In images.AsQueryable Select qimage.PageNumber).Max()
                 For pageNumber = 1 To highPage
-                    ' This is copied for the same reason as the document loop variable.
-                    Dim pageNumber1 = pageNumber
-                    Dim currentImage = images.Find(Function(img) img.PageNumber = pageNumber1)
+                    Dim currentImage = images.Find(Function(img) img.PageNumber = pageNumber)
                     If currentImage IsNot Nothing Then
                         converter.AddImageHandler(New ImageFileHandler(currentImage.RelativePath, currentImage.FileName, Utilities.OptionKeys.AKeys(Of Utilities.OptionKeys.ResourceKeys).Instance))
                     End If
