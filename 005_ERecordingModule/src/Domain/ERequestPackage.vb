@@ -445,7 +445,7 @@ Namespace Domain
                     Else
                         ' For example, if the prior package is A and A's prior is B, with B having
                         ' none, the count is 2.
-                        _previousRejectionCount = _GetPreviousRejections(_priorPackageNumber)
+                        _previousRejectionCount = getPreviousRejections(_priorPackageNumber)
                     End If
                 End If
                 Return _previousRejectionCount
@@ -476,7 +476,7 @@ Namespace Domain
         ''' links, with one database query per step. The chain must end in an empty or missing prior
         ''' number, because a cycle would recurse without end.
         ''' </summary>
-        Private Function _GetPreviousRejections(packageNumber As String) As Integer
+        Private Function getPreviousRejections(packageNumber As String) As Integer
 
             ' Nothing and "" both count as no package, which ends the recursion.
             Dim count = If(If(packageNumber, "") = "", 0, 1)
@@ -484,14 +484,14 @@ Namespace Domain
             If count > 0 Then
                 ' When no row matches, FirstOrDefault returns Nothing, which converts to Nothing
                 ' and ends the walk on the next call.
-                count += _GetPreviousRejections(CStr(_GetPriorPackage(packageNumber)))
+                count += getPreviousRejections(CStr(getPriorPackage(packageNumber)))
             End If
 
             Return count
 
         End Function
 
-        Private Function _GetPriorPackage(packageNumber As String) As Object
+        Private Function getPriorPackage(packageNumber As String) As Object
             ' Opens a new context for each lookup. FirstOrDefault runs the query before Using
             ' disposes the context.
             Using context = Repository.GetContext()
