@@ -146,7 +146,7 @@ Public Class APluginViewManager
         End If
     End Sub
 
-    Private Sub PluginDeets_ActionClicked(ByVal pluginKey As String, ByVal actionKey As String) Handles _pluginDetails.ActionClicked
+    Private Sub _pluginDetails_ActionClicked(ByVal pluginKey As String, ByVal actionKey As String) Handles _pluginDetails.ActionClicked
         ' This will be link back to the method in the service that calls the proper one.
         ' A click while an earlier action is still running is ignored.
         If _actionWorker.IsBusy Then Return
@@ -155,15 +155,15 @@ Public Class APluginViewManager
         _actionWorker.RunWorkerAsync(New KeyValuePair(Of String, String)(pluginKey, actionKey))
     End Sub
 
-    Private Sub PluginDeets_PropertyChanged(ByVal propertyKey As String, ByVal value As String) Handles _pluginDetails.PropertyChanged
+    Private Sub _pluginDetails_PropertyChanged(ByVal propertyKey As String, ByVal value As String) Handles _pluginDetails.PropertyChanged
         _host.SetProperty(propertyKey, value)
     End Sub
 
-    Private Sub PluginDeets_StartPluginRequested(ByVal pluginKey As String) Handles _pluginDetails.StartPluginRequested
+    Private Sub _pluginDetails_StartPluginRequested(ByVal pluginKey As String) Handles _pluginDetails.StartPluginRequested
 
     End Sub
 
-    Private Sub PluginDeets_StopPluginRequested(ByVal pluginKey As String) Handles _pluginDetails.StopPluginRequested
+    Private Sub _pluginDetails_StopPluginRequested(ByVal pluginKey As String) Handles _pluginDetails.StopPluginRequested
         _host.StopPlugin(_currentPlugin)
     End Sub
 

@@ -61,8 +61,7 @@ Partial Public Class HostPage
         'we can attach to the the global property page
         'so we don't step on the host's global properties
         For Each kvp In host.GlobalProperties
-            Dim newProp As New PluginProperty With {.Key = kvp.Key, .Name = kvp.Value}
-            Dim prop As PluginProperty = newProp
+            Dim prop As New PluginProperty With {.Key = kvp.Key, .Name = kvp.Value}
             host.GetProperty(kvp.Key, prop.Value)
             result.Add(prop)
         Next

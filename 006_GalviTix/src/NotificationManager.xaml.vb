@@ -76,7 +76,7 @@ Partial Public Class NotificationManager
 
         ' The details pane shows the freshly built entry, even if the selection cannot be restored
         ' below.
-        PluginDeets.DataContext = p
+        MyPluginDetails.DataContext = p
 
         Try
             If selectedKey <> "" Then
@@ -93,26 +93,26 @@ Partial Public Class NotificationManager
     End Sub
 
     Private Sub MyPluginList_SelectedItemChanged(ByVal plugin As DocuProPlugin.Plugin) Handles MyPluginList.SelectedItemChanged
-        PluginDeets.DataContext = plugin
+        MyPluginDetails.DataContext = plugin
     End Sub
 
-    Private Sub PluginDeets_ActionClicked(ByVal pluginKey As String, ByVal actionKey As String) Handles PluginDeets.ActionClicked
+    Private Sub MyPluginDetails_ActionClicked(ByVal pluginKey As String, ByVal actionKey As String) Handles MyPluginDetails.ActionClicked
         ' The overlay goes up before the worker starts and comes down in RunWorkerCompleted.
         ShowWorking()
         _actionWorker.RunWorkerAsync(New KeyValuePair(Of String, String)(pluginKey, actionKey))
     End Sub
 
 
-    Private Sub PluginDeets_PropertyChanged(ByVal propertyKey As String, ByVal value As String) Handles PluginDeets.PropertyChanged
+    Private Sub MyPluginDetails_PropertyChanged(ByVal propertyKey As String, ByVal value As String) Handles MyPluginDetails.PropertyChanged
         _host.SetProperty(propertyKey, value)
     End Sub
 
 
-    Private Sub PluginDeets_StartPluginRequested(ByVal pluginKey As String) Handles PluginDeets.StartPluginRequested
+    Private Sub MyPluginDetails_StartPluginRequested(ByVal pluginKey As String) Handles MyPluginDetails.StartPluginRequested
 
     End Sub
 
-    Private Sub PluginDeets_StopPluginRequested(ByVal pluginKey As String) Handles PluginDeets.StopPluginRequested
+    Private Sub MyPluginDetails_StopPluginRequested(ByVal pluginKey As String) Handles MyPluginDetails.StopPluginRequested
         _host.StopPlugin(_currentPlugin)
     End Sub
 

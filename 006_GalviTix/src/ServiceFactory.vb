@@ -10,15 +10,13 @@ Public Class ServiceFactory
     ''' </summary>
     Public Shared Function GetNotificationPlugin() As PluginView.IPluginView
 
-        Dim plugin = New NotificationPlugin.Plugin()
-        Return plugin
+        Return New NotificationPlugin.Plugin()
 
     End Function
 
     Public Shared Function GetERecordingPlugin() As PluginView.IPluginView
 
-        Dim plugin = New ERecordingPlugin.Plugin()
-        Return plugin
+        Return New ERecordingPlugin.Plugin()
 
     End Function
 

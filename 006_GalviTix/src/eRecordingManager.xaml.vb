@@ -96,7 +96,7 @@ Partial Public Class eRecordingManager
         MyPluginList.DataContext = plugins
         ' The list gets the one-item plugins list and the details panel gets the same plug, before
         ' the selection is restored.
-        PluginDeets.DataContext = plug
+        MyPluginDetails.DataContext = plug
 
         ' Keep Seletion Saved
         Try
@@ -124,10 +124,10 @@ Partial Public Class eRecordingManager
 #Region " Plugin "
 
     Private Sub MyPluginList_SelectedItemChanged(ByVal plugin As Plugin) Handles MyPluginList.SelectedItemChanged
-        PluginDeets.DataContext = plugin
+        MyPluginDetails.DataContext = plugin
     End Sub
 
-    Private Sub PluginDeets_ActionClicked(ByVal pluginKey As String, ByVal actionKey As String) Handles PluginDeets.ActionClicked
+    Private Sub MyPluginDetails_ActionClicked(ByVal pluginKey As String, ByVal actionKey As String) Handles MyPluginDetails.ActionClicked
         ' This will be link back to the method in the service that calls the proper one.
         ' A click while an earlier action is still running is ignored.
         If _actionWorker.IsBusy Then Return
@@ -136,15 +136,15 @@ Partial Public Class eRecordingManager
         _actionWorker.RunWorkerAsync(New KeyValuePair(Of String, String)(pluginKey, actionKey))
     End Sub
 
-    Private Sub PluginDeets_PropertyChanged(ByVal propertyKey As String, ByVal value As String) Handles PluginDeets.PropertyChanged
+    Private Sub MyPluginDetails_PropertyChanged(ByVal propertyKey As String, ByVal value As String) Handles MyPluginDetails.PropertyChanged
         _host.SetProperty(propertyKey, value)
     End Sub
 
-    Private Sub PluginDeets_StartPluginRequested(ByVal pluginKey As String) Handles PluginDeets.StartPluginRequested
+    Private Sub MyPluginDetails_StartPluginRequested(ByVal pluginKey As String) Handles MyPluginDetails.StartPluginRequested
 
     End Sub
 
-    Private Sub PluginDeets_StopPluginRequested(ByVal pluginKey As String) Handles PluginDeets.StopPluginRequested
+    Private Sub MyPluginDetails_StopPluginRequested(ByVal pluginKey As String) Handles MyPluginDetails.StopPluginRequested
         _host.StopPlugin(_currentPlugin)
     End Sub
 
