@@ -17,7 +17,7 @@ dotnet stubs/MailServer/bin/Debug/net10.0/MailServer.dll 2525 "$MAIL_STAND_IN_FO
 pids+=($!)
 export STAND_IN_SQL_SERVER="127.0.0.1,14330"
 rm -rf tests/bin/databases
-dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll 14330 005_ERecordingModule/src/Database/eRecording.sql tests/bin/databases > tests/bin/sqlserver.log 2>&1 < /dev/null &
+dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll 14330 ERecordingModule/src/Database/eRecording.sql tests/bin/databases > tests/bin/sqlserver.log 2>&1 < /dev/null &
 pids+=($!)
 mono 009_WelvaNia/host/bin/Debug/net48/ErrorServiceHost.exe > tests/bin/errorservice.log 2>&1 < /dev/null &
 pids+=($!)
