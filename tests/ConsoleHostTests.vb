@@ -8,7 +8,7 @@ Public Class ConsoleHostTests
     <Fact>
     Public Sub BothPluginsStartAndTheConsoleTakesSettingsAndActions()
         Database.Connect()
-        Dim console = IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ConsoleHostTests).Assembly.Location), "..", "..", "..", "..", "006_GalviTix", "console", "bin", "Debug", "net48", "ServerConsole.exe"))
+        Dim console = IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ConsoleHostTests).Assembly.Location), "..", "..", "..", "..", "GalviTix", "console", "bin", "Debug", "net48", "ServerConsole.exe"))
         Dim start As New ProcessStartInfo("mono", String.Format("""{0}"" ServerName={1} DatabaseName=eRecording", console, Database.ServerName)) With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
 
