@@ -19,7 +19,7 @@ export STAND_IN_SQL_SERVER="127.0.0.1,14330"
 rm -rf tests/bin/databases
 dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll 14330 ERecordingModule/src/Database/eRecording.sql tests/bin/databases > tests/bin/sqlserver.log 2>&1 < /dev/null &
 pids+=($!)
-mono 009_WelvaNia/host/bin/Debug/net48/ErrorServiceHost.exe > tests/bin/errorservice.log 2>&1 < /dev/null &
+mono WelvaNia/host/bin/Debug/net48/ErrorServiceHost.exe > tests/bin/errorservice.log 2>&1 < /dev/null &
 pids+=($!)
 wait_port 2525
 wait_port 14330
