@@ -5,7 +5,7 @@ Imports PRIA_Conversion
 Imports Xunit
 
 ''' <summary>
-''' 005 as the county workstation calls it: queues and their workflows, resets, checkouts, queue
+''' ERecordingModule as the county workstation calls it: queues and their workflows, resets, checkouts, queue
 ''' lists and taxes, on the SQL Server stand-in.
 ''' </summary>
 Public Class CountyWorkstationTests

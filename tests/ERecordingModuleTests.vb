@@ -5,7 +5,7 @@ Imports ERecordingModule.TypeDefinition
 Imports Xunit
 
 ''' <summary>
-''' 005's data layer through its Repository, on the SQL Server stand-in.
+''' ERecordingModule's data layer through its Repository, on the SQL Server stand-in.
 ''' </summary>
 Public Class ERecordingModuleTests
 
@@ -18,7 +18,7 @@ Public Class ERecordingModuleTests
         Assert.Contains(Database.ServerName, Repository.ConnectionInfo)
         Assert.Equal(Repository.ConnectionInfo, Utilities.Repository.ConnectionInfo)
 
-        ' 005's context and 008's options both answer from the stand-in's database.
+        ' ERecordingModule's context and Utilities' options both answer from the stand-in's database.
         Assert.Equal(StatusType.Error, Repository.Status.GetPackageStatus(-1).Description)
         Assert.Equal("no", Utilities.Repository.Options.GetValueFromOptions("eRecording_UsePackageDepartment"))
     End Sub

@@ -5,7 +5,7 @@ Imports WelvaNia
 Imports Xunit
 
 ''' <summary>
-''' The error service as test.sh starts it (009's host on localhost:8080, mailing through the
+''' The error service as test.sh starts it (WelvaNia's host on localhost:8080, mailing through the
 ''' mail stand-in), called over HTTP the way its clients call it.
 ''' </summary>
 Public Class ErrorServiceTests
@@ -79,7 +79,7 @@ Public Class ErrorServiceTests
     Public Sub SendErrorReachesTheServiceWithTheHandlersData()
         Dim message = "Notification fault " & Guid.NewGuid().ToString("N")
         Dim failure As New InvalidOperationException(message, New ArgumentException("inner"))
-        ' What 011's ErrorHandler adds before it calls SendError.
+        ' What NotificationPlugin's ErrorHandler adds before it calls SendError.
         failure.Data.Add("Title", "Broadcast")
         failure.Data.Add("Database name", "eRecording")
 

@@ -4,7 +4,7 @@ Imports ERecordingModule.TypeDefinition
 Imports Xunit
 
 ''' <summary>
-''' 005 as the county workstation calls it, part 2: rejections and filing, vendors, fees,
+''' ERecordingModule as the county workstation calls it, part 2: rejections and filing, vendors, fees,
 ''' validation action items, package XML and history, on the SQL Server stand-in.
 ''' </summary>
 Public Class FilingTests

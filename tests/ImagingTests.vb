@@ -4,7 +4,7 @@ Imports Utilities.OptionKeys
 Imports Xunit
 
 ''' <summary>
-''' 008's imaging as the recorded response uses it: page files under the resource_path option,
+''' Utilities' imaging as the recorded response uses it: page files under the resource_path option,
 ''' merged into one multi-page TIFF.
 ''' </summary>
 Public Class ImagingTests

@@ -4,7 +4,7 @@ Imports Utilities.Networking
 Imports Xunit
 
 ''' <summary>
-''' 008's service addresses, bindings and metadata, as the plugins' hosts use them.
+''' Utilities' service addresses, bindings and metadata, as the plugins' hosts use them.
 ''' </summary>
 Public Class NetworkingTests
 

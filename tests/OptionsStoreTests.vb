@@ -2,7 +2,7 @@ Imports Utilities
 Imports Xunit
 
 ''' <summary>
-''' 008's options store through its own code, on the SQL Server stand-in.
+''' Utilities' options store through its own code, on the SQL Server stand-in.
 ''' </summary>
 Public Class OptionsStoreTests
 

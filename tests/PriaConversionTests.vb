@@ -4,7 +4,7 @@ Imports ERecordingModule.TypeDefinition
 Imports Xunit
 
 ''' <summary>
-''' 010's request filters joined to 005 on the SQL Server stand-in, and its response builders as
+''' PRIAConversion's request filters joined to ERecordingModule on the SQL Server stand-in, and its response builders as
 ''' the eRecording service answers a stored package with them.
 ''' </summary>
 <Collection("Server")>

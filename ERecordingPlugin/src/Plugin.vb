@@ -91,7 +91,7 @@ Public Class Plugin
 #Region "Private Methods"
 
     ''' <summary>
-    ''' Points 005 (and 008's options) at the database that the host's global settings name.
+    ''' Points ERecordingModule (and Utilities' options) at the database that the host's global settings name.
     ''' </summary>
     Private Sub Connect()
         Dim serverName As Object = Nothing
