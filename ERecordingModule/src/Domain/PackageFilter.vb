@@ -83,7 +83,7 @@ Public Class PackageFilter
             ElseIf discoveredType = PackageFilterType.RejectedOnly Then
                 discoveredType = PackageFilterType.RejectedWithinRange
             Else
-                'I assume that jsut because they are using a date range for their search should not minimize.
+                'I assume that just because they are using a date range for their search should not minimize.
                 discoveredType = PackageFilterType.RangeOnly
             End If
         End If

@@ -2,7 +2,7 @@ Imports Utilities.Workflow
 
 Namespace Domain
 ''' <summary>
-''' This class represents a Specific queue of work to be excuted.
+''' This class represents a Specific queue of work to be executed.
 ''' </summary>
 ''' <remarks></remarks>
 Public Class QueueTask

@@ -85,7 +85,7 @@ Namespace Domain
         ''' </summary>
         Public Property IsRejection As Boolean Implements IRecordingError.IsRejection
             Get
-                'A refusal has an id other thhan ZERO otherwise if it is an error
+                'A refusal has an id other than ZERO otherwise if it is an error
                 'it is always ZERO
                 If RejectionReasonId > 0 Then
                     Return True

@@ -62,7 +62,7 @@ Friend Class CheckoutProvider
         ' belongs to the current user or has expired; otherwise nothing happens.
         If _state.User IsNot Nothing AndAlso (_state.User.UserID = Manager.DocuProUser.UserID OrElse isCheckoutExpired(_state)) Then
             Dim sqlCheckouts As New Sql.CheckoutSqlProvider
-            sqlCheckouts.DeleteCheckoutedOutPackageForUser(request.ePackageId, CInt(_state.User.UserID))
+            sqlCheckouts.DeleteCheckedOutPackageForUser(request.ePackageId, CInt(_state.User.UserID))
         End If
     End Sub
 

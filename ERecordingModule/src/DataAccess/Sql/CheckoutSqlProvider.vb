@@ -45,7 +45,7 @@ Namespace DataAccess.Sql
 
         End Sub
 
-        Friend Sub DeleteCheckoutedOutPackageForUser(ePackageId As Integer, userId As Integer)
+        Friend Sub DeleteCheckedOutPackageForUser(ePackageId As Integer, userId As Integer)
             ' Narrower than DeleteCheckoutForPackage: only this user's eRecording checkouts. The
             ' enum value is written into the SQL as an integer; the IDs are passed as parameters.
             Dim sqlQuery = "DELETE FROM Checkouts WHERE ItemID = @ePackageID AND ItemType = " & CInt(EventItemTypes.eRecording) & " AND UserId = @UserId"
