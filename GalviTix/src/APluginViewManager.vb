@@ -98,7 +98,7 @@ Public Class APluginViewManager
             _pluginList.DataContext = plugins
         End If
 
-        ' Keep Seletion Saved
+        ' Keep Selection Saved
         Try
 
             If _pluginList IsNot Nothing AndAlso key <> "" Then

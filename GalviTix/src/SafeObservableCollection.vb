@@ -291,7 +291,7 @@ Public Class SafeObservableCollection(Of T)
     End Sub
 
     ''' <summary>
-    ''' Do the real clearl, call collectionchanged
+    ''' Do the real clear, call collectionchanged
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub doClear()

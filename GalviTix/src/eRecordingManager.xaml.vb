@@ -98,7 +98,7 @@ Partial Public Class eRecordingManager
         ' the selection is restored.
         MyPluginDetails.DataContext = plug
 
-        ' Keep Seletion Saved
+        ' Keep Selection Saved
         Try
 
             If key <> "" Then

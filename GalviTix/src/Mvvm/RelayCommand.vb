@@ -98,7 +98,7 @@ Public Class RelayCommand
     End Sub
 
     ''' <summary>
-    ''' Constuctor 
+    ''' Constructor 
     ''' </summary>
     ''' <param name="execute">action</param>
     ''' <param name="canExecute">function to indicate when the action can be executed</param>
