@@ -8,7 +8,7 @@ Public Class IPNetworking
 
 
     ''' <summary>
-    ''' This funciton resolves a hostName passed and returns an IPAddress in IPV4 format.  If there is no host it returns the IP address of the local machine.
+    ''' This function resolves a hostName passed and returns an IPAddress in IPV4 format.  If there is no host it returns the IP address of the local machine.
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>

@@ -118,7 +118,7 @@ Public Class ServiceBindings
     End Function
 
     ''' <summary>
-    ''' Builds up a BasicHttpBinding using a BindingProperites instance.
+    ''' Builds up a BasicHttpBinding using a BindingProperties instance.
     ''' </summary>
     ''' <param name="bindingValues">A BindingProperties instance that specifies the properties of a BasicHttpBinding class.</param>
     ''' <returns></returns>
@@ -172,7 +172,7 @@ Public Class ServiceBindings
     Public Shared Sub AddMexBehavior(ByVal host As System.ServiceModel.ServiceHost)
 
         ' * Adding the Meta data Exchange (mex) protocol to the WCF Service. This protocol
-        ' * allows for the IServices.vb class object to find the fucntions that can be
+        ' * allows for the IServices.vb class object to find the functions that can be
         ' * provided by the AutoGenServiceLib
         Dim sbehavior As ServiceMetadataBehavior = host.Description.Behaviors.Find(Of ServiceMetadataBehavior)()
         ' An existing metadata behavior is reused unchanged, and HttpGetEnabled is set only on a
