@@ -147,7 +147,7 @@ Public Class PackageFileArchive
         If package Is Nothing OrElse package.ePackageID <= 0 Then Throw New NullReferenceException("Package must have a value to Archive original Xml.")
 
         If processType = FileProcessType.OverturnStatus Then
-            If package.StatusID = 4 Then
+            If package.StatusID = TypeDefinition.StatusType.Rejected Then
                 Dim xmlFileName = package.XMLFileName
 
                 Dim acceptedPath = CreateResourcePath(TypeDefinition.StatusType.Accepted)

@@ -69,7 +69,7 @@ Public Class CreateReceipt
         End If
         Dim entities = Repository.GetContext
         Dim ph = New ePackageHistory With {.DateTime = Now, .Details = errorFound.Message + " (" + errorFound.Message + InnerErrorText + ")",
-                    .ePackageID = ePackageId, .StatusID = 5, .UserID = CInt(Manager.DocuProUser.UserID),
+                    .ePackageID = ePackageId, .StatusID = TypeDefinition.StatusType.Error, .UserID = CInt(Manager.DocuProUser.UserID),
                     .Title = "Error", .Workstation = Environment.MachineName}
         entities.AddToePackageHistory(ph)
         entities.SaveChanges()

@@ -30,7 +30,7 @@ Namespace DataAccess.Entity
 
       End Using
       ' A missing package counts as not received.
-      If package IsNot Nothing AndAlso package.StatusID = 1 Then
+      If package IsNot Nothing AndAlso package.StatusID = StatusType.Received Then
         Return True
       End If
 
@@ -73,7 +73,7 @@ Namespace DataAccess.Entity
 
       Using context = Repository.GetContext()
         packages = (From package In context.ePackage
-                   Where package.StatusID = 1
+                   Where package.StatusID = StatusType.Received
                    Select package)
         If packages IsNot Nothing Then
           Return packages.Count()

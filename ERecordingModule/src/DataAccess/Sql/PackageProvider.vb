@@ -238,7 +238,7 @@ Friend Class PackageProvider
         params.Add(New Parameter("@ePackageID", DbType.Int32, package.ePackageId))
         params.Add(New Parameter("@eVendorID", DbType.Int32, package.SubmittingParty.Id))
         ' A status code of zero or below is stored as 5.
-        params.Add(New Parameter("@StatusID", DbType.Int32, If(CInt(package.Status.Description) > 0, CInt(package.Status.Description), 5)))
+        params.Add(New Parameter("@StatusID", DbType.Int32, If(CInt(package.Status.Description) > 0, CInt(package.Status.Description), StatusType.Error)))
         ' Package.Number is used when Package is present, PackageNumber only when it is Nothing.
         params.Add(New Parameter("@PackageNumber", DbType.String, If(package.Package Is Nothing, package.PackageNumber, package.Package.Number)))
         params.Add(New Parameter("@SubmitterName", DbType.String, package.SubmitterName))
