@@ -211,16 +211,13 @@ Public Class PackageFileArchive
             Directory.CreateDirectory(dayFolder)
         End If
 
-        Dim relativeFolder = String.Format("{0}\{1}\{2}", yearValue, monthValue, dayValue)
-
-        Return relativeFolder
+        Return String.Format("{0}\{1}\{2}", yearValue, monthValue, dayValue)
     End Function
 
     Private Shared Function CreateFileName(ByVal package As IRequestPackage) As String
         ' Two packages with the same number and party code map to the same file; Store overwrites
         ' it.
-        Dim xmlFileName As String = String.Format("{0}_{1}.xml", package.PackageNumber, package.SubmittingParty.Code)
-        Return xmlFileName
+        Return String.Format("{0}_{1}.xml", package.PackageNumber, package.SubmittingParty.Code)
     End Function
 
     Private Shared Function CombinePathsToAbsolutePath(ByVal resourcePath As String, _

@@ -42,8 +42,7 @@ Namespace DataAccess.Entity
 
         Public Overrides Function GetValueFromOptions(keyName As String) As String
             Dim query = "SELECT OptionValue From Options WHERE OptionKey = @KeyName"
-            Dim returnValue = GetSingleItemQuery(Of String)(query, New Parameter("@KeyName", DbType.String, keyName))
-            Return returnValue
+            Return GetSingleItemQuery(Of String)(query, New Parameter("@KeyName", DbType.String, keyName))
         End Function
 
         Public Overrides Sub DeleteOptionRow(keyName As String)

@@ -26,8 +26,7 @@ Public Class TaxProviderSQL
         p.Add(New Parameter("@mortgageTax", If(document.Taxes.MortgageTax.HasValue, document.Taxes.MortgageTax.Value, DBNull.Value)))
         p.Add(New Parameter("@publicTrustTax", If(document.Taxes.PublicTrustTax.HasValue, document.Taxes.PublicTrustTax.Value, DBNull.Value)))
 
-        Dim i As Integer = Insert(Of Integer)("INSERT INTO ePackageDocumentTaxes (ePackageID, DocSequence, Consideration, MortgageConsideration, DeedTax, MortgageTax, PublicTrustTax) VALUES (@ePackageID, @docSequence, @consideration, @mortgageConsideration, @deedTax, @mortgageTax, @publicTrustTax) SELECT SCOPE_IDENTITY()", p)
-        Return i
+        Return Insert(Of Integer)("INSERT INTO ePackageDocumentTaxes (ePackageID, DocSequence, Consideration, MortgageConsideration, DeedTax, MortgageTax, PublicTrustTax) VALUES (@ePackageID, @docSequence, @consideration, @mortgageConsideration, @deedTax, @mortgageTax, @publicTrustTax) SELECT SCOPE_IDENTITY()", p)
     End Function
 
     Friend Sub UpdateTaxes(document As IERecordDocument, ePackageID As Integer)
