@@ -130,8 +130,7 @@ Module Extensions
         If (Not String.IsNullOrEmpty(xmlString)) Then
             Try
                 Dim xmlStream As Stream = New MemoryStream(Encoding.UTF8.GetBytes(xmlString.ToString))
-                Dim xmlData As XmlReader = XmlReader.Create(xmlStream)
-                Return xmlData
+                Return XmlReader.Create(xmlStream)
 
             Catch ex As Exception
                 Throw
