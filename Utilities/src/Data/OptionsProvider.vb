@@ -50,9 +50,7 @@ Friend Class OptionsProvider
     End Function
 
     Public Overrides Function GetValueFromOptions(ByVal keyName As String) As String
-        Dim value As String = GetSingleItemQuery(Of String)("SELECT OptionValue From Options WHERE OptionKey = @KeyName", New Parameter("@KeyName", DbType.String, keyName))
-
-        Return value
+        Return GetSingleItemQuery(Of String)("SELECT OptionValue From Options WHERE OptionKey = @KeyName", New Parameter("@KeyName", DbType.String, keyName))
     End Function
 
     Public Overrides Sub DeleteOptionRow(ByVal keyName As String)

@@ -175,8 +175,7 @@ Public Module Extensions
         Using ms As New MemoryStream()
             ' Always encoded as BMP, whatever the source format.
             image.Save(ms, ImageFormat.Bmp)
-            Dim returnValue As Byte() = ms.ToArray()
-            Return returnValue
+            Return ms.ToArray()
         End Using
 
     End Function
@@ -184,17 +183,14 @@ Public Module Extensions
     <Extension()> _
     Public Function AsArray(ByVal encodedImage As String) As Byte()
         ' Expects plain Base64 text. Anything else throws FormatException.
-        Dim value = Convert.FromBase64String(encodedImage)
-
-        Return value
+        Return Convert.FromBase64String(encodedImage)
 
     End Function
 
     <Extension()> _
     Public Function ToImage(ByVal array As Byte()) As Bitmap
         ' The stream stays open for the bitmap's lifetime, as GDI+ reads from it.
-        Dim img As Bitmap = CType(Image.FromStream(New MemoryStream(array)), Bitmap)
-        Return img
+        Return CType(Image.FromStream(New MemoryStream(array)), Bitmap)
     End Function
 
     <Extension()> _

@@ -93,8 +93,7 @@ Public Module XMLExtensions
         Dim stream As New MemoryStream(Encoding.UTF8.GetBytes(xmlData))
         ' The returned reader has not read anything yet. The caller calls Read and owns its
         ' disposal.
-        Dim reader As XmlReader = XmlReader.Create(stream)
-        Return reader
+        Return XmlReader.Create(stream)
 
     End Function
 
