@@ -90,8 +90,7 @@ Public Class Repository
         Dim [assembly] As String = System.Reflection.Assembly.GetExecutingAssembly().FullName
         connectionStringBuilder.Metadata = String.Format("res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.csdl|res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.ssdl|res://{0}/DataAccess.EntityDataModel.brateno_eRecordingEntities.msl", [assembly])
 
-        Dim context As New brateno_eRecordingEntities(connectionStringBuilder.ToString())
-        Return context
+        Return New brateno_eRecordingEntities(connectionStringBuilder.ToString())
     End Function
 
     Public Shared ReadOnly Property Packages As APackageProvider

@@ -134,8 +134,7 @@ Namespace DataAccess.Entity
       Return New List(Of IRequestPackage)
     End Function
     Public Overrides Function GetSinglePackageForQueue(packageId As Integer) As IRequestPackage
-      Dim request As IRequestPackage = Nothing
-      Return request
+      Return Nothing
     End Function
     Public Overrides Function GetStartingWorkflowId(package As IRequestPackage) As Integer
       Dim wtid As Int32?
