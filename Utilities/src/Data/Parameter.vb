@@ -48,7 +48,6 @@ Public Class Parameter
 
 
     ''' <summary>
-    ''' The constructors are Friend, so only this assembly can create Parameter instances.
     ''' ADataHelper reads only ParameterName and Value.
     ''' </summary>
     Public Sub New(ByVal name As String, ByVal type As System.Data.DbType)
