@@ -235,12 +235,12 @@ Namespace DataAccess.Entity
             ElseIf imageCount > 1 Then
               Using returnMS = New MemoryStream()
                 Dim imageStreams = New List(Of Stream)
-                Dim tac = New TylerAtalasoft.TylerAtalasoft
+                Dim imageCombiner = New TylerAtalasoft.TylerAtalasoft
                 For Each sdi In secondaryDocImages
                   Dim ms = New MemoryStream(sdi.EncodedFile.AsArray)
                   imageStreams.Add(ms)
                 Next
-                Call tac.CombineImages(returnMS, imageStreams)
+                Call imageCombiner.CombineImages(returnMS, imageStreams)
 
                 Dim newDoc = New Domain.EmbeddedDocument With {
                     .Image = returnMS.ToArray(),

@@ -1,9 +1,7 @@
 Imports ERecordingModule.Domain
 Imports ERecordingModule.DataAccess.Sql
-Imports ERecordingModule.Domain.Extensions
 Imports ERecordingModule.Repository
 Imports ERecordingModule.TypeDefinition
-Imports Utilities.Constants
 Imports Utilities.Workflow
 
 Imports Utilities
