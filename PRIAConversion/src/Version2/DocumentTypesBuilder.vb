@@ -1,5 +1,4 @@
 Imports System.Xml.Linq
-Imports PRIA_Conversion.BaseBuilder
 Imports ERecordingModule
 Imports System.Collections.Generic
 

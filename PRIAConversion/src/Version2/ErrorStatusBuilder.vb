@@ -1,4 +1,3 @@
-Imports PRIA_Conversion.BaseBuilder
 Imports System.Xml.Linq
 Imports ERecordingModule
 

@@ -1,7 +1,6 @@
 Imports ERecordingModule
 Imports System.Xml.Linq
 Imports System.Collections.Generic
-Imports PRIA_Conversion.BaseBuilder
 
 Namespace Version2
 ''' <summary>
