@@ -43,7 +43,7 @@ namespace NotificationPlugin
 
                 ErrorObserver.Services.SendError(error);
             }
-            catch (Exception ex)
+            catch (Exception)
             {
 
             }

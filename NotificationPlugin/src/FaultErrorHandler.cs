@@ -24,7 +24,7 @@ namespace NotificationPlugin
                 // report itself throws.
                 return true;
             }
-            catch (Exception ex)
+            catch (Exception)
             {
                 return false;
             }
