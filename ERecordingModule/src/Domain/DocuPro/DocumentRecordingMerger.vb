@@ -63,7 +63,9 @@ Namespace Domain.DocuPro
             If images.Count > 1 Then
                 Dim highPage = (From qimage In images.AsQueryable Select qimage.PageNumber).Max()
                 For pageNumber = 1 To highPage
-                    Dim currentImage = images.Find(Function(img) img.PageNumber = pageNumber)
+                    ' The loop variable is copied to a local so the lambda doesn't capture it.
+                    Dim pageNumber1 = pageNumber
+                    Dim currentImage = images.Find(Function(img) img.PageNumber = pageNumber1)
                     If currentImage IsNot Nothing Then
                         converter.AddImageHandler(New ImageFileHandler(currentImage.RelativePath, currentImage.FileName, Utilities.OptionKeys.AKeys(Of Utilities.OptionKeys.ResourceKeys).Instance))
                     End If
