@@ -18,7 +18,7 @@ Public Module ExceptionExtensions
         If exception.Data.Contains(dataKey) Then
             myName = dataKey
             For x As Integer = 0 To exception.Data.Count
-                If exception.Data.Contains(dataKey.ToString + x.ToString) Then
+                If exception.Data.Contains(dataKey + x.ToString) Then
                     counter = x
                 Else
                     myName += x.ToString

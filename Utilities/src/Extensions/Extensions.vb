@@ -114,7 +114,7 @@ Public Module Extensions
                     If bitVal <> 128 Then
                         ' Flushes a partial last byte when the width is not a multiple of 8. For
                         ' 10 pixels, the last byte holds 2 bits in its top positions.
-                        bits(v) = CByte(byteVal)
+                        bits(v) = byteVal
                     End If
                 Next y
                 Marshal.Copy(bits, 0, newData.Scan0, totalSize)
@@ -135,12 +135,11 @@ Public Module Extensions
         Dim result As Bitmap
         Dim g As Graphics
 
-        Dim actual = image
         ' The caller's bitmap is copied through a BMP byte array and then disposed. It must not be
         ' used after the call. The copy is read from a stream that stays open for the bitmap's
         ' lifetime, as GDI+ reads from it.
         Dim buf = image.AsArray()
-        actual = CType(System.Drawing.Image.FromStream(New MemoryStream(buf)), Bitmap)
+        Dim actual = CType(System.Drawing.Image.FromStream(New MemoryStream(buf)), Bitmap)
         'the original image is no longer needed. Dispose of it
         image.Dispose()
         image = Nothing
@@ -195,14 +194,13 @@ Public Module Extensions
 
     <Extension()> _
     Public Function ReleaseBitmapLock(ByVal original As Bitmap) As Bitmap
-        Dim bmp = original
         ' The copy is a new 32bpp ARGB bitmap of the same pixel size. The original is disposed and
         ' must not be used afterwards.
-        Dim copy = New Bitmap(bmp.Width, bmp.Height)
+        Dim copy = New Bitmap(original.Width, original.Height)
         Dim g As Graphics = Graphics.FromImage(copy)
-        g.DrawImage(bmp, New Rectangle(0, 0, copy.Width, copy.Height), 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel)
+        g.DrawImage(original, New Rectangle(0, 0, copy.Width, copy.Height), 0, 0, original.Width, original.Height, GraphicsUnit.Pixel)
         g.Dispose()
-        bmp.Dispose()
+        original.Dispose()
         Return copy
 
     End Function

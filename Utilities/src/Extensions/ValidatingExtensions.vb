@@ -11,10 +11,9 @@ Public Module ValidatingExtensions
             Return False
         End If
 
-        Dim strToCheck As String = value
         Dim iDummy As Integer = 0
 
-        Return Integer.TryParse(strToCheck, iDummy)
+        Return Integer.TryParse(value, iDummy)
     End Function
 
     ''' <summary>

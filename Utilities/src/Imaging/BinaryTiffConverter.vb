@@ -19,8 +19,7 @@ Public Class BinaryTiffConverter
     Public Function Convert() As MemoryStream Implements Contracts.ITiffConverter.Convert
         ' The stream reads the byte array given to the constructor. If that array was Nothing,
         ' this line throws.
-        Dim imageStream As New MemoryStream(_imageData)
-        Return imageStream
+        Return New MemoryStream(_imageData)
     End Function
 
 #Region "Properties"
