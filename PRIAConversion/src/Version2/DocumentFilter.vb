@@ -21,13 +21,12 @@ Namespace Version2
             If document.Count > 0 Then
                 Dim usedSequences As New List(Of Integer)
                 For Each itm In document
-                    Dim DocumentType As ERecordingModule.IInstrumentType
-                    Dim thisRequestPackage = _requestPackage.Package.Documents.AsQueryable
+                    Dim instrumentType As ERecordingModule.IInstrumentType
                     ' A document without a _Code attribute is not added to the package. Only an
                     ' error is reported.
                     If Not String.IsNullOrEmpty(itm.Document.InstrumentCode) Then
-                        DocumentType = Repository.Instruments.FindInstrumentTypeByCode(itm.Document.InstrumentCode)
-                        If DocumentType Is Nothing Then
+                        instrumentType = Repository.Instruments.FindInstrumentTypeByCode(itm.Document.InstrumentCode)
+                        If instrumentType Is Nothing Then
                             ' An unknown type still lets the document continue. An absent sequence
                             ' is reported as 0.
                             itm.Document.Sequence = If(Not String.IsNullOrEmpty(itm.Sequence), itm.Sequence.ToInteger, "0")

@@ -130,16 +130,16 @@ Public Class ResponseGroupBuilder
         End Select
 
 
-        Dim _internalXmls As New List(Of XElement)
+        Dim internalXmls As New List(Of XElement)
 
         ' Builders run in queue order; Nothing results are ignored by LINQ to XML.
         For Each internalBuilder In QueuedSteps
-            _internalXmls.Add(internalBuilder.Build())
+            internalXmls.Add(internalBuilder.Build())
         Next
 
         ' The version identifier is fixed here and does not depend on the request.
         Return <RESPONSE_GROUP PRIAVersionIdentifier="2.4.1">
-                   <%= From builder In _internalXmls.AsQueryable Select builder %>
+                   <%= From builder In internalXmls.AsQueryable Select builder %>
                </RESPONSE_GROUP>
     End Function
 
