@@ -56,8 +56,6 @@ Friend Class CheckoutProvider
     End Function
 
     Friend Overrides Sub RemoveCheckOutForPackage(request As IRequestPackage)
-        Dim count As Integer = 0
-
         ' Relies on _state from the last lookup. The row is deleted only when that checkout
         ' belongs to the current user or has expired; otherwise nothing happens.
         If _state.User IsNot Nothing AndAlso (_state.User.UserID = Manager.DocuProUser.UserID OrElse isCheckoutExpired(_state)) Then
